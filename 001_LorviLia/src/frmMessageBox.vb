@@ -1,0 +1,3 @@
+Public Class frmMessageBox
+
+End Class

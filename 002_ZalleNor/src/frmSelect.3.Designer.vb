@@ -1,0 +1,7 @@
+Partial Class frmSelect
+    Inherits System.Windows.Forms.Form
+
+#Disable Warning
+#Enable Warning
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmSelect
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmSelectVersand
+    Inherits System.Windows.Forms.Form
+
+End Class
