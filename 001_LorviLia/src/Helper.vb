@@ -123,7 +123,7 @@ Public Class Helper
         Dim myWebResponse As HttpWebResponse
         Dim myRequestStream As Stream = Nothing
 
-        myWebRequest = CType(WebRequest.Create(SERVER_URL), HttpWebRequest)
+        myWebRequest = CType(WebRequest.Create(ServerUrl), HttpWebRequest)
         myWebRequest.ContentType = "application/x-www-form-urlencoded"
         myWebRequest.Method = "POST"
 

@@ -13,4 +13,21 @@ Module Main
 
     Public LicenseTypes() As String = {"Light", "Standard", "Extended", "Professional"}
 
+    ''' <summary>
+    ''' Adresse des Lizenzservers: die Einstellung SERVER_URL unter TormeLio\LorviLia, sonst SERVER_URL
+    ''' </summary>
+    Public ReadOnly Property ServerUrl As String
+        Get
+            Return New RegistryWorker("TormeLio\LorviLia").Read("SERVER_URL", SERVER_URL)
+        End Get
+    End Property
+    ''' <summary>
+    ''' Adresse des Updateservers: die Einstellung UPDATE_SERVER unter TormeLio\LorviLia, sonst UPDATE_SERVER
+    ''' </summary>
+    Public ReadOnly Property UpdateServer As String
+        Get
+            Return New RegistryWorker("TormeLio\LorviLia").Read("UPDATE_SERVER", UPDATE_SERVER)
+        End Get
+    End Property
+
 End Module

@@ -8,17 +8,17 @@ Public Class Updater
     Private _rw As RegistryWorker
 
     Public Sub New(guid As String, version As String, appName As String)
-        _rw = New RegistryWorker("TormeLio\" & _appname)
         _guid = guid
         _version = New Version(version)
         _appname = appName
+        _rw = New RegistryWorker("TormeLio\" & _appname)
         _rw.Save(_guid, appName, "RegisteredSoftware")
     End Sub
     Public Sub New(assembly As Reflection.Assembly, appName As String)
-        _rw = New RegistryWorker("TormeLio\" & _appname)
         _guid = Helper.GetAssemblyGUID(assembly)
         _version = assembly.GetName.Version
         _appname = appName
+        _rw = New RegistryWorker("TormeLio\" & _appname)
         _rw.Save(_guid, appName, "RegisteredSoftware")
     End Sub
     ''' <summary>

@@ -55,6 +55,7 @@ Partial Class frmMessageBox
         '
         'cmdOK
         '
+        Me.cmdOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.cmdOK.Location = New System.Drawing.Point(314, 115)
         Me.cmdOK.Name = "cmdOK"
         Me.cmdOK.Size = New System.Drawing.Size(105, 24)
@@ -65,6 +66,7 @@ Partial Class frmMessageBox
         '
         'cmdYes
         '
+        Me.cmdYes.DialogResult = System.Windows.Forms.DialogResult.Yes
         Me.cmdYes.Location = New System.Drawing.Point(261, 115)
         Me.cmdYes.Name = "cmdYes"
         Me.cmdYes.Size = New System.Drawing.Size(77, 24)
@@ -75,6 +77,7 @@ Partial Class frmMessageBox
         '
         'cmdNo
         '
+        Me.cmdNo.DialogResult = System.Windows.Forms.DialogResult.No
         Me.cmdNo.Location = New System.Drawing.Point(345, 115)
         Me.cmdNo.Name = "cmdNo"
         Me.cmdNo.Size = New System.Drawing.Size(77, 24)
