@@ -149,7 +149,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("https://cloud.dpd.com/api/v1/DPDCloudService.asmx")>
+         Global.System.Configuration.DefaultSettingValueAttribute("https://cloud.dpd.com/services/v1/DPDCloudService.asmx")>
         Public ReadOnly Property ZalleNor_com_dpd_cloud_DPDCloudService_v1() As String
             Get
                 Return CType(Me("ZalleNor_com_dpd_cloud_DPDCloudService_v1"), String)
@@ -158,7 +158,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("https://cloud-stage.dpd.com/api/v1/DPDCloudService.asmx")>
+         Global.System.Configuration.DefaultSettingValueAttribute("https://cloud-stage.dpd.com/services/v1/DPDCloudService.asmx")>
         Public ReadOnly Property ZalleNor_com_dpd_cloudstage_DPDCloudService_v1() As String
             Get
                 Return CType(Me("ZalleNor_com_dpd_cloudstage_DPDCloudService_v1"), String)
