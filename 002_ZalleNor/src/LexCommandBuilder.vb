@@ -1,5 +1,5 @@
 Imports Sap.Data.SQLAnywhere
-Public Class SytatiaCommandBuilder
+Public Class LexCommandBuilder
 
 	''' <summary>
 	''' Parallel lists: index i in each refers to the same field.
