@@ -8,6 +8,7 @@ Public Class FTPClientException
 	Private m_ErrorMessage As String = ""
 
 	Public Sub New(ByVal code As Integer, ByVal message As String)
+		MyBase.New(message)
 		m_iErrorCode = code
 		m_ErrorMessage = message
 		Throw Me
