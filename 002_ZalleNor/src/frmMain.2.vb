@@ -509,6 +509,40 @@ Partial Public Class frmMain
 
     End Sub
 
+    Private Sub EinstellungenLagerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenLagerToolStripMenuItem.Click
+        frmSelectLager.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Grundeinstellungen: after another company is chosen the connection is rebuilt to it, as after
+    ''' the Pack settings. If the final connect fails, the program exits.
+    ''' </summary>
+    Private Sub MandantToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MandantToolStripMenuItem.Click
+        If frmMandant.ShowDialog() <> DialogResult.OK Then Return
+        lc.Close()
+        lc.Company = selectedProfile.LexwareDatabase
+        Try
+            lc.ConnectToCompany()
+        Catch ex As Exception
+            AddLog(ex.Message, "", LogIcons.Error)
+            Return
+        End Try
+        If Not lc.Connect Then
+            MessageBox.Show("Konnte keine Verbindung zu Mandant " & lc.Company & " aufbauen", "Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Application.Exit()
+            Return
+        End If
+        AddLog("Verbindung zu Lexwaremandant " & lc.Company & " hergestellt", "", LogIcons.Success)
+    End Sub
+
+    ''' <summary>
+    ''' Another user logs in; CheckProfilverzeichnisse then checks the login as at the start.
+    ''' </summary>
+    Private Sub BenutzerWechselnToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BenutzerWechselnToolStripMenuItem.Click
+        frmLogin.ShowDialog()
+        CheckProfilverzeichnisse()
+    End Sub
+
     ''' <summary>
     ''' After choosing a company, the old connection is closed and rebuilt. If the connect call
     ''' throws, the options are not reloaded. If the final connect fails, the program exits.
