@@ -5,10 +5,11 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build ZalleNor.sln -nologo -v q
 runner="$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: *//')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+log="$(mktemp)"
 set +e
-xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll | tee /tmp/zallenor-tests.log
+timeout 1800 xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll | tee "$log"
 rc=${PIPESTATUS[0]}
 set -e
-sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' /tmp/zallenor-tests.log | tail -1 |
+sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$log" | tail -1 |
   { read -r total errors failed skipped && echo "$((total - failed - errors - skipped)) passed, $((failed + errors)) failed, $skipped skipped"; }
 exit "$rc"
