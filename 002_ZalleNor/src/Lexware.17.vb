@@ -506,16 +506,4 @@ Partial Public Class Lexware
         Return 1
     End Function
 
-    ''' <summary>
-    ''' Doubles single quotes for use inside an SQL string literal: it's becomes it''s. Nothing
-    ''' stays Nothing, which joins into a string as empty text.
-    ''' </summary>
-    Private Shared Function SqlText(value As String) As String
-        If value Is Nothing Then
-            Return Nothing
-        End If
-
-        Return value.Replace("'", "''")
-    End Function
-
 End Class

@@ -332,12 +332,4 @@ Partial Public Class Lexware
         Return neuerAuftrag
     End Function
 
-    ''' <summary>
-    ''' Doubles single quotes so the value fits inside a '...' literal, so a'b becomes a''b. Nothing
-    ''' becomes an empty string through Convert.ToString.
-    ''' </summary>
-    Private Shared Function EscapeSqlText(value As Object) As String
-        Return Convert.ToString(value).Replace("'", "''")
-    End Function
-
 End Class

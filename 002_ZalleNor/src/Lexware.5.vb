@@ -166,7 +166,7 @@ Partial Public Class Lexware
 
                     Case "Konditionen_Lieferart"
                         If String.IsNullOrEmpty(Order.Lieferart) = False Then
-                            icbBase.AddParameter(row.Table.Columns(i).ColumnName, Me(Order.Lieferart), SADbType.VarChar)
+                            icbBase.AddParameter(row.Table.Columns(i).ColumnName, GetLieferart(Order.Lieferart), SADbType.VarChar)
                         Else
                             icbBase.AddParameter(row.Table.Columns(i).ColumnName, row.Item(i), SADbType.VarChar)
                         End If

@@ -205,10 +205,10 @@ Partial Public Class Lexware
                 If Not ConfigStockItemOnBill And Kennung = Lexware.Type.LS Or ConfigStockItemOnBill And Kennung = Lexware.Type.RG Then
                     ' Only articles with stock tracking enabled are booked.
                     If main.lc.GetValue("SELECT bStatus_lager FROM FK_Artikel WHERE ArtikelNr = '" & row("ArtikelNr").ToString.Replace("'", "''") & "'") = 1 Then
-                        DecreaseLagerbestand(row("ArtikelNr"), qty, "ArtikelNr", Lexware.Item.ArtikelNr)
+                        DecreaseLagerbestand(row("ArtikelNr"), qty, "ArtikelNr", 1)
                         ' The stock level is read after the change so the journal records the
                         ' balance after the movement.
-                        LagerBestand = GetLagerbestand(row("ArtikelNr"), "ArtikelNr", Lexware.Item.ArtikelNr)
+                        LagerBestand = GetLagerbestand(row("ArtikelNr"), "ArtikelNr", 1)
 
                         lc = New LexCommandBuilder
                         lc.AddParameter("lNr", LagerjNr, SADbType.Integer)
@@ -275,9 +275,9 @@ Partial Public Class Lexware
             ' A goods receipt moves qty from ordered stock into stock and writes two journal rows.
             Case Lexware.Type.WE
                 If main.lc.GetValue("SELECT bStatus_lager FROM FK_Artikel WHERE ArtikelNr = '" & row("ArtikelNr").ToString.Replace("'", "''") & "'") = 1 Then
-                    DecreaseBestellbestand(row("ArtikelNr"), qty, "ArtikelNr", Lexware.Item.ArtikelNr)
-                    IncreaseLagerbestand(row("ArtikelNr"), qty, "ArtikelNr", Lexware.Item.ArtikelNr)
-                    LagerBestand = GetLagerbestand(row("ArtikelNr"), "ArtikelNr", Lexware.Item.ArtikelNr)
+                    DecreaseBestellbestand(row("ArtikelNr"), qty, "ArtikelNr", 1)
+                    IncreaseLagerbestand(row("ArtikelNr"), qty, "ArtikelNr", 1)
+                    LagerBestand = GetLagerbestand(row("ArtikelNr"), "ArtikelNr", 1)
 
                     lc = New LexCommandBuilder
                     lc.AddParameter("lNr", LagerjNr, SADbType.Integer)

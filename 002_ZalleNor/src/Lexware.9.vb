@@ -164,7 +164,7 @@ Partial Public Class Lexware
                                     szText(i) = String.Join("|", LagerortArr)
 
                                     gefunden = True
-                                    RaiseEvent MessageEvent("eBayfeld Aktualisierung " & String.Join("|", LagerortArr), "", frmMain.LogIcons.Success)
+                                    RaiseEvent Message("eBayfeld Aktualisierung " & String.Join("|", LagerortArr), "", frmMain.LogIcons.Success)
                                 End If
                             End If
                         End If
@@ -172,7 +172,7 @@ Partial Public Class Lexware
                     If gefunden = False Then
                         ReDim Preserve szText(szText.Count)
                         szText(szText.Count - 1) = "| " & Charge & " | " & LagerID & " | " & Lagerort & " | " & Datum & " | " & Menge
-                        RaiseEvent MessageEvent("eBayfeld Aktualisierung neuer Eintrag | " & Charge & " | " & LagerID & " | " & Lagerort & " | " & Datum & " | " & Menge, "", frmMain.LogIcons.Success)
+                        RaiseEvent Message("eBayfeld Aktualisierung neuer Eintrag | " & Charge & " | " & LagerID & " | " & Lagerort & " | " & Datum & " | " & Menge, "", frmMain.LogIcons.Success)
                     End If
 
                 Else
@@ -210,7 +210,7 @@ Partial Public Class Lexware
     End Function
 
     ' Lagerort abbuchen
-    Public Function eBayLagerortabbuchung(ByVal ArtikelNr As String, ByVal ArtikelID As String, ByVal Charge As String, ByVal Menge As Double, ByVal LagerID As String, ByVal Lagerort As String, ByVal Datum As String) As Boolean
+    Public Function eBayLagerortabbuchung(ByVal ArtikelNr As String, ByVal ArtikelID As String, ByVal Charge As String, ByVal Menge As Double, ByVal LagerID As String, Optional ByVal Lagerort As String = "", Optional ByVal Datum As String = "") As Boolean
 
         Dim iCharge As Integer
         Dim iLagerID As Integer
@@ -249,7 +249,7 @@ Partial Public Class Lexware
                                     End If
 
                                     gefunden = True
-                                    RaiseEvent MessageEvent("eBayfeld Aktualisierung " & String.Join("|", LagerortArr), "", frmMain.LogIcons.Success)
+                                    RaiseEvent Message("eBayfeld Aktualisierung " & String.Join("|", LagerortArr), "", frmMain.LogIcons.Success)
                                 Else
                                     tmpszText &= szText(i)
                                 End If
@@ -266,7 +266,7 @@ Partial Public Class Lexware
                         End If
 
                         tmpszText &= "| " & Charge & " | " & LagerID & " | " & Lagerort & " | " & Datum & " | " & -Menge
-                        RaiseEvent MessageEvent("eBayfeld Aktualisierung neuer Eintrag | " & Charge & " | " & LagerID & " | " & Lagerort & " | " & Datum & " | " & -Menge, "", frmMain.LogIcons.Success)
+                        RaiseEvent Message("eBayfeld Aktualisierung neuer Eintrag | " & Charge & " | " & LagerID & " | " & Lagerort & " | " & Datum & " | " & -Menge, "", frmMain.LogIcons.Success)
                     End If
 
                 Else
@@ -297,10 +297,10 @@ Partial Public Class Lexware
 
             If main.lc.CheckExistance("SELECT * FROM FK_ArtikelBestandOptionen WHERE lArtikelId = '" & ArtikelID & "' AND lLagerId = '" & LagerID & "'") Then
                 main.lc.ExecuteNonQuery(ParameterCommand("UPDATE FK_ArtikelBestandOptionen SET Lagerort = ? WHERE lArtikelId = ? AND lLagerId = ?", Lagerplatz, ArtikelID, LagerID))
-                RaiseEvent MessageEvent("Eintrag in Lagerort für Artikel " & ArtikelNr & ", Lager " & LagerID & " aktualisiert, neuer Wert " & Lagerplatz, "", frmMain.LogIcons.Success)
+                RaiseEvent Message("Eintrag in Lagerort für Artikel " & ArtikelNr & ", Lager " & LagerID & " aktualisiert, neuer Wert " & Lagerplatz, "", frmMain.LogIcons.Success)
             Else
                 main.lc.ExecuteNonQuery(ParameterCommand("INSERT INTO FK_ArtikelBestandOptionen(Lagerort,lArtikelId,lLagerId,Mindestbestand) VALUES (?,?,?,0)", Lagerplatz, ArtikelID, LagerID))
-                RaiseEvent MessageEvent("Eintrag in Lagerort für Artikel " & ArtikelNr & ", Lager " & LagerID & " angelegt, Wert " & Lagerplatz, "", frmMain.LogIcons.Success)
+                RaiseEvent Message("Eintrag in Lagerort für Artikel " & ArtikelNr & ", Lager " & LagerID & " angelegt, Wert " & Lagerplatz, "", frmMain.LogIcons.Success)
             End If
 
         End If
@@ -342,7 +342,7 @@ Partial Public Class Lexware
 
         If bestandLagerort <> bestandCharge Then
             Call Lagerortzubuchung(ArtikelNr, ArtikelID, "", bestandLagerort - bestandCharge, 1)
-            RaiseEvent MessageEvent("Artikel " & ArtikelNr & ", Bestand ohne Lager in Lagerort korrigiert/eingetragen", "", frmMain.LogIcons.Success)
+            RaiseEvent Message("Artikel " & ArtikelNr & ", Bestand ohne Lager in Lagerort korrigiert/eingetragen", "", frmMain.LogIcons.Success)
         End If
 
         Return True
@@ -364,10 +364,10 @@ Partial Public Class Lexware
         Try
             main.lc.ExecuteNonQuery(sqlAbb02)
 
-            RaiseEvent MessageEvent("Charge '" & Charge & "', Menge " & Menge & " wurde abgebucht", "", frmMain.LogIcons.Success)
+            RaiseEvent Message("Charge '" & Charge & "', Menge " & Menge & " wurde abgebucht", "", frmMain.LogIcons.Success)
 
         Catch ex As Exception
-            RaiseEvent MessageEvent("Chargenbuchung Fehler " & ex.Message, "", frmMain.LogIcons.Error)
+            RaiseEvent Message("Chargenbuchung Fehler " & ex.Message, "", frmMain.LogIcons.Error)
 
             retVal = False
             Return retVal
@@ -379,7 +379,7 @@ Partial Public Class Lexware
             Try
                 main.lc.ExecuteNonQuery(sqlAbb02)
             Catch ex As Exception
-                RaiseEvent MessageEvent("Chargenbuchung Fehler " & ex.Message, "", frmMain.LogIcons.Error)
+                RaiseEvent Message("Chargenbuchung Fehler " & ex.Message, "", frmMain.LogIcons.Error)
                 retVal = False
             End Try
         End If

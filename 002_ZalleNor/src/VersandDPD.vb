@@ -276,15 +276,15 @@ Public Class VersandDPD
 
                             ' Labels go into a subfolder named after the current year, which is
                             ' created on first use.
-                            If Not IO.Directory.Exists(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year) Then
-                                IO.Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year)
+                            If Not System.IO.Directory.Exists(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year) Then
+                                System.IO.Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year)
                             End If
                             ' A shipment without faults counts as successful. Otherwise only the
                             ' first fault message is logged and no file or database change is
                             ' made.
                             If ShipmentResult.orderResult.shipmentResponses(0).faults Is Nothing Then
                                 'Labelin Datei schreiben
-                                Dim Etikettendatei As New IO.BinaryWriter(IO.File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & ShipmentResult.orderResult.shipmentResponses(0).identificationNumber & ".pdf", IO.FileMode.Create))
+                                Dim Etikettendatei As New System.IO.BinaryWriter(System.IO.File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & ShipmentResult.orderResult.shipmentResponses(0).identificationNumber & ".pdf", System.IO.FileMode.Create))
                                 Etikettendatei.Write(ShipmentResult.orderResult.output.content)
                                 Etikettendatei.Close()
                                 ' Paketliste starts with one empty entry at index 0, so the saved
@@ -670,7 +670,7 @@ Public Class VersandDPD
                 ' Is there any error from DPD Cloud Service?
                 If Not setOrderResp.ErrorDataList Is Nothing AndAlso setOrderResp.ErrorDataList.Count > 0 Then
                     CreateCloudOrder = False
-                    For Each Err In setOrderResp.ErrorDataList
+                    For Each Err As ZalleNor.com.dpd.cloudstage.ErrorDataType In setOrderResp.ErrorDataList
                         Dim ErrorText As String = ""
                         ' Flatten error data
                         If Not String.IsNullOrEmpty(Err.ErrorMsgLong) Then
@@ -694,19 +694,19 @@ Public Class VersandDPD
                     ' Convert Base64 label to binary
                     Dim byteLabel() As Byte = Convert.FromBase64String(setOrderResp.LabelResponse.LabelPDF)
 
-                    If Not IO.Directory.Exists(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\") Then
-                        IO.Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\")
+                    If Not System.IO.Directory.Exists(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\") Then
+                        System.IO.Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\")
                     End If
                     'Labelin Datei schreiben
                     Dim yie = Now.ToString("HHmmss") & "_"
                     ' The file is named after the time and the first label's AuftragsNr. All
                     ' labels of the batch share this PDF.
-                    Dim Etikettendatei As New IO.BinaryWriter(IO.File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & yie & Split(setOrderResp.LabelResponse.LabelDataList(0).YourInternalID, ";")(0) & "_DPD.pdf", IO.FileMode.Create))
+                    Dim Etikettendatei As New System.IO.BinaryWriter(System.IO.File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & yie & Split(setOrderResp.LabelResponse.LabelDataList(0).YourInternalID, ";")(0) & "_DPD.pdf", System.IO.FileMode.Create))
                     Etikettendatei.Write(byteLabel)
                     Etikettendatei.Close()
                     ReDim Preserve Paketliste(Paketliste.Count)
-                    If Not IO.Directory.Exists(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year) Then
-                        IO.Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year)
+                    If Not System.IO.Directory.Exists(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year) Then
+                        System.IO.Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year)
                     End If
                     Paketliste(Paketliste.Count - 1) = main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & yie & Split(setOrderResp.LabelResponse.LabelDataList(0).YourInternalID, ";")(0) & "_DPD.pdf"
                     For Each info In setOrderResp.LabelResponse.LabelDataList
@@ -991,7 +991,7 @@ Public Class VersandDPD
                     ' below. When Ack is False, the method ends without writing anything and
                     ' returns its implicit result.
                     CreateCloudOrderLive = False
-                    For Each Err In setOrderResp.ErrorDataList
+                    For Each Err As ZalleNor.com.dpd.cloud.ErrorDataType In setOrderResp.ErrorDataList
                         Dim ErrorText As String = ""
                         ' Flatten error data
                         If Not String.IsNullOrEmpty(Err.ErrorMsgLong) Then
@@ -1019,15 +1019,15 @@ Public Class VersandDPD
                     ' The Base64 decoding runs before any file or database write. A malformed
                     ' label throws here, is caught below, and nothing is written for the batch.
                     Dim byteLabel() As Byte = Convert.FromBase64String(setOrderResp.LabelResponse.LabelPDF)
-                    If Not IO.Directory.Exists(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year) Then
-                        IO.Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year)
+                    If Not System.IO.Directory.Exists(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year) Then
+                        System.IO.Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year)
                     End If
                     ' One PDF holds the labels of the whole batch. It is named after the time and
                     ' the AuftragsNr of the first label, e.g. at 14:03:07 it becomes
                     ' "140307_<AuftragsNr>_DPD.pdf". A second batch in the same second with the
                     ' same first order overwrites it, because FileMode.Create replaces existing
                     ' files.
-                    Dim Etikettendatei As New IO.BinaryWriter(IO.File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & yie & Split(setOrderResp.LabelResponse.LabelDataList(0).YourInternalID, ";")(0) & "_DPD.pdf", IO.FileMode.Create))
+                    Dim Etikettendatei As New System.IO.BinaryWriter(System.IO.File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & yie & Split(setOrderResp.LabelResponse.LabelDataList(0).YourInternalID, ";")(0) & "_DPD.pdf", System.IO.FileMode.Create))
                     Etikettendatei.Write(byteLabel)
                     Etikettendatei.Close()
 

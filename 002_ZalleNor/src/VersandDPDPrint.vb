@@ -1,3 +1,4 @@
+Imports csv = ZalleNor.csvImport
 ''' <summary>
 ''' Writes selected orders to a semicolon-separated file for the label software, then reads that
 ''' software's result files to log each print and mark the orders as franked.

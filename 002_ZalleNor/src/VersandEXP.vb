@@ -1,5 +1,6 @@
 Imports System.IO
 Imports ZalleNor.frmMain
+Imports ZalleNor.Versandart
 Public Class VersandEXP
 
     Private Structure EXP
@@ -656,8 +657,8 @@ Public Class VersandEXP
         EXP1.ship = "E1;" & selectedProfile.v_EXP1KDNR & ";" & CDate(row.Item("tsLieferTermin")).ToString("ddMMyyyy") & ";" & vbNewLine
 
         ' Liefearadresse ermitteln
-        Dim lName1 As String = Name(row, 1, 35)
-        Dim lName2 As String = Name(row, 2, 35)
+        Dim lName1 As String = Versandart.Name(row, 1, 35)
+        Dim lName2 As String = Versandart.Name(row, 2, 35)
         Dim lStrasse As String = Trimlength(CStr(row.Item("Anschrift_Strasse")), 35)
         Dim lLand As String = GetIsoCode(CStr(row.Item("Anschrift_Land")), isocode.ISO_3166_ALPHA_2)
         Dim lPLZ As String = Trimlength(CStr(row.Item("Anschrift_Plz")), 8).Trim

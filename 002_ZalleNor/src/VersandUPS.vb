@@ -5,6 +5,7 @@ Imports System.IO
 Imports System.Xml
 Imports System.Net
 Imports System.Text
+Imports ZalleNor.Versandart
 
 ''' <summary>
 ''' Sends the selected orders to the UPS Ship web service as SOAP requests, one per order. It saves

@@ -32,7 +32,7 @@ Public Class Zugferd
         Dim fs As New FileStream("a.xml", FileMode.Create, FileAccess.Write)
 
         ' Written as ZUGFeRD 2.3, Comfort profile, in CII syntax.
-        InvoiceDescriptor.Save(fs, ZUGFeRDVersion.Version23, Profile.Comfort, ZUGFeRDFormats.CII)
+        InvoiceDescriptor.Save(fs, ZUGFeRDVersion.Version23, s2industries.ZUGFeRD.Profile.Comfort, ZUGFeRDFormats.CII)
 
         fs.Flush()
         fs.Close()

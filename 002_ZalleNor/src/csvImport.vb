@@ -585,9 +585,10 @@ Public Class csvImport
 
     ''' <summary>
     ''' row is 1-based and blank lines are not counted. The result is Nothing when the text has
-    ''' fewer rows. Fields keep surrounding spaces, so callers trim where needed.
+    ''' fewer rows. Fields keep surrounding spaces, so callers trim where needed. semikolon splits
+    ''' at ";" whatever the profile's Trennzeichen (files of the DPD label software).
     ''' </summary>
-    Public Shared Function SplitCSVString(ByVal line As String, ByVal row As Integer) As String()
+    Public Shared Function SplitCSVString(ByVal line As String, ByVal row As Integer, Optional semikolon As Boolean = False) As String()
         Dim out As Object = Nothing
         Dim b As Byte() = Encoding.UTF8.GetBytes(line)
 
@@ -605,6 +606,7 @@ Public Class csvImport
                     Case 2
                         .Delimiters = {vbTab}
                 End Select
+                If semikolon Then .Delimiters = {";"}
 
                 .TrimWhiteSpace = False
             End With
@@ -658,5 +660,22 @@ Public Class csvImport
         Return Encoding.Default.GetString(origin)
 
     End Function
+
+    ''' <summary>
+    ''' Profile.DatensammlerimportTyp in der Reihenfolge der Auswahl in den Pack-Einstellungen
+    ''' </summary>
+    Public Class Type
+        Public Enum Datensammlerimport
+            Standart
+            Artikel_Charge_Menge_Lagerort
+            Artikel_Charge_Datum_Menge_Lagerort
+            Datensammlerformat
+            Artikel_Menge_Lagerort
+            Artikel_Menge_Lagerort2
+            Artikel_Menge
+            eigene
+            Artikel_Menge_Charge_Lagerort
+        End Enum
+    End Class
 
 End Class

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports LexCom
+Imports ZalleNor.csvImport
 
 Partial Public Class frmLager
     Inherits Form

@@ -1,9 +1,6 @@
 Partial Public Class frmLager
     Inherits System.Windows.Forms.Form
 
-#Disable Warning IDE1006 ' Benennungsstile
-    Private Property lw As Lexware
-#Enable Warning IDE1006 ' Benennungsstile
 
     ''' <summary>
     ''' Books incoming stock for the article typed or scanned into txtumbArtikel. When the quantity

@@ -90,6 +90,8 @@ Partial Class frmLog
         'imgIcons
         '
         Me.imgIcons.ImageStream = CType(resources.GetObject("imgIcons.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ' The resx holds no ImageStream: blank placeholder images, one per key below.
+        If Me.imgIcons.Images.Count = 0 Then Me.imgIcons.Images.AddRange({New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16)})
         Me.imgIcons.TransparentColor = System.Drawing.Color.Transparent
         Me.imgIcons.Images.SetKeyName(0, "accept.png")
         Me.imgIcons.Images.SetKeyName(1, "error.png")

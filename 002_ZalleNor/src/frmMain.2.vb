@@ -346,6 +346,7 @@ Partial Public Class frmMain
     ''' <param name="icon"></param>
     ''' <remarks></remarks>
     Private Sub LogEvent(txt As String, zeile As String, icon As frmMain.LogIcons) Handles csv.Message, ex.Message, edi.Message, lw.Message, dhl.Message
+        AddLog(txt, zeile, icon)
     End Sub
 
 
@@ -446,6 +447,15 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub AddLog(msg As String, Optional ByVal row As String = "", Optional ByVal icon As LogIcons = LogIcons.Info) Handles csvex.Message
         log.AddLog(msg, row, icon, frmLog.LogMode.Main)
+    End Sub
+
+    ''' <summary>
+    ''' Wie frmLog.ResetLog: die bisherigen Einträge der Liste werden von SaveLog nicht mehr gespeichert
+    ''' </summary>
+    Public Sub ResetLog(lst As ListView)
+        For Each item As ListViewItem In lst.Items
+            item.Tag = Nothing
+        Next
     End Sub
 
     Public Sub AddLog(msg As String, icon As LogIcons)

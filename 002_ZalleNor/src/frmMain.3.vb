@@ -189,7 +189,7 @@ Partial Public Class frmMain
         ' No delivery note number means there is nothing to print, which counts as success.
         If String.IsNullOrEmpty(AuftragsNr) Then Return True
 
-        If IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\Vorlagen\VDAVorlageEtikett.xlsx") Then
+        If System.IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\Vorlagen\VDAVorlageEtikett.xlsx") Then
             Try
                 FileCopy(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\Vorlagen\VDAVorlageEtikett.xlsx", main.selectedProfile.AuftragsExPDFDir & "\VDA" & AuftragsNr & ".xlsx")
             Catch ex As Exception

@@ -655,7 +655,7 @@ Partial Public Class frmMain
             ' factur-x.xml has a fixed name, and FileMode.Create overwrites the previous
             ' export.
             fs = New FileStream(AppDataFolder & "\tmp\factur-x.xml", FileMode.Create, FileAccess.Write)
-            ZFdesc.Save(fs, ZUGFeRDVersion.Version23, Profile.Basic, ZUGFeRDFormats.CII)
+            ZFdesc.Save(fs, ZUGFeRDVersion.Version23, s2industries.ZUGFeRD.Profile.Basic, ZUGFeRDFormats.CII)
             fs.Flush()
             fs.Close()
 

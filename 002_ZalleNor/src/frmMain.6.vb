@@ -379,7 +379,7 @@ Partial Public Class frmMain
         ' A write error is only logged. The path below is returned either way, so the return value
         ' alone does not show whether the file exists.
         Try
-            Serializer.SerializeProfile(XmlExportData, selectedProfile.AuftragsExPDFDir & "\" & pdfÜberschrift & "-" & AuftragsNr & ".xml", GetType(Data), , "Ust_Proz", "Ust-Proz")
+            Serializer.SerializeProfile(XmlExportData, selectedProfile.AuftragsExPDFDir & "\" & pdfÜberschrift & "-" & AuftragsNr & ".xml", GetType(Data), "", "Ust_Proz", "Ust-Proz")
         Catch ex As Exception
             AddLog(ex.Message, , frmMain.LogIcons.Error)
         End Try

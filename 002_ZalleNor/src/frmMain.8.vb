@@ -356,10 +356,6 @@ Partial Public Class frmMain
         End If
     End Function
 
-    Public Declare Function PInvokeGetShortPathName Lib "kernel32" Alias _
-        "GetShortPathNameA" (ByVal strLongPath As String, ByVal strShortPath As _
-        String, ByVal intBufferLen As Integer) As Integer
-
     ''' <summary>
     ''' The first call with a buffer length of 0 returns the required length including the
     ''' terminator. The buffer is then sized one character shorter before the second call. Any
@@ -414,7 +410,7 @@ Partial Public Class frmMain
     ''' Strings longer than maxlenght are cut, for example ("Lieferung", 4) gives "Lief". Shorter
     ''' strings are returned unchanged.
     ''' </summary>
-    Public Function Trimstring(ByVal str As String, ByVal maxlenght As Integer) As String
+    Public Shared Function Trimstring(ByVal str As String, ByVal maxlenght As Integer) As String
         Return str.Substring(0, Math.Min(str.Length, maxlenght))
     End Function
 
@@ -422,7 +418,7 @@ Partial Public Class frmMain
     ''' The table changes only because FixRow edits each row in place. Assigning to the loop
     ''' variable has no effect.
     ''' </summary>
-    Private Function FixTable(dt As DataTable) As DataTable
+    Public Shared Function FixTable(dt As DataTable) As DataTable
         If dt IsNot Nothing Then
             For Each row As DataRow In dt.Rows
                 row = FixRow(row)
@@ -435,7 +431,7 @@ Partial Public Class frmMain
     ''' DBNull is replaced in place: 1970-01-01 for dates, 0 for numeric types, and "" for
     ''' everything else. This is why the IsNullOrEmpty checks can read the fields directly.
     ''' </summary>
-    Private Function FixRow(row As DataRow) As DataRow
+    Public Shared Function FixRow(row As DataRow) As DataRow
         For i = 0 To row.ItemArray.Count - 1
             If IsDBNull(row.Item(i)) Then
                 Select Case row.Table.Columns(i).DataType.ToString.Replace("System.", "")

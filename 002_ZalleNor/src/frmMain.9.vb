@@ -200,6 +200,33 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Druckt eine PDF-Datei über PdfiumViewer ohne Druckdialog; paperName wählt das Papierformat des Druckers, sonst gilt sein Standard
+    ''' </summary>
+    Public Function PrintPDF_with_PDFiumViewer(printer As String, paperName As String, filename As String, copies As Integer) As Boolean
+        Try
+            Dim printerSettings As New PrinterSettings With {.PrinterName = printer, .Copies = CShort(copies)}
+            Dim pageSettings As New PageSettings(printerSettings) With {.Margins = New Margins(0, 0, 0, 0)}
+            For Each paperSize As PaperSize In printerSettings.PaperSizes
+                If paperSize.PaperName = paperName Then
+                    pageSettings.PaperSize = paperSize
+                    Exit For
+                End If
+            Next
+            Using document = PdfiumViewer.PdfDocument.Load(filename)
+                Using printDocument = document.CreatePrintDocument()
+                    printDocument.PrinterSettings = printerSettings
+                    printDocument.DefaultPageSettings = pageSettings
+                    printDocument.PrintController = New StandardPrintController()
+                    printDocument.Print()
+                End Using
+            End Using
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Tries to open the file with an exclusive lock, up to 21 times (versuche 0 through 20). A
     ''' missing file returns False. The result becomes True as soon as any attempt fails and stays
     ''' True even if a later attempt succeeds.
@@ -556,6 +583,8 @@ Partial Public Class frmMain
         'imgIcons
         '
         Me.imgIcons.ImageStream = CType(resources.GetObject("imgIcons.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ' The resx holds no ImageStream: blank placeholder images, one per key below.
+        If Me.imgIcons.Images.Count = 0 Then Me.imgIcons.Images.AddRange({New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16)})
         Me.imgIcons.TransparentColor = System.Drawing.Color.Transparent
         Me.imgIcons.Images.SetKeyName(0, "accept.png")
         Me.imgIcons.Images.SetKeyName(1, "error.png")

@@ -373,10 +373,4 @@ Partial Public Class frmPack
         Next
         dgv.Refresh()
     End Sub
-    ''' <summary>
-    ''' Reloads the file list whenever the watched folder changes.
-    ''' </summary>
-    Private Sub FileSystemWatcher1_Changed_1(sender As Object, e As FileSystemEventArgs) Handles FileSystemWatcher1.Changed
-        RefreshFiles()
-    End Sub
 End Class

@@ -11,7 +11,7 @@ Imports ZalleNor.Utils
 Partial Public Class frmSelect
     Inherits System.Windows.Forms.Form
 
-    Public Sub frmSelect_Load(sender As Object, e As EventArgs)
+    Public Sub frmSelect_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' Delivery types are loaded once and bound to both the DHL list and the UPS list.
         Dim Table As DataTable = main.lc.GetTable("SELECT Text FROM FK_Lieferart")

@@ -340,7 +340,7 @@ Partial Public Class frmSelectVersand
         chkDHLPremium.Checked = selectedProfile.GetDHLPremium(clbVersandartDHL.SelectedItem("Text"))
         ' NumericUpDown.Value throws if the stored fee lies outside the control's Minimum and
         ' Maximum.
-        NumDHLNachnahmegeb.Value = selectedProfile.GetDHLNachnahmegeb(clbVersandartDHL.SelectedItem("Text"))
+        NumDHLNachnahmegeb.Value = selectedProfile.GetDHLNachnahmegebühr(clbVersandartDHL.SelectedItem("Text"))
     End Sub
 
     Private Sub cmbPrinter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDHLPrinter.SelectedIndexChanged

@@ -162,7 +162,7 @@ Partial Public Class frmSelectVersand
     Private Sub BtnExpErweiterteEinstellungen_Click(sender As Object, e As EventArgs) Handles BtnExpErweiterteEinstellungen.Click
         ' Only EXP2 has an extra settings dialog. Every other EXP product just shows a notice.
         If cmbEXPVersandarten.SelectedItem("id") = "EXP2" Then
-            frmHellman.ShowDialog()
+            frmHellmanVersandoptionen.ShowDialog()
         Else
             MessageBox.Show("keine erweiterten Einstellungen nötig", "Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
 

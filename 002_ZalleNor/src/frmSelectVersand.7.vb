@@ -64,11 +64,11 @@ Partial Public Class frmSelectVersand
     End Sub
 
     ''' <summary>
-    ''' chkMail2LS is handled in chkMail2_CheckedChanged. chkInfoLS also runs
-    ''' chkInfoLS_CheckedChanged. The enabling rule below is repeated in all three handlers, so a
+    ''' chkMail2LS is handled in chkMail2_CheckedChanged, chkInfoLS in chkInfoLS_CheckedChanged.
+    ''' The enabling rule below is repeated in all three handlers, so a
     ''' change to it must be made in each.
     ''' </summary>
-    Private Sub chkMail_CheckedChanged(sender As Object, e As EventArgs) Handles chkMail.CheckedChanged, chkMail2.CheckedChanged, chkMailLS.CheckedChanged, chkInfoLS.CheckedChanged
+    Private Sub chkMail_CheckedChanged(sender As Object, e As EventArgs) Handles chkMail.CheckedChanged, chkMail2.CheckedChanged, chkMailLS.CheckedChanged
         ' chkMailLS and chkMail2LS exclude each other. Clearing chkMail2LS raises
         ' chkMail2_CheckedChanged, which clears chkMailLS only when chkMail2LS is checked, so the
         ' pair does not toggle back and forth.

@@ -9,7 +9,7 @@ Partial Public Class frmSelectVersand
     ''' Most combos are restored by index, so their designer item order is part of the stored
     ''' format.
     ''' </summary>
-    Sub frmSelectVersand_Load(sender As Object, e As System.EventArgs)
+    Sub frmSelectVersand_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
 
         Dim accessmandant As Boolean = lic.License.Code.Contains("V") 'V
         Dim accessRecPay As Boolean = lic.License.Code.Contains("E") 'E

@@ -263,7 +263,7 @@ Partial Public Class frmVersand
                 Try
                     ' The profile names the order column that decides which XSL layout is used.
                     Dim xsllayout As String = selectedProfile.GetDruckXSL(lc.GetValue("SELECT " & selectedProfile.GetDruckXSLZuweisungOrt & " FROM FK_Auftrag WHERE AuftragsNr = '" & Txt_VersandAuftragsNr.Text.Replace("'", "''") & "' AND AuftragsKennung = " & ordertype), ordertype)
-                    frmMain.PrintWithFOP(Txt_VersandAuftragsNr.Text, ordertype, False, strTargetFilename, xsllayout)
+                    frmMain.PrintWithFOP(Txt_VersandAuftragsNr.Text, ordertype, xsllayout, False, strTargetFilename)
                     ' Opens the PDF with the program Windows associates with the file type.
                     Process.Start(strTargetFilename)
                 Catch ex As Exception

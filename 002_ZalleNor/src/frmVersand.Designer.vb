@@ -330,6 +330,8 @@ Partial Class frmVersand
         'ImageListStatus
         '
         Me.ImageListStatus.ImageStream = CType(resources.GetObject("ImageListStatus.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ' The resx holds no ImageStream: blank placeholder images, one per key below.
+        If Me.ImageListStatus.Images.Count = 0 Then Me.ImageListStatus.Images.AddRange({New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16)})
         Me.ImageListStatus.TransparentColor = System.Drawing.Color.Transparent
         Me.ImageListStatus.Images.SetKeyName(0, "Paket.png")
         Me.ImageListStatus.Images.SetKeyName(1, "unterwegs.png")

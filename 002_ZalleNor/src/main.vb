@@ -1,0 +1,72 @@
+''' <summary>
+''' Globale Objekte des Programms: gewähltes Profil, Lexware-Verbindung, Registry, Lizenz und die Modulformulare
+''' </summary>
+Public Module main
+
+    Public Enum modustype
+        Zallenor
+        LexLager
+        Lexversand
+        LexConvert
+        LexLabel
+    End Enum
+
+    ''' <summary>
+    ''' Profile.Auftragstyp (Pack-Einstellungen, Auftragstyp): 0-3 Verkauf, 4-7 Einkauf; je Belegnummer/Bestellnummer aus der ersten Zeile oder manuell
+    ''' </summary>
+    Public Enum auftragsTyp
+        Kunden
+        Lieferant
+        Fakturierauftrag
+        PreiaußerkraftsetzenVK
+        Retoure
+        Umsatzsteuer
+        Reklamation
+        PreiaußerkraftsetzenEK
+    End Enum
+
+    Public Enum Typ
+        Lieferung
+        Rechnung
+        Gutschrift
+        Retoure
+        Bestellung
+        Wareneingang
+        Umbuchung
+        Ruecklieferung
+    End Enum
+
+    Public Enum Importtyp
+        EPOS = csvImport.Type.Datensammlerimport.Datensammlerformat
+    End Enum
+
+    Public Const Sollspalte As String = "Menge soll"
+
+    Public selectedProfile As Profile
+    Public lc As New LexCom.Database.LexConnection
+    Public rw As New LorviLia.RegistryWorker("TormeLio\ZalleNor")
+    Public lic As New LorviLia.Licenser
+
+    Public log As New frmLog
+    Public pack As New frmPack
+    Public send As New frmVersand
+    Public label As New frmEtikett
+    Public lager As New frmLager
+    Public wandeln As New frmWandeln
+
+    Public lexV As Double
+    Public er As Boolean
+    Public Modus As modustype
+
+    Public Function FixTable(dt As DataTable) As DataTable
+        Return frmMain.FixTable(dt)
+    End Function
+
+    Public Function FixRow(row As DataRow) As DataRow
+        Return frmMain.FixRow(row)
+    End Function
+
+    Public Function Trimstring(ByVal str As String, ByVal maxlenght As Integer) As String
+        Return frmMain.Trimstring(str, maxlenght)
+    End Function
+End Module
