@@ -93,7 +93,7 @@ Partial Public Class Lexware
                         If lc.GetValue("SELECT bStatus_lager FROM FK_Artikel WHERE ArtikelNr = '" & Replace(itemno, "'", "''") & "'") = 1 Then
                             ' The batch is matched by item and batch number. The comparison is
                             ' against dftMengeFrei, not total stock.
-                            If itemqty > lc.GetValue("SELECT dftMengeFrei FROM FK_SerienNr WHERE lArtikelID = (SELECT lID FROM FK_Artikel WHERE ArtikelNr = '" & Replace(itemno, "'", "''") & "') AND szSerienNr = '" & Replace(charge, "'", "''") & "'") Then
+                            If itemqty > lc.GetValue("SELECT dftMengeFrei FROM FK_SerienNr WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & Replace(itemno, "'", "''") & "') AND szSerienNr = '" & Replace(charge, "'", "''") & "'") Then
                                 Return False
                             End If
                             Return True

@@ -10,6 +10,7 @@ Imports Newtonsoft.Json
 Imports RestSharp
 
 Imports LexCom.Excel
+Imports ZalleNor.Excel
 Imports Renci.SshNet
 Imports LexCom
 Imports s2industries.ZUGFeRD

@@ -396,7 +396,7 @@ Partial Public Class frmVersand
                                         frmMain.printPDFLS(Me.dgvVersand.Rows(i).Cells("AuftragsNr").Value)
                                     Else
                                         If Not IO.File.Exists(pdfPath) Then
-                                            frmMain.PrintWithFOP(Me.dgvVersand.Rows(i).Cells("AuftragsNr").Value.ToString, cmbAuftragsart.SelectedIndex, main.selectedProfile.GetDruckXSL(main.lc.GetValue("SELECT " & main.selectedProfile.GetDruckXSLZuweisungOrt & " FROM FK_Auftrag WHERE AuftragsNr = '" & SqlWert(Me.dgvVersand.Rows(i).Cells("AuftragsNr").Value) & "' AND AuftragsKennung = " & Me.cmbAuftragsart.SelectedIndex), cmbAuftragsart.SelectedIndex), "", pdfPath)
+                                            frmMain.PrintWithFOP(Me.dgvVersand.Rows(i).Cells("AuftragsNr").Value.ToString, CType(cmbAuftragsart.SelectedIndex, Ordertype), main.selectedProfile.GetDruckXSL(main.lc.GetValue("SELECT " & main.selectedProfile.GetDruckXSLZuweisungOrt & " FROM FK_Auftrag WHERE AuftragsNr = '" & SqlWert(Me.dgvVersand.Rows(i).Cells("AuftragsNr").Value) & "' AND AuftragsKennung = " & Me.cmbAuftragsart.SelectedIndex), cmbAuftragsart.SelectedIndex), "", pdfPath)
                                         End If
 
                                         Dim SheetNrLS As String
