@@ -7,7 +7,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub MandantSetsLexwareDatabaseToTheChosenCompany()
-        main.lc = CompanyDb.NewInstallation()
+        main.lc = CompanyDb.Connect()
         main.selectedProfile = New Profile
         Watch(Function(f)
                   If f.Name <> "frmMandant" Then Return False
