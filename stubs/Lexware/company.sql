@@ -609,11 +609,12 @@ CREATE TABLE LX_LAND (
     szName VARCHAR DEFAULT '' COLLATE NOCASE
 );
 
--- What a new company starts with: the company, its main warehouse and its number regions
+-- What a new company starts with: the company, its main warehouse, delivery types and its number regions
 -- (szName as LexConnection.NumberRegionNextValue takes it, Kennung = AuftragsKennung).
 INSERT INTO FK_Firma (lID_Firma) VALUES (1);
 INSERT INTO LX_FIRMA (lID_Firma) VALUES (1);
 INSERT INTO FK_Lager (lId, Name) VALUES (1, 'Hauptlager');
+INSERT INTO FK_Lieferart (LieferartNr, Text) VALUES (1, 'Post'), (2, 'Spedition'), (3, 'Selbstabholer');
 INSERT INTO FK_Nummerkreis (Kennung, szName, Bezeichnung, lNaechsteNr) VALUES
     (0, 'AG', 'Angebot', 1), (1, 'AB', 'Auftragsbestätigung', 1), (2, 'LS', 'Lieferschein', 1),
     (3, 'RG', 'Rechnung', 1), (4, 'GS', 'Gutschrift', 1), (5, 'B', 'Bestellung', 1),
