@@ -577,8 +577,8 @@ Partial Public Class frmMain
 
                 For abgabeusts = 0 To NbLtg.Rows.Count - 1
                     If dtSteuerGrp.Rows(steuerzeilen)("UstSatz") = NbLtg.Rows(abgabeusts)("UstSatz") Then
-                        Ust_Satz = Val(dtSteuerGrp.Rows(steuerzeilen)("Summe_netto"))
-                        Ust_Summ = Val(dtSteuerGrp.Rows(steuerzeilen)("UstSumme"))
+                        Ust_Satz = Val(NbLtg.Rows(abgabeusts)("Summe_netto"))
+                        Ust_Summ = Val(NbLtg.Rows(abgabeusts)("UstSumme"))
                     End If
                 Next
                 ZFdesc.AddApplicableTradeTax(Val(dtSteuerGrp.Rows(steuerzeilen)("Summe_netto")) + Ust_Satz,

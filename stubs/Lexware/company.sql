@@ -115,6 +115,7 @@ CREATE TABLE FK_Auftrag (
     Konditionen_Zahlungsart INTEGER DEFAULT 0,
     Konditionen_Zahlungsbedingung VARCHAR DEFAULT '' COLLATE NOCASE,
     Konditionen_Ziel_Tage INTEGER DEFAULT 0,
+    Kontierung_EG_ID_Nr VARCHAR DEFAULT '' COLLATE NOCASE,
     Kontierung_Forderungskonto VARCHAR DEFAULT '' COLLATE NOCASE,
     Kostentraeger INTEGER DEFAULT 0,
     KundenMatchcode VARCHAR DEFAULT '' COLLATE NOCASE,

@@ -1,0 +1,144 @@
+Imports System.IO.Compression
+Imports System.Xml.Linq
+Imports PdfSharp.Pdf
+Imports PdfSharp.Pdf.IO
+Imports Sap.Data.SQLAnywhere
+Imports ZalleNor
+
+''' <summary>
+''' The e-invoice job as the shipping module runs it for an invoice: frmMain.PrintWithFOP exports the print XML
+''' and the e-invoice (ExportLxXML), renders the PDF with Apache FOP (Debian's fop) and embeds the XML in a ZF_ copy.
+''' </summary>
+Public Class EInvoiceTests
+    Implements IDisposable
+
+    Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "einvoice-" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly _cwd As String = Environment.CurrentDirectory
+    Private ReadOnly _config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+    Private ReadOnly _tmp As String
+    Private ReadOnly _watch As Timer
+
+    Public Sub New()
+        Directory.CreateDirectory(_dir)
+        ' FOP as the program calls it, "java -jar fop.jar -c fop.xconf" in the working directory: a jar that starts
+        ' Debian's FOP with its libraries, a plain configuration and an invoice template.
+        Using jar As ZipArchive = ZipFile.Open(Path.Combine(_dir, "fop.jar"), ZipArchiveMode.Create)
+            Using w As New StreamWriter(jar.CreateEntry("META-INF/MANIFEST.MF").Open)
+                w.Write("Manifest-Version: 1.0" & vbLf & "Main-Class: org.apache.fop.cli.Main" & vbLf & "Class-Path: ")
+                For Each name In {"fop", "commons-io", "commons-logging", "xmlgraphics-commons", "batik-all", "fontbox2"}
+                    w.Write(vbLf & "  /usr/share/java/" & name & ".jar")
+                Next
+                w.Write(vbLf & vbLf)
+            End Using
+        End Using
+        File.WriteAllText(Path.Combine(_dir, "fop.xconf"), "<fop version=""1.0""/>")
+        File.WriteAllText(Path.Combine(_dir, "rechnung.xsl"),
+            "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform"" xmlns:fo=""http://www.w3.org/1999/XSL/Format""><xsl:template match=""/"">" &
+            "<fo:root><fo:layout-master-set><fo:simple-page-master master-name=""A4"" page-height=""29.7cm"" page-width=""21cm"" margin=""2cm""><fo:region-body/></fo:simple-page-master></fo:layout-master-set>" &
+            "<fo:page-sequence master-reference=""A4""><fo:flow flow-name=""xsl-region-body""><fo:block>Rechnung <xsl:value-of select=""//AuftragsNr""/></fo:block></fo:flow></fo:page-sequence></fo:root>" &
+            "</xsl:template></xsl:stylesheet>")
+        Environment.CurrentDirectory = _dir
+        ' A PDF that FOP did not make is offered again: the answer is No, so the test fails instead of waiting.
+        _watch = Watch(Function(f)
+                           f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "No")?.PerformClick()
+                           Return False
+                       End Function)
+
+        ' The export writes to the application data folder with backslashes, which Mono maps to folders; java reads
+        ' the name as written, so a link of that name leads to the XML.
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(_dir, "config"))
+        _tmp = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\tmp"
+        Process.Start("ln", "-s """ & _tmp.Replace("\", "/") & "/Rechnung-RE-4711.xml"" """ & _tmp & "\Rechnung-RE-4711.xml""").WaitForExit()
+
+        main.lc = CompanyDb.Connect()
+        main.selectedProfile = New Profile With {.Zugferd = True, .ZugferdExportversion = Profile.ZugferdExportversionen.allDE,
+                                                 .v_AbsenderFirma = "Lieferant GmbH", .v_AbsenderPlz = "80333", .v_AbsenderOrt = "München",
+                                                 .v_AbsenderStrasse = "Lieferantenstraße", .v_AbsenderHausNr = "20"}
+        Insert("FK_Kunde", "KundenNr", "10001", "Anschrift_Firma", "Kunden Mitte AG", "Anschrift_Land", "Deutschland")
+        Insert("FK_Artikel", "SheetNr", 1, "ArtikelNr", "A-1")
+        Insert("FK_Artikel", "SheetNr", 2, "ArtikelNr", "A-2")
+        Insert("FK_Auftrag", "AuftragsKennung", 3, "AuftragsNr", "RE-4711", "KundenNr", "10001", "Anschrift_Firma", "Kunden Mitte AG",
+               "Anschrift_Plz", "69876", "Anschrift_Ort", "Frankfurt", "Anschrift_Strasse", "Kundenstraße", "Anschrift_HausNr", "15",
+               "Anschrift_Land", "Deutschland", "Datum_erfassung", New Date(2024, 3, 1), "tsLieferTermin", New Date(2024, 3, 4),
+               "Summen_netto_haupt", 100.0, "Summen_netto_neben", 10.0, "Summen_gesamt", 130.9,
+               "Konditionen_Ziel_Tage", 14, "Konditionen_Skonto_Text_Rechng", "Zahlbar in 14 Tagen")
+        Insert("FK_AuftragPos", "AuftragsKennung", 3, "AuftragsNr", "RE-4711", "LfdNr", 1, "ArtikelNr", "A-1", "Artikel_Bezeichnung", "Schraube",
+               "Artikel_Menge", 10.0, "dftArtikelpreisNetto", 6.0, "Summen_netto", 60.0, "Summen_ust_proz", 19.0)
+        Insert("FK_AuftragPos", "AuftragsKennung", 3, "AuftragsNr", "RE-4711", "LfdNr", 2, "ArtikelNr", "A-2", "Artikel_Bezeichnung", "Mutter",
+               "Artikel_Menge", 4.0, "dftArtikelpreisNetto", 10.0, "Summen_netto", 40.0, "Summen_ust_proz", 19.0)
+        Insert("FK_AuftragPos", "AuftragsKennung", 3, "AuftragsNr", "RE-4711", "LfdNr", 3, "PosTyp", 3, "PosText", "Versand",
+               "Artikel_Menge", 1.0, "dftArtikelpreisNetto", 10.0, "Summen_netto", 10.0, "Summen_ust_proz", 19.0)
+        Insert("FK_PosSum", "AuftragsKennung", 3, "AuftragsNr", "RE-4711", "UstSatz", 19.0, "Summe_netto", 100.0, "UstSumme", 19.0, "Summe_brutto", 119.0)
+        Insert("FK_PosSumNeben", "AuftragsKennung", 3, "AuftragsNr", "RE-4711", "UstSatz", 19.0, "Summe_netto", 10.0, "UstSumme", 1.9, "Summe_brutto", 11.9)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _watch.Stop()
+        Environment.CurrentDirectory = _cwd
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _config)
+        main.lc.Close()
+        Directory.Delete(CompanyDb.DataDir, True)
+        Directory.Delete(_dir, True)
+    End Sub
+
+    Private Shared Sub Insert(table As String, ParamArray fieldsAndValues As Object())
+        Dim cb As New LexCommandBuilder
+        For i = 0 To fieldsAndValues.Length - 1 Step 2
+            Dim v As Object = fieldsAndValues(i + 1)
+            cb.AddParameter(fieldsAndValues(i), v, If(TypeOf v Is Date, SADbType.TimeStamp, If(TypeOf v Is Double, SADbType.Double, If(TypeOf v Is Integer, SADbType.Integer, SADbType.VarChar))))
+        Next
+        main.lc.ExecuteNonQuery(cb.InsertCommand(table))
+    End Sub
+
+    ''' <summary>The files embedded in the PDF, by name.</summary>
+    Private Shared Function Attachments(pdfFile As String) As Dictionary(Of String, Byte())
+        Dim result As New Dictionary(Of String, Byte())
+        Using pdf As PdfDocument = PdfReader.Open(pdfFile, PdfDocumentOpenMode.Import)
+            Dim names As PdfArray = pdf.Internals.Catalog.Elements.GetDictionary("/Names")?.Elements.GetDictionary("/EmbeddedFiles")?.Elements.GetArray("/Names")
+            For i = 0 To If(names Is Nothing, 0, names.Elements.Count) - 1 Step 2
+                result(names.Elements.GetString(i)) = names.Elements.GetDictionary(i + 1).Elements.GetDictionary("/EF").Elements.GetDictionary("/F").Stream.UnfilteredValue
+            Next
+        End Using
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub InvoicePdfCarriesTheEInvoice()
+        Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, Path.Combine(_dir, "rechnung.xsl"), False, pdfFile)
+
+        Assert.Equal(Path.Combine(_dir, "ZF_Rechnung-RE-4711.pdf"), pdfFile.Replace("\", "/"))
+        Assert.False(File.Exists(Path.Combine(_dir, "Rechnung-RE-4711.pdf")))
+        Dim xml As Byte() = Attachments(pdfFile)("factur-x.xml")
+        Assert.Equal(File.ReadAllBytes(_tmp & "\factur-x.xml"), xml)
+
+        Dim invoice As XElement = XDocument.Load(New MemoryStream(xml)).Root
+        Dim ram As XNamespace = "urn:un:unece:uncefact:data:standard:ReusableAggregateBusinessInformationEntity:100"
+        Assert.Equal("RE-4711", invoice.Element(invoice.Name.Namespace + "ExchangedDocument").Element(ram + "ID").Value)
+        Dim buyer As XElement = invoice.Descendants(ram + "BuyerTradeParty").Single
+        Assert.Equal({"10001", "Kunden Mitte AG", "69876", "Kundenstraße 15", "Frankfurt"},
+                     {buyer.Element(ram + "ID").Value, buyer.Element(ram + "Name").Value, buyer.Descendants(ram + "PostcodeCode").Single.Value,
+                      buyer.Descendants(ram + "LineOne").Single.Value, buyer.Descendants(ram + "CityName").Single.Value})
+        Assert.Equal({"Schraube|10.0000|60.00", "Mutter|4.0000|40.00", "manual position|1.0000|10.00"},
+                     invoice.Descendants(ram + "IncludedSupplyChainTradeLineItem").Select(
+                        Function(l) l.Descendants(ram + "Name").Single.Value & "|" & l.Descendants(ram + "BilledQuantity").Single.Value & "|" & l.Descendants(ram + "LineTotalAmount").Single.Value))
+        ' One tax line for 19 %: the goods 100.00/19.00 and the extra charges 10.00/1.90.
+        Dim tax As XElement = invoice.Descendants(ram + "ApplicableHeaderTradeSettlement").Single.Element(ram + "ApplicableTradeTax")
+        Assert.Equal({"110.00", "20.90"}, {tax.Element(ram + "BasisAmount").Value, tax.Element(ram + "CalculatedAmount").Value})
+        Dim totals = invoice.Descendants(ram + "SpecifiedTradeSettlementHeaderMonetarySummation").Single.Elements.ToDictionary(Function(e) e.Name.LocalName, Function(e) e.Value)
+        Assert.Equal({"100.00", "10.00", "110.00", "20.90", "130.90", "130.90"},
+                     {"LineTotalAmount", "ChargeTotalAmount", "TaxBasisTotalAmount", "TaxTotalAmount", "GrandTotalAmount", "DuePayableAmount"}.Select(Function(n) totals(n)))
+    End Sub
+
+    <Fact>
+    Public Sub ProfileWithoutEInvoicesWritesNone()
+        main.selectedProfile.Zugferd = False
+        Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, Path.Combine(_dir, "rechnung.xsl"), False, pdfFile)
+
+        Assert.Equal(Path.Combine(_dir, "Rechnung-RE-4711.pdf"), pdfFile)
+        Assert.Empty(Attachments(pdfFile))
+        Assert.False(File.Exists(Path.Combine(_dir, "ZF_Rechnung-RE-4711.pdf")))
+        Assert.False(File.Exists(_tmp & "\factur-x.xml"))
+    End Sub
+End Class
