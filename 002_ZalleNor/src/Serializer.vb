@@ -11,6 +11,7 @@ Public Class Serializer
         ' Late-bound assignment: the object must expose a writable Lizenztyp member, and the
         ' current license type overwrites whatever the profile held.
         profile.Lizenztyp = lic.License.LicenseType
+        Chargeneintrag(profile)
 
         Dim xs As New XmlSerializer(GetType(Profile))
         ' FileMode.Create truncates an existing file, so the previous profile is replaced.
@@ -63,9 +64,20 @@ Public Class Serializer
         Dim fs As New System.IO.FileStream(file, IO.FileMode.Open)
         Dim o As Profile = CType(xs.Deserialize(fs), Profile)
         fs.Close()
+        Chargeneintrag(o)
         Return o
 
     End Function
+
+    ''' <summary>
+    ''' The batch entry settings of the profile loaded or saved last (after the Pack settings) hold for the
+    ''' order positions: the parts and their order, the separator and the required parts.
+    ''' </summary>
+    Private Shared Sub Chargeneintrag(p As Profile)
+        IPluginLP.item.Chargenaufbau = {p.Chargengererierung1, p.Chargengererierung2, p.Chargengererierung3, p.Chargengererierung4}
+        IPluginLP.item.Chargentrennzeichen = p.ChargengererierungTrennzeichen
+        IPluginLP.item.ChargenPruefung = {p.ChargenCheckTeil1, p.ChargenCheckTeil2, p.ChargenCheckTeil3, p.ChargenCheckTeil4}
+    End Sub
     Public Shared Function DeSerializeProfile(file As String, type As System.Type) As Object
 
         Dim xs As New XmlSerializer(type)

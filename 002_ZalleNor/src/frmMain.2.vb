@@ -232,6 +232,8 @@ Partial Public Class frmMain
     ''' unknown type leaves Modus unchanged.
     ''' </summary>
     Private Sub frmMain_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        ' Load ended the program (Application.Exit has closed the window): no module is shown.
+        If IsDisposed Then Return
         Select Case lic.License.LicenseType
             Case "0", "1"
                 VersandToolStripMenuItem.Visible = False
@@ -350,6 +352,28 @@ Partial Public Class frmMain
         AddLog(txt, zeile, icon)
     End Sub
 
+    ''' <summary>
+    ''' Prints the label files of the Printdata handed to RunWorkerAsync on the label printer; entries left
+    ''' Nothing (labels not fetched) are skipped. The callers wait on IsBusy meanwhile.
+    ''' </summary>
+    Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
+        Dim pd As Printdata = e.Argument
+        If pd.files Is Nothing Then Return
+        For Each file As String In pd.files
+            If Not String.IsNullOrEmpty(file) Then SendToPrinter(file, pd.Printer, True)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Runs while the UI thread is busy, from RunWorkerAsync until CancelAsync.
+    ''' </summary>
+    Private Sub bgwFortschritt_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgwFortschritt.DoWork
+        Do Until bgwFortschritt.CancellationPending
+            Thread.Sleep(50)
+        Loop
+        e.Cancel = True
+    End Sub
+
 
 #End Region
 
@@ -461,7 +485,6 @@ Partial Public Class frmMain
 
     Public Sub AddLog(msg As String, icon As LogIcons)
         Dim parts() As String = Split(msg, " ")
-        Dim item As ListViewItem
         Dim value As String = ""
 
         For Each part As String In parts
@@ -469,21 +492,14 @@ Partial Public Class frmMain
             ' row holds at most about 175 characters. A single longer word still gets a row of its
             ' own.
             If value.Length + part.Length > 175 Then
-                If value <> "" And icon > -1 Then item.ImageIndex = icon
-                item.SubItems.Add(value)
-                item.SubItems.Add(Now.ToString("HH:mm:ss"))
-                item.Tag = Now
+                AddLog(value, "", icon)
                 value = part & " "
             Else
                 value &= part & " "
             End If
         Next
 
-        If value <> "" And icon > -1 Then item.ImageIndex = icon
-
-        item.SubItems.Add(value)
-        item.Tag = Now
-        item.SubItems.Add(Now.ToString("HH:mm:ss"))
+        AddLog(value, "", icon)
         Me.Update()
     End Sub
 
@@ -520,8 +536,34 @@ Partial Public Class frmMain
 
     End Sub
 
+    Private Sub EinstellungenEtikettToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenEtikettToolStripMenuItem.Click
+        frmSelectEtiketten.ShowDialog()
+    End Sub
+
     Private Sub EinstellungenLagerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenLagerToolStripMenuItem.Click
         frmSelectLager.ShowDialog()
+        lager.ReloadOptions()
+    End Sub
+
+    Private Sub EinstellungenVersandToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenVersandToolStripMenuItem.Click
+        frmSelectVersand.ShowDialog()
+    End Sub
+
+    Private Sub EinstellungenWandelnToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenWandelnToolStripMenuItem.Click
+        frmSelectWandeln.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' alle Artikel mit Chargen: sets each batch article's stock in every warehouse holding its batches to the sum
+    ''' of their free quantities.
+    ''' </summary>
+    Private Sub LagerbereinigungCahrgenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LagerbereinigungCahrgenToolStripMenuItem.Click
+        Dim dt As DataTable = lc.GetTable("SELECT DISTINCT s.lArtikelID, s.lLagerId FROM FK_SerienNr s, FK_Artikel a WHERE a.SheetNr = s.lArtikelID AND a.fSerienChargenNr = 1")
+        If dt Is Nothing Then Return
+        For Each row As DataRow In dt.Rows
+            lw.ChargenmengeKorrektur(row("lArtikelID"), row("lLagerId"))
+        Next
+        AddLog("Lagerbestand von " & dt.Rows.Count & " Chargenartikel/Lager-Paaren nach den Chargen korrigiert", "", LogIcons.Success)
     End Sub
 
     ''' <summary>

@@ -456,4 +456,34 @@ Partial Public Class frmMain
         main.rw.Save("modul", "Versand", "")
     End Sub
 
+    Private Sub PackmodulToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PackmodulToolStripMenuItem.Click
+        ShowModul(main.pack, "Pack", main.modustype.Zallenor)
+        main.pack.txtInput.Focus()
+    End Sub
+
+    Private Sub LagermodulToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LagermodulToolStripMenuItem.Click
+        ShowModul(main.lager, "Lager", main.modustype.LexLager)
+    End Sub
+
+    Private Sub EtikettmodulToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EtikettmodulToolStripMenuItem.Click
+        ShowModul(main.label, "label", main.modustype.LexLabel)
+    End Sub
+
+    Private Sub WandelmodulToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles WandelmodulToolStripMenuItem.Click
+        ShowModul(main.wandeln, "Wandeln", main.modustype.LexConvert)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the module alone in Panel1, as for the shipping module, and saves it under "modul", the value
+    ''' frmMain_Shown reads at the next start.
+    ''' </summary>
+    Private Sub ShowModul(modul As Form, name As String, m As main.modustype)
+        SplitContainer1.Panel1.Controls.Clear()
+        SplitContainer1.Panel1.Controls.Add(modul)
+        modul.Dock = DockStyle.Fill
+        modul.Show()
+        main.Modus = m
+        main.rw.Save("modul", name, "")
+    End Sub
+
 End Class
