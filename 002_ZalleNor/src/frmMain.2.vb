@@ -572,19 +572,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub MandantToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MandantToolStripMenuItem.Click
         If frmMandant.ShowDialog() <> DialogResult.OK Then Return
-        lc.Close()
-        lc.Company = selectedProfile.LexwareDatabase
-        Try
-            lc.ConnectToCompany()
-        Catch ex As Exception
-            AddLog(ex.Message, "", LogIcons.Error)
-            Return
-        End Try
-        If Not lc.Connect Then
-            MessageBox.Show("Konnte keine Verbindung zu Mandant " & lc.Company & " aufbauen", "Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Application.Exit()
-            Return
-        End If
+        If Not MandantVerbinden() Then Return
         AddLog("Verbindung zu Lexwaremandant " & lc.Company & " hergestellt", "", LogIcons.Success)
     End Sub
 
@@ -603,24 +591,33 @@ Partial Public Class frmMain
     Private Sub OptionenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MandantenauswahlToolStripMenuItem.Click
 
         frmSelect.ShowDialog(Me.Owner)
+        If Not MandantVerbinden() Then Return
+        pack.ReloadOptions()
+        AddLog("Verbindung zu Lexwaremandant " & lc.Company & " hergestellt", "", LogIcons.Success)
+    End Sub
+
+    ''' <summary>
+    ''' Closes the connection and rebuilds it to the profile's company. False when the connect call
+    ''' throws (logged) or the final connect fails (the program exits).
+    ''' </summary>
+    Private Function MandantVerbinden() As Boolean
         lc.Close()
         lc.Company = selectedProfile.LexwareDatabase
         Try
             lc.ConnectToCompany()
         Catch ex As Exception
             AddLog(ex.Message, "", LogIcons.Error)
-            Return
+            Return False
         End Try
 
 
         If Not lc.Connect Then
             MessageBox.Show("Konnte keine Verbindung zu Mandant " & lc.Company & " aufbauen", "Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Application.Exit()
-            Return
+            Return False
         End If
-        pack.ReloadOptions()
-        AddLog("Verbindung zu Lexwaremandant " & lc.Company & " hergestellt", "", LogIcons.Success)
-    End Sub
+        Return True
+    End Function
 
 #End Region
 
