@@ -24,6 +24,12 @@ Public Class Licenser
 
     Private _guid As String
     Private _rw As New RegistryWorker("TormeLio\LorviLia")
+    ''' <summary>
+    ''' Kennung des Rechners (Festplatte, Mainboard, Windowsschlüssel), einmal gelesen
+    ''' </summary>
+    Private ReadOnly _hdd As String = Helper.GetHDDSerial(0)
+    Private ReadOnly _hw As String = Helper.GetHWSerialNumber()
+    Private ReadOnly _key As String = ProductKey()
 
     Public Sub New()
         _guid = Helper.GetAssemblyGUID(If(Reflection.Assembly.GetEntryAssembly, Reflection.Assembly.GetCallingAssembly))
@@ -63,7 +69,7 @@ Public Class Licenser
 
     Private Function Post(action As String) As Helper.WebResult
         Try
-            Return Helper.GetWebResult(action & "&guid=" & _guid & "&hdd=" & Helper.GetHDDSerial(0) & "&hw=" & Helper.GetHWSerialNumber() & "&key=" & ProductKey())
+            Return Helper.GetWebResult(action & "&guid=" & _guid & "&hdd=" & _hdd & "&hw=" & _hw & "&key=" & _key)
         Catch ex As Exception
             Dim res As Helper.WebResult
             res.answer = "+201 Critical Error"
@@ -72,7 +78,7 @@ Public Class Licenser
         End Try
     End Function
 
-    Private Function ProductKey() As String
+    Private Shared Function ProductKey() As String
         Try
             Return Helper.GetProductKey()
         Catch ex As Exception
@@ -91,6 +97,6 @@ Public Class Licenser
     End Function
 
     Private Function GrantHash(lastCheck As Date, licenseType As String, code As String) As String
-        Return Helper.MD5StringHash(_guid & Helper.GetHDDSerial(0) & Helper.GetHWSerialNumber() & ProductKey() & CStr(lastCheck) & licenseType & code)
+        Return Helper.MD5StringHash(_guid & _hdd & _hw & _key & CStr(lastCheck) & licenseType & code)
     End Function
 End Class
