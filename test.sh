@@ -2,7 +2,7 @@
 # Builds every project of ZalleNor.sln and runs all tests under Mono in a virtual screen.
 set -euo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=de_DE.UTF-8
 dotnet build ZalleNor.sln -nologo -v q
 runner="$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: *//')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 log="$(mktemp)"

@@ -169,11 +169,7 @@ Public Class Profile
     Public Keyboardlayoutdt As Boolean = False
 
     Public Artikelliste As String = ""
-    ''' <summary>
-    ''' No initializer, so it stays Nothing until assigned, unlike the string settings that default
-    ''' to "".
-    ''' </summary>
-    Public WarenGrpListe As Collections.Generic.List(Of String)
+    Public WarenGrpListe As New Collections.Generic.List(Of String)
     Public Einheitumrechnung As String = ""
 
     Public Filetype As Integer = 0
