@@ -153,6 +153,6 @@ Public Class LexComTests
         Assert.False(lc.ConnectToCompany())
         Assert.False(lc.Connect())
         lc.Company = ""
-        Assert.True(lc.Connect())
+        Assert.False(lc.Connect())
     End Sub
 End Class

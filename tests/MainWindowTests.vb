@@ -19,7 +19,7 @@ Public Class MainWindowTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ' The module forms are globals: they leave the window before it goes.
-        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
+        If Not _f.IsDisposed Then Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
         _f.Dispose()
         main.lc.Close()
     End Sub
@@ -57,6 +57,52 @@ Public Class MainWindowTests
         Click("MandantToolStripMenuItem")
         Assert.Equal("F2", main.selectedProfile.LexwareDatabase)
         Assert.Equal("Zweitfirma", main.lc.GetValue("SELECT szName FROM LX_FIRMA"))
+    End Sub
+
+    <Fact>
+    Public Sub NewProfileGetsItsCompanyAndConnectsToIt()
+        LexwareSetup.Installation.CreateCompany(CompanyDb.DataDir, "F2", "Zweitfirma")
+        Dim profiles As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "/TormeLio/ZalleNor/Profiles"
+        Directory.CreateDirectory(profiles)
+        Dim name As String = "Neu" & Guid.NewGuid.ToString("N")
+        Watch(Function(f)
+                  If f.Text = "neues Profil" Then ' the InputBox asking for the name
+                      f.Controls.OfType(Of TextBox).Single.Text = name
+                      CType(f.AcceptButton, Button).PerformClick()
+                  ElseIf f.Name = "frmSelect" Then
+                      Ctl(Of TextBox)(f, "txtChargengenerierungTrennzeichen").Text = "/"
+                      Ctl(Of Button)(f, "OK_Button").PerformClick()
+                  ElseIf f.Name = "frmMandant" Then
+                      Dim lst = Ctl(Of ListBox)(f, "lstMandant")
+                      lst.SelectedIndex = lst.FindString("F2")
+                      Ctl(Of Button)(f, "OK_Button").PerformClick()
+                      Return True
+                  End If
+                  Return False
+              End Function)
+        Click("NeuesProfilToolStripMenuItem")
+        IO.File.Delete(profiles & "/" & name & ".lpp")
+        Assert.Equal({name, "F2"}, {main.selectedProfile.Profilname, main.selectedProfile.LexwareDatabase})
+        Assert.Equal("Zweitfirma", main.lc.GetValue("SELECT szName FROM LX_FIRMA"))
+    End Sub
+
+    ''' <summary>
+    ''' frmMain's closing keeps the window for the next start, which reads it from a new My.Settings. The window is
+    ''' closed unshown: its Load (the start with the licence check) does not run.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsSavedAtClosingComeBackAtTheNextStart()
+        Dim file As String = Path.GetTempFileName()
+        main.rw.Save("profil", file) ' where the closing saves the profile
+        Dim handle As IntPtr = _f.Handle ' a window to close
+        _f.Size = New Size(900, 650)
+        Ctl(Of SplitContainer)(_f, "SplitContainer1").SplitterDistance = 300
+        _f.Close()
+        IO.File.Delete(file)
+        Dim settings As Type = GetType(frmMain).Assembly.GetType("ZalleNor.My.MySettings")
+        CType(settings.GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase).Save() ' as at the program's end
+        Dim nextStart = CType(Activator.CreateInstance(settings), Configuration.ApplicationSettingsBase)
+        Assert.Equal({New Size(900, 650), 300}, {nextStart("Size"), nextStart("SplitterdistanceMain")})
     End Sub
 
     <Fact>
@@ -124,6 +170,8 @@ Public Class MainWindowTests
             Xdo("search --onlyvisible --name ^OK$ mousemove --window %1 5 5 click 1")
             Assert.True(p.WaitForExit(30000), "ZalleNor did not end after the refusal")
             Assert.Equal(0, p.ExitCode)
+            ' Ending through Application.Exit, as Beenden does, the window's closing kept its size in user.config.
+            Assert.Matches("name=""Size"".*\s*<value>\d+, \d+<", IO.File.ReadAllText(Directory.GetFiles(home & "/.local/share", "user.config", SearchOption.AllDirectories).Single))
         Finally
             If Not p.HasExited Then p.Kill()
             server.Stop()

@@ -14,6 +14,7 @@ Namespace Database
 
         Private _con As SAConnection
         Private _connected As String = ""
+        Private _companyAsked As Boolean
 
         ''' <summary>The company to connect to, e.g. "F1".</summary>
         Public Property Company As String = ""
@@ -87,11 +88,13 @@ Namespace Database
         End Function
 
         ''' <summary>
-        ''' Without a company: True when the Lexware installation is there. With one: connects to it unless it
-        ''' is connected already, and tells whether it is.
+        ''' Without a company: before any company was asked for (the start's check), True when the Lexware
+        ''' installation is there; after that no company is connected, and it answers False as for a failed
+        ''' connection. With one: connects to it unless it is connected already, and tells whether it is.
         ''' </summary>
         Public Function Connect() As Boolean
             If Company = "" Then
+                If _companyAsked Then Return False
                 Dim folder As String = DataDirectory()
                 Return folder IsNot Nothing AndAlso Directory.Exists(folder)
             End If
@@ -102,6 +105,7 @@ Namespace Database
         ''' <summary>Closes any connection and connects to Company; False when there is no such company.</summary>
         Public Function ConnectToCompany() As Boolean
             Close()
+            _companyAsked = True
             Dim folder As String = DataDirectory()
             If folder Is Nothing OrElse Company = "" OrElse Not File.Exists(Path.Combine(folder, Company & ".db")) Then Return False
             Try

@@ -319,7 +319,8 @@ Partial Public Class frmMain
         End Select
     End Sub
 
-    Private Sub frmMain_Close(sender As Object, e As EventArgs) Handles Me.FormClosed
+    ' On FormClosing: Mono's Application.Exit (Beenden) raises FormClosing but not FormClosed.
+    Private Sub frmMain_Close(sender As Object, e As EventArgs) Handles Me.FormClosing
 
         ' Written back to the path under "profil", the same one used when loading.
         If Not selectedProfile Is Nothing Then Serializer.SerializeProfile(selectedProfile, rw.Read("profil"))

@@ -407,6 +407,8 @@ Partial Public Class frmMain
                     AddLog("Profil kann nicht geladen werden",, LogIcons.Error)
                 End Try
 
+                ' A new profile gets its company as the first one does at the start.
+                If selectedProfile.LexwareDatabase = "" Then frmMandant.ShowDialog()
                 lc.Company = selectedProfile.LexwareDatabase
 
                 Try
