@@ -108,7 +108,9 @@ Partial Public Class frmVersand
             chkmit_nicht_zugewiesene_Lieferart.Checked = selectedProfile.v_Option_nicht_zugewiesene_Lieferart
 
             main.Modus = main.modustype.Lexversand
-            Call RefreshDatagrid()
+            ' Under Mono the grid, filled before it is laid out, rebuilds its columns from the data source: the refresh
+            ' runs once the panel is shown.
+            BeginInvoke(New MethodInvoker(AddressOf RefreshDatagrid))
         Else
             ' The profile is written back only when one is loaded; the mode is switched back
             ' either way.

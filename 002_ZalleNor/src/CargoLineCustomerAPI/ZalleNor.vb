@@ -280,8 +280,8 @@ Public Class FileClass
 #Region "copy Overloads"
     Public Function Write(ByVal source As String) As Boolean
         ' A UTF-8 copy always goes to the tmp folder under ApplicationData before the target is
-        ' written. This call does not create that folder, and its result is ignored, so a failure
-        ' here only shows a message and does not stop the target write.
+        ' written. Its result is ignored, so a failure here only shows a message and does not
+        ' stop the target write.
         fileWrite(StringToStream(source, Encoding.UTF8), Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\" & Application.ProductName & "\tmp")
         Select Case Me.Transfertyp
             Case Destinationtype.Filesystem
@@ -372,6 +372,7 @@ Public Class FileClass
 
     Private Function fileWrite(ByVal Inputstream As IO.Stream, ByVal localdirectory As String) As Boolean
         Try
+            IO.Directory.CreateDirectory(localdirectory)
             Dim fs As IO.FileStream = IO.File.Create(localdirectory & "\" & Filename & "." & System.Enum.GetName(GetType(FileExtension), Me._extension))
             Inputstream.CopyTo(fs)
             fs.Close()
