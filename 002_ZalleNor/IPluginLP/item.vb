@@ -3,12 +3,12 @@
 ''' entry. The batch entry (Lexware's FK_SerienNr.szSerienNr) is built from up to four parts in the
 ''' order Chargenaufbau gives, joined by Chargentrennzeichen.
 ''' </summary>
-Public Class item
-    Public itemKey As String = ""
+Public Structure item
+    Public itemKey As String
     Public qty As Double
-    Public description As String = ""
+    Public description As String
     Public LagerID As Integer
-    Public LagerjournalText As String = ""
+    Public LagerjournalText As String
     Public line As Integer
     Public added As Boolean
     Public Ausdrucke As Integer
@@ -27,10 +27,10 @@ Public Class item
     ''' </summary>
     Public Shared ChargenPruefung As Boolean() = {False, False, False, False}
 
-    Private _charge As String = ""
-    Private _datum As String = ""
-    Private _lagerort As String = ""
-    Private _seriennummer As String = ""
+    Private _charge As String
+    Private _datum As String
+    Private _lagerort As String
+    Private _seriennummer As String
     ''' <summary>
     ''' The entry last given to ChargeneintragSet. Changing any part drops it, so ChargeneintragGet
     ''' then builds the entry from the parts again.
@@ -39,7 +39,7 @@ Public Class item
 
     Public Property charge As String
         Get
-            Return _charge
+            Return If(_charge, "")
         End Get
         Set(value As String)
             _charge = value
@@ -49,7 +49,7 @@ Public Class item
 
     Public Property Datum As String
         Get
-            Return _datum
+            Return If(_datum, "")
         End Get
         Set(value As String)
             _datum = value
@@ -59,7 +59,7 @@ Public Class item
 
     Public Property Lagerort As String
         Get
-            Return _lagerort
+            Return If(_lagerort, "")
         End Get
         Set(value As String)
             _lagerort = value
@@ -69,7 +69,7 @@ Public Class item
 
     Public Property Seriennummer As String
         Get
-            Return _seriennummer
+            Return If(_seriennummer, "")
         End Get
         Set(value As String)
             _seriennummer = value
@@ -143,7 +143,10 @@ Public Class item
         Get
             If _eintrag IsNot Nothing Then Return _eintrag
             If Not HatCharge Then Return ""
-            Dim teile = Chargenaufbau.Where(Function(c) c <> 3).Select(Function(c) Teil(c)).ToList
+            Dim teile As New List(Of String)
+            For Each code As Integer In Chargenaufbau.Where(Function(c) c <> 3)
+                teile.Add(Teil(code))
+            Next
             While teile.Count > 0 AndAlso String.IsNullOrEmpty(teile(teile.Count - 1))
                 teile.RemoveAt(teile.Count - 1)
             End While
@@ -172,4 +175,4 @@ Public Class item
         End Get
     End Property
 #End Region
-End Class
+End Structure

@@ -2,7 +2,7 @@
 ''' One order as a plug-in hands it to the pack and stock modules: the Lexware document number, the
 ''' customer's order number and the positions (a Collection of item).
 ''' </summary>
-Public Class order
+Public Structure order
     Public AuftragsKey As String
     Public BestellNr As String
     ''' <summary>
@@ -16,4 +16,4 @@ Public Class order
     Public Bearbeiter As String
     Public Lieferart As String
     Public Lieferdatum As Date
-End Class
+End Structure

@@ -47,12 +47,37 @@ Public Module main
     Public rw As New LorviLia.RegistryWorker("TormeLio\ZalleNor")
     Public lic As New LorviLia.Licenser
 
-    Public log As New frmLog
-    Public pack As New frmPack
-    Public send As New frmVersand
-    Public label As New frmEtikett
-    Public lager As New frmLager
-    Public wandeln As New frmWandeln
+    ' Die Modulformulare sind die Standardinstanzen der Formulare: so erreicht jeder Name das Formular, das der Benutzer sieht.
+    Public ReadOnly Property log As frmLog
+        Get
+            Return frmLog
+        End Get
+    End Property
+    Public ReadOnly Property pack As frmPack
+        Get
+            Return frmPack
+        End Get
+    End Property
+    Public ReadOnly Property send As frmVersand
+        Get
+            Return frmVersand
+        End Get
+    End Property
+    Public ReadOnly Property label As frmEtikett
+        Get
+            Return frmEtikett
+        End Get
+    End Property
+    Public ReadOnly Property lager As frmLager
+        Get
+            Return frmLager
+        End Get
+    End Property
+    Public ReadOnly Property wandeln As frmWandeln
+        Get
+            Return frmWandeln
+        End Get
+    End Property
 
     Public lexV As Double
     Public er As Boolean
