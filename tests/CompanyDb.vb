@@ -1,4 +1,6 @@
 Imports LexCom.Database
+Imports Sap.Data.SQLAnywhere
+Imports ZalleNor
 
 ''' <summary>
 ''' A Lexware installation (the stand-in in stubs/Lexware) in a new temp folder with one company made from its
@@ -28,4 +30,14 @@ Friend Module CompanyDb
         lc.ConnectToCompany()
         Return lc
     End Function
+
+    ''' <summary>Inserts one row into the company of main.lc: field names and values in turn.</summary>
+    Friend Sub Insert(table As String, ParamArray fieldsAndValues As Object())
+        Dim cb As New LexCommandBuilder
+        For i = 0 To fieldsAndValues.Length - 1 Step 2
+            Dim v As Object = fieldsAndValues(i + 1)
+            cb.AddParameter(fieldsAndValues(i), v, If(TypeOf v Is Date, SADbType.TimeStamp, If(TypeOf v Is Double, SADbType.Double, If(TypeOf v Is Integer, SADbType.Integer, SADbType.VarChar))))
+        Next
+        main.lc.ExecuteNonQuery(cb.InsertCommand(table))
+    End Sub
 End Module

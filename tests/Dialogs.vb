@@ -21,4 +21,19 @@ Friend Module Dialogs
     Friend Function Ctl(Of T As Control)(f As Form, name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
+
+    ''' <summary>Clicks a menu item of the main window, in its menu bar or under Optionen.</summary>
+    Friend Sub ClickMenu(f As ZalleNor.frmMain, item As String)
+        Dim items = Ctl(Of MenuStrip)(f, "MenuStrip").Items
+        Dim it As ToolStripItem = If(items(item), CType(items("OptionenToolStripMenuItem"), ToolStripMenuItem).DropDownItems(item))
+        it.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a button of a module form. The main window is not shown (its Load is the start with the licence check),
+    ''' so its modules are not visible and PerformClick would do nothing: this raises Click as a click does.
+    ''' </summary>
+    Friend Sub Press(f As Form, button As String)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl(Of Button)(f, button), {EventArgs.Empty})
+    End Sub
 End Module

@@ -2,7 +2,6 @@ Imports System.IO.Compression
 Imports System.Xml.Linq
 Imports PdfSharp.Pdf
 Imports PdfSharp.Pdf.IO
-Imports Sap.Data.SQLAnywhere
 Imports ZalleNor
 
 ''' <summary>
@@ -79,15 +78,6 @@ Public Class EInvoiceTests
         main.lc.Close()
         Directory.Delete(CompanyDb.DataDir, True)
         Directory.Delete(_dir, True)
-    End Sub
-
-    Private Shared Sub Insert(table As String, ParamArray fieldsAndValues As Object())
-        Dim cb As New LexCommandBuilder
-        For i = 0 To fieldsAndValues.Length - 1 Step 2
-            Dim v As Object = fieldsAndValues(i + 1)
-            cb.AddParameter(fieldsAndValues(i), v, If(TypeOf v Is Date, SADbType.TimeStamp, If(TypeOf v Is Double, SADbType.Double, If(TypeOf v Is Integer, SADbType.Integer, SADbType.VarChar))))
-        Next
-        main.lc.ExecuteNonQuery(cb.InsertCommand(table))
     End Sub
 
     ''' <summary>The files embedded in the PDF, by name.</summary>

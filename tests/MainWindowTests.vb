@@ -25,9 +25,7 @@ Public Class MainWindowTests
     End Sub
 
     Private Sub Click(item As String)
-        Dim items = Ctl(Of MenuStrip)(_f, "MenuStrip").Items
-        Dim it As ToolStripItem = If(items(item), CType(items("OptionenToolStripMenuItem"), ToolStripMenuItem).DropDownItems(item))
-        it.PerformClick()
+        ClickMenu(_f, item)
     End Sub
 
     <Fact>
