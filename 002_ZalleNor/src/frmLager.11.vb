@@ -154,7 +154,7 @@ Partial Public Class frmLager
 
     Private Sub rbnKorrektur_CheckedChanged(sender As Object, e As EventArgs) Handles rbnKorrektur.CheckedChanged
         If rbnKorrektur.Checked Then
-            rw.Save("Lager", "Inventur", "")
+            rw.Save("Lager", "Korrektur", "")
 
             AddLogLager("Einstellung Inventur gewählt", CStr(3), frmMain.LogIcons.Info)
             txtumbLagerVon.Enabled = True

@@ -98,7 +98,7 @@ Partial Public Class frmLager
                                         lw.Chargenabbuchungmanuell(artR("SheetNr"), mengenR("szSerienNr"), mengenR("dftMengeFrei"), False, lLagerId)
                                         My.Forms.frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), CDbl(main.lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & lagerId.Replace("'", "''") & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))")), "ArtikelNr", "szHauptbarcode", lLagerId)
 
-                                        lw.Lagerbuchung(artR("ArtikelNr"), 0, Now, "Ausbuchen aus Lager " & mengenR("szSerienNr") & ", Menge " & mengenR("dftMengeFrei"), False, txtumbLagerVon.Text, lLagerId)
+                                        lw.Lagerbuchung(artR("ArtikelNr"), -mengenR("dftMengeFrei"), Now, "Ausbuchen aus Lager " & mengenR("szSerienNr") & ", Menge " & mengenR("dftMengeFrei"), False, mengenR("szSerienNr"), lLagerId)
                                     End If
                                 Else
                                     If main.selectedProfile.DatensammlerimportTyp = 3 Then

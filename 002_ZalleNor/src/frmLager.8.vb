@@ -171,9 +171,10 @@ Partial Public Class frmLager
 
                                     Else
                                         frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & cmbLagerLxLager.SelectedItem("lId") & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", 1)
-                                        lw.Chargenabbuchungmanuell(datArtikel("SheetNr"), SNRrow("szSerienNr"), SNRrow("dftMengeFrei"), False, 1)
-                                        lw.Chargenzubuchungmanuell(datArtikel("SheetNr"), txtumbLagerZu.Text, szCharge2, SNRrow("dftMengeFrei"), "", False, 1)
-                                        lw.Lagerbuchung(datArtikel("ArtikelNr"), 0, Now, "Umbuchung Lager " & SNRrow("szSerienNr") & " zu " & txtumbLagerZu.Text & " Menge " & SNRrow("dftMengeFrei"), True, "", 1)
+                                        lw.Chargenabbuchungmanuell(datArtikel("SheetNr"), SNRrow("szSerienNr"), SNRrow("dftMengeFrei"), False, lagerVon)
+                                        lw.Chargenzubuchungmanuell(datArtikel("SheetNr"), txtumbLagerZu.Text, szCharge2, SNRrow("dftMengeFrei"), "", False, lagerZu)
+                                        lw.Lagerbuchung(datArtikel("ArtikelNr"), -SNRrow("dftMengeFrei"), Now, "Umbuchung zu Lager " & txtumbLagerZu.Text & ", Menge " & SNRrow("dftMengeFrei"), False, SNRrow("szSerienNr"), lagerVon)
+                                        lw.Lagerbuchung(datArtikel("ArtikelNr"), SNRrow("dftMengeFrei"), Now, "Umbuchung aus Lager " & SNRrow("szSerienNr") & ", Menge " & SNRrow("dftMengeFrei"), False, txtumbLagerZu.Text, lagerZu)
                                     End If
                                 Else
                                     If selectedProfile.DatensammlerimportTyp = 3 Then
@@ -212,8 +213,8 @@ Partial Public Class frmLager
                                         ' target, so both sides show up in the booking log.
                                         lw.Chargenabbuchungmanuell(datArtikel("SheetNr"), SNRrow("szSerienNr"), menge, False, lagerVon)
                                         lw.Chargenzubuchungmanuell(datArtikel("SheetNr"), txtumbLagerZu.Text, szCharge2, menge, "", False, lagerZu)
-                                        lw.Lagerbuchung(datArtikel("ArtikelNr"), -menge, Now, "Umbuchung zu Lager " & txtumbLagerZu.Text & ", Menge " & menge, True, SNRrow("szSerienNr"), lagerVon)
-                                        lw.Lagerbuchung(datArtikel("ArtikelNr"), menge, Now, "Umbuchung aus Lager " & SNRrow("szSerienNr") & ", Menge " & menge, True, txtumbLagerZu.Text, lagerZu)
+                                        lw.Lagerbuchung(datArtikel("ArtikelNr"), -menge, Now, "Umbuchung zu Lager " & txtumbLagerZu.Text & ", Menge " & menge, False, SNRrow("szSerienNr"), lagerVon)
+                                        lw.Lagerbuchung(datArtikel("ArtikelNr"), menge, Now, "Umbuchung aus Lager " & SNRrow("szSerienNr") & ", Menge " & menge, False, txtumbLagerZu.Text, lagerZu)
                                     End If
 
                                 End If
@@ -302,10 +303,8 @@ Partial Public Class frmLager
 
                                     End If
                                 Else
-                                    frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & cmbLagerLxLager.SelectedItem("lId") & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", 1)
-                                    lw.Chargenabbuchungmanuell(datArtikel("SheetNr"), oRow("szSerienNr"), oRow("dftMengeFrei"), False, 1)
-                                    lw.Chargenzubuchungmanuell(datArtikel("SheetNr"), txtumbLagerZu.Text, szCharge2, oRow("dftMengeFrei"), "", False, 1)
-                                    lw.Lagerbuchung(datArtikel("ArtikelNr"), 0, Now, "Umbuchung Lager " & oRow("szSerienNr") & " zu " & txtumbLagerZu.Text & " Menge " & oRow("dftMengeFrei"), True, "", 1)
+                                    lw.Lagerbuchung(datArtikel("ArtikelNr"), -menge, Now, "Umbuchung zu Lager " & txtumbLagerZu.Text & ", Menge " & menge, True, "", lagerVon)
+                                    lw.Lagerbuchung(datArtikel("ArtikelNr"), menge, Now, "Umbuchung aus Lager " & txtumbLagerVon.Text & ", Menge " & menge, True, "", lagerZu)
                                 End If
 
                             Else
@@ -330,9 +329,8 @@ Partial Public Class frmLager
                                         lw.Lagerbuchung(datArtikel("ArtikelNr"), menge, Now, IIf(String.IsNullOrEmpty(lblArtikel.Tag), "Manueller Zugang", lblArtikel.Tag), True, "", 1)
                                     End If
                                 Else
-                                    frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & cmbLagerLxLager.SelectedItem("lId") & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", 1)
-                                    lw.Lagerbuchung(datArtikel("ArtikelNr"), -menge, Now, "Umbuchung zu Lager " & txtumbLagerZu.Text & ", Menge " & menge, True, oRow("szSerienNr"), 1)
-                                    lw.Lagerbuchung(datArtikel("ArtikelNr"), menge, Now, "Umbuchung aus Lager " & oRow("szSerienNr") & ", Menge " & menge, True, txtumbLagerZu.Text, 1)
+                                    lw.Lagerbuchung(datArtikel("ArtikelNr"), -menge, Now, "Umbuchung zu Lager " & txtumbLagerZu.Text & ", Menge " & menge, True, "", lagerVon)
+                                    lw.Lagerbuchung(datArtikel("ArtikelNr"), menge, Now, "Umbuchung aus Lager " & txtumbLagerVon.Text & ", Menge " & menge, True, "", lagerZu)
                                 End If
 
                             End If
