@@ -32,6 +32,7 @@ Public Class LagerTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Ctl(Of RadioButton)(main.lager, "rbLagerEinzelbuchung").Checked = True
         main.lager.Hide()
         Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
         _f.Dispose()
@@ -140,5 +141,29 @@ Public Class LagerTests
         Assert.Equal({"2|1|250101|0", "2|1|350101|0", "2|1|X1|10"}, Batches())
         Assert.Equal({"B1|1|-3|250101", "B1|1|-4|350101"}, Journal())
         Assert.Equal({"2,1,250101", "2,2,350101"}, File.ReadAllLines(Directory.GetFiles(_dir, "*.csv").Single))
+    End Sub
+    <Fact>
+    Public Sub BookingListFilesFromTheImportFolderBookInAndOut()
+        Dim import As String = Path.Combine(_dir, "import")
+        Directory.CreateDirectory(import)
+        With main.selectedProfile
+            .DateiimportLager = True : .DateiimportLagerAutoOpen = True : .DateiimportLagerVerzeichnis = import : .Specialcode = "1012,1039" : .mitCharge = True
+        End With
+        Ctl(Of RadioButton)(main.lager, "rbLagerBuchungsliste").Checked = True
+        File.WriteAllLines(Path.Combine(import, "we.csv"), {"WE", "A1,5", "B1,4,CH1", "X9,1"})
+        ' Another module and back: the module reads its import folder again and opens the file.
+        Click("EtikettmodulToolStripMenuItem")
+        Click("LagermodulToolStripMenuItem")
+        File.WriteAllLines(Path.Combine(import, "wa.csv"), {"WA", "A1,2", "B1,1,CH1"})
+        For i = 1 To 100
+            If File.Exists(Path.Combine(_dir, "Lagerdateien", "wa.csv")) Then Exit For
+            Application.DoEvents() : Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal({"1|1|3", "2|1|3"}, Stock())
+        Assert.Equal({"2|1|CH1|3"}, Batches())
+        Assert.Equal({"A1|1|5|", "B1|1|4|CH1", "A1|1|-2|", "B1|1|-1|CH1"}, Journal())
+        Assert.Contains("Artikel 'X9' wurde nicht gefunden", LogText())
+        Assert.Equal({"wa.csv", "we.csv"}, Directory.GetFiles(Path.Combine(_dir, "Lagerdateien")).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
+        Assert.Empty(Directory.GetFiles(import))
     End Sub
 End Class
