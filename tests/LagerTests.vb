@@ -23,6 +23,7 @@ Public Class LagerTests
         main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .Logverzeichnis = _dir, .LagerBuchungsartSpeichern = True}
         main.lexV = 2021
         main.lic.License.LicenseType = "7"
+        ' The window saves the profile to "profil" when it closes and shows the module saved under "modul" when it opens.
         main.rw.Save("profil", Path.Combine(_dir, "profil.lpp"))
         main.rw.Save("modul", "Lager")
         main.lc.ExecuteNonQuery("INSERT INTO FK_Lager (lId, Name) VALUES (2, 'Außenlager')")
