@@ -1,4 +1,3 @@
-Imports System.IO.Compression
 Imports System.Xml.Linq
 Imports PdfSharp.Pdf
 Imports PdfSharp.Pdf.IO
@@ -20,24 +19,13 @@ Public Class EInvoiceTests
 
     Public Sub New()
         Directory.CreateDirectory(_dir)
-        ' FOP as the program calls it, "java -jar fop.jar -c fop.xconf" in the working directory: a jar that starts
-        ' Debian's FOP with its libraries, a plain configuration and an invoice template.
-        Using jar As ZipArchive = ZipFile.Open(Path.Combine(_dir, "fop.jar"), ZipArchiveMode.Create)
-            Using w As New StreamWriter(jar.CreateEntry("META-INF/MANIFEST.MF").Open)
-                w.Write("Manifest-Version: 1.0" & vbLf & "Main-Class: org.apache.fop.cli.Main" & vbLf & "Class-Path: ")
-                For Each name In {"fop", "commons-io", "commons-logging", "xmlgraphics-commons", "batik-all", "fontbox2"}
-                    w.Write(vbLf & "  /usr/share/java/" & name & ".jar")
-                Next
-                w.Write(vbLf & vbLf)
-            End Using
-        End Using
-        File.WriteAllText(Path.Combine(_dir, "fop.xconf"), "<fop version=""1.0""/>")
+        ' FOP as the program calls it, "java -jar fop.jar -c fop.xconf" in its folder, where the build puts both; an invoice template.
         File.WriteAllText(Path.Combine(_dir, "rechnung.xsl"),
             "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform"" xmlns:fo=""http://www.w3.org/1999/XSL/Format""><xsl:template match=""/"">" &
             "<fo:root><fo:layout-master-set><fo:simple-page-master master-name=""A4"" page-height=""29.7cm"" page-width=""21cm"" margin=""2cm""><fo:region-body/></fo:simple-page-master></fo:layout-master-set>" &
             "<fo:page-sequence master-reference=""A4""><fo:flow flow-name=""xsl-region-body""><fo:block>Rechnung <xsl:value-of select=""//AuftragsNr""/></fo:block></fo:flow></fo:page-sequence></fo:root>" &
             "</xsl:template></xsl:stylesheet>")
-        Environment.CurrentDirectory = _dir
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         ' A PDF that FOP did not make is offered again: the answer is No, so the test fails instead of waiting.
         _watch = Watch(Function(f)
                            f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "No")?.PerformClick()

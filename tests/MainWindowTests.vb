@@ -132,12 +132,13 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
-    ''' A program of this checkout under Mono with a registry of its own, apart from this test run's: HKCU under the
+    ''' A program of this checkout under Mono in its own folder and German culture, with a registry of its own, apart from this test run's: HKCU under the
     ''' HOME home (LorviLia's SERVER_URL, as the README writes it), HKLM (the Lexware installation) in home/machine.
     ''' </summary>
     Private Shared Function Mono(exe As String, args As String, home As String) As Process
-        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False}
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(exe)}
         psi.EnvironmentVariables("HOME") = home
+        psi.EnvironmentVariables("LANG") = "de_DE.UTF-8"
         psi.EnvironmentVariables("MONO_REGISTRY_PATH") = home & "/machine"
         Return Process.Start(psi)
     End Function
