@@ -32,11 +32,9 @@ Public Class EInvoiceTests
                            Return False
                        End Function)
 
-        ' The export writes to the application data folder with backslashes, which Mono maps to folders; java reads
-        ' the name as written, so a link of that name leads to the XML.
+        ' The export writes to the application data folder, here under the test's folder.
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(_dir, "config"))
         _tmp = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\tmp"
-        Process.Start("ln", "-s """ & _tmp.Replace("\", "/") & "/Rechnung-RE-4711.xml"" """ & _tmp & "\Rechnung-RE-4711.xml""").WaitForExit()
 
         main.lc = CompanyDb.Connect()
         main.selectedProfile = New Profile With {.Zugferd = True, .ZugferdExportversion = Profile.ZugferdExportversionen.allDE,

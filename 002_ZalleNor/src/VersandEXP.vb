@@ -164,7 +164,7 @@ Public Class VersandEXP
                 Dim pdfdateiname As String = selectedProfile.AuftragsExPDFDir & "\Label-" & AuftragsNr & ".pdf"
                 RaiseEvent AddVersandlog("Druck Vorlage erfolgreich erstellt, " & AuftragsNr, LogIcons.Success)
                 fop.StartInfo.FileName = "java"
-                fop.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl """ & Vorlage & """ -xml """ & fopxml & """ -pdf """ & pdfdateiname & """"
+                fop.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & Vorlage & """ -xml """ & fopxml & """ -pdf """ & pdfdateiname & """").Replace("\", IO.Path.DirectorySeparatorChar)
                 fop.StartInfo.ErrorDialog = True
                 fop.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                 RaiseEvent AddVersandlog("Datei Label-" & AuftragsNr & ".pdf wird erstellt", LogIcons.Success)

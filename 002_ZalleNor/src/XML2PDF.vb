@@ -29,7 +29,7 @@ Public Class XML2PDF
             If File.Exists(pdfFile) Then File.Delete(pdfFile)
             Using fop As New Process
                 fop.StartInfo.FileName = "java"
-                fop.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl """ & _xsl & """ -xml """ & _xml & """ -pdf """ & pdfFile & """"
+                fop.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & _xsl & """ -xml """ & _xml & """ -pdf """ & pdfFile & """").Replace("\", IO.Path.DirectorySeparatorChar)
                 fop.StartInfo.UseShellExecute = False
                 fop.StartInfo.CreateNoWindow = True
                 fop.StartInfo.RedirectStandardError = True

@@ -669,7 +669,7 @@ Public Class frmEtikett
             Try
                 AddLogEtikett("Druckvorlage erfolgreich erstellt " & xmlfile, , frmLog.LogIcons.Success)
                 myProcess.StartInfo.FileName = "java"
-                myProcess.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl """ & Vorlage & """ -xml """ & xmlfile & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf"""
+                myProcess.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & Vorlage & """ -xml """ & xmlfile & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf""").Replace("\", IO.Path.DirectorySeparatorChar)
                 myProcess.StartInfo.ErrorDialog = True
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                 myProcess.Start()
@@ -743,7 +743,7 @@ Public Class frmEtikett
                         AddLogEtikett("Druckvorlage erfolgreich erstellt " & xmlfile, , frmLog.LogIcons.Success)
 
                         myProcess.StartInfo.FileName = "java"
-                        myProcess.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl """ & selectedProfile.FOPEtikettenVorlage & """ -xml """ & xmlfile & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf"""
+                        myProcess.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & selectedProfile.FOPEtikettenVorlage & """ -xml """ & xmlfile & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf""").Replace("\", IO.Path.DirectorySeparatorChar)
                         myProcess.StartInfo.ErrorDialog = True
                         myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                         myProcess.Start()

@@ -155,7 +155,7 @@ Partial Public Class frmMain
                     ' fop.jar and fop.xconf are relative paths, so they resolve against the
                     ' working directory of this process.
                     proc.StartInfo.FileName = "java"
-                    proc.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl """ & main.selectedProfile.FOPEtikettenVorlage & """ -xml """ & dateiname & """ -pdf """ & main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-txtInputAuftragsNr.Text-" & i & ".pdf"""
+                    proc.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & main.selectedProfile.FOPEtikettenVorlage & """ -xml """ & dateiname & """ -pdf """ & main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-txtInputAuftragsNr.Text-" & i & ".pdf""").Replace("\", Path.DirectorySeparatorChar)
                     proc.StartInfo.ErrorDialog = True
                     proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                     proc.Start()

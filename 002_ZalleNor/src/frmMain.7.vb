@@ -246,7 +246,7 @@ Partial Public Class frmMain
             dieProcess.StartInfo.FileName = "java"
             ' fop.jar and fop.xconf are relative paths, so they are resolved from the working
             ' directory.
-            dieProcess.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl " + Chr(34) + Vorlage + Chr(34) + " -xml " + Chr(34) + zugFeRDFile + Chr(34) + " -pdf " + Chr(34) + pdfFile + Chr(34)
+            dieProcess.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl " + Chr(34) + Vorlage + Chr(34) + " -xml " + Chr(34) + zugFeRDFile + Chr(34) + " -pdf " + Chr(34) + pdfFile + Chr(34)).Replace("\", IO.Path.DirectorySeparatorChar)
             dieProcess.StartInfo.ErrorDialog = True
             dieProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
 

@@ -66,7 +66,7 @@ Partial Public Class frmMain
                         ' The paths are quoted so that spaces survive. fop.jar and fop.xconf are
                         ' relative paths, so they resolve against the current working directory,
                         ' because WorkingDirectory is not set.
-                        startInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl """ & Vorlage & """ -xml """ & XmlDatei & """ -pdf """ & pdfFile & """"
+                        startInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & Vorlage & """ -xml """ & XmlDatei & """ -pdf """ & pdfFile & """").Replace("\", Path.DirectorySeparatorChar)
                         startInfo.ErrorDialog = True
                         startInfo.WindowStyle = ProcessWindowStyle.Hidden
 

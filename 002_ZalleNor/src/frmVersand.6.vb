@@ -42,7 +42,7 @@ Partial Public Class frmVersand
                     oPDFProcess.StartInfo.FileName = "java"
                     ' This PDF path is rebuilt the same way for the logs, the printer and the
                     ' error message; any change must be made everywhere.
-                    oPDFProcess.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl ""Versandabschluss" & cmbAbschluss.SelectedItem & ".xsl"" -xml """ & xmlFileName & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\Versandabschluss" & cmbAbschluss.SelectedItem & "-" & timestamp.Replace(":", "").Replace(" ", "") & ".pdf"""
+                    oPDFProcess.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl ""Versandabschluss" & cmbAbschluss.SelectedItem & ".xsl"" -xml """ & xmlFileName & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\Versandabschluss" & cmbAbschluss.SelectedItem & "-" & timestamp.Replace(":", "").Replace(" ", "") & ".pdf""").Replace("\", IO.Path.DirectorySeparatorChar)
                     oPDFProcess.StartInfo.ErrorDialog = True
                     oPDFProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
 
