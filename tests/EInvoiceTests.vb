@@ -19,12 +19,7 @@ Public Class EInvoiceTests
 
     Public Sub New()
         Directory.CreateDirectory(_dir)
-        ' FOP as the program calls it, "java -jar fop.jar -c fop.xconf" in its folder, where the build puts both; an invoice template.
-        File.WriteAllText(Path.Combine(_dir, "rechnung.xsl"),
-            "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform"" xmlns:fo=""http://www.w3.org/1999/XSL/Format""><xsl:template match=""/"">" &
-            "<fo:root><fo:layout-master-set><fo:simple-page-master master-name=""A4"" page-height=""29.7cm"" page-width=""21cm"" margin=""2cm""><fo:region-body/></fo:simple-page-master></fo:layout-master-set>" &
-            "<fo:page-sequence master-reference=""A4""><fo:flow flow-name=""xsl-region-body""><fo:block>Rechnung <xsl:value-of select=""//AuftragsNr""/></fo:block></fo:flow></fo:page-sequence></fo:root>" &
-            "</xsl:template></xsl:stylesheet>")
+        ' FOP as the program calls it, "java -jar fop.jar -c fop.xconf" in its folder, where the build puts both and the invoice template.
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         ' A PDF that FOP did not make is offered again: the answer is No, so the test fails instead of waiting.
         _watch = Watch(Function(f)
@@ -91,7 +86,7 @@ Public Class EInvoiceTests
     <Fact>
     Public Sub InvoicePdfCarriesTheEInvoice()
         Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")
-        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, Path.Combine(_dir, "rechnung.xsl"), False, pdfFile)
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, pdfFile)
 
         Assert.Equal(Path.Combine(_dir, "ZF_Rechnung-RE-4711.pdf"), pdfFile.Replace("\", "/"))
         Assert.False(File.Exists(Path.Combine(_dir, "Rechnung-RE-4711.pdf")))
@@ -120,7 +115,7 @@ Public Class EInvoiceTests
     Public Sub ProfileWithoutEInvoicesWritesNone()
         main.selectedProfile.Zugferd = False
         Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")
-        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, Path.Combine(_dir, "rechnung.xsl"), False, pdfFile)
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, pdfFile)
 
         Assert.Equal(Path.Combine(_dir, "Rechnung-RE-4711.pdf"), pdfFile)
         Assert.Empty(Attachments(pdfFile))
