@@ -13,6 +13,7 @@ Public Class VersandTests
     Private ReadOnly _host As New Form
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "versand-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly _config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+    Private ReadOnly _cwd As String = Environment.CurrentDirectory
     Private ReadOnly _p As New Profile With {.v_AbsenderFirma = "Lieferant GmbH", .v_AbsenderPlz = "80333", .v_AbsenderOrt = "München",
                                             .v_AbsenderStrasse = "Lieferantenstraße", .v_AbsenderHausNr = "20", .v_AbsenderLand = "Deutschland",
                                             .v_Auftragsart = 2}
@@ -24,23 +25,28 @@ Public Class VersandTests
     Public Sub New()
         Directory.CreateDirectory(_dir)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(_dir, "config"))
+        ' FOP and the templates are in the program's folder, where the build puts them (here the tests' folder).
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         _p.Logverzeichnis = _dir
+        main.selectedProfile = _p
         main.lc = CompanyDb.Connect()
         main.lexV = 2021
         main.lic.License.LicenseType = "7"
+        Insert("FK_Artikel", "SheetNr", 1, "ArtikelNr", "A-1", "Bezeichnung", "Schraube")
         For i = 1 To 2
-            main.lc.ExecuteNonQuery("INSERT INTO FK_AuftragPos (AuftragsKennung, AuftragsNr, LfdNr, ArtikelNr, Artikel_Bezeichnung, Artikel_Menge, Artikel_kg_Einheit) VALUES (2, 'LS-" & i & "', 1, 'A-1', 'Schraube', 2, 1.5)")
+            Insert("FK_Kunde", "KundenNr", "1000" & i, "Anschrift_Firma", "Kunde " & i, "Anschrift_Email", "kunde" & i & "@example.org")
+            Insert("FK_AuftragPos", "AuftragsKennung", 2, "AuftragsNr", "LS-" & i, "LfdNr", 1, "ArtikelNr", "A-1", "Artikel_Bezeichnung", "Schraube", "Artikel_Menge", 2.0, "Artikel_kg_Einheit", 1.5)
             main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, KundenNr, BestellNr, Anschrift_Firma, Anschrift_Strasse, Anschrift_HausNr, Anschrift_Plz, Anschrift_Ort, Anschrift_Land, Anschrift_Email, Konditionen_Lieferart, Datum_erfassung) " &
                                     "VALUES (" & i & ", 2, 'LS-" & i & "', '1000" & i & "', 'B-" & i & "', 'Kunde " & i & "', 'Weg', '" & i & "', '6987" & i & "', 'Frankfurt', 'Deutschland', 'kunde" & i & "@example.org', 'Abholung', '" & Now.ToString("yyyy-MM-dd HH:mm:ss") & "')")
         Next
-        ' Questions are answered Yes, the Hellmann options confirmed; every box is noted and closed.
+        ' The jobs' questions are answered Yes, others No or OK, the Hellmann options confirmed; every box is noted.
         _watch = Watch(Function(f)
                            If f.Name = "frmHellmanVersandoptionen" Then
                                Ctl(Of Button)(f, "btnOk").PerformClick()
                            ElseIf f.GetType.Name = "MessageBoxForm" Then
                                _boxes.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
                                Dim b = f.Controls.OfType(Of Button).ToList
-                               If b.Count = 0 Then f.Close() Else b.FirstOrDefault(Function(x) x.Text.Replace("&", "") = "Yes")?.PerformClick() : If f.Visible Then b(0).PerformClick()
+                               If {"Sicherheitsfrage", "Abschluss?", "Bestätigung"}.Contains(f.Text) Then b(0).PerformClick() Else b.Last.PerformClick()
                            End If
                            Return False
                        End Function)
@@ -49,24 +55,28 @@ Public Class VersandTests
     Public Sub Dispose() Implements IDisposable.Dispose
         _watch.Stop()
         If _smtp IsNot Nothing AndAlso Not _smtp.HasExited Then _smtp.Kill()
-        ' The module forms are globals: they leave the window before it goes.
-        Ctl(Of SplitContainer)(_host, "SplitContainer1").Panel1.Controls.Clear()
+        ' The module form goes with the window; the next test gets a new default instance.
         _host.Dispose()
         _f.Dispose()
         main.lc.Close()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _config)
+        Environment.CurrentDirectory = _cwd
         Directory.Delete(_dir, True)
     End Sub
 
-    ''' <summary>Saves the profile as frmMain keeps it, then opens the module from its menu item.</summary>
-    Private Function Open() As frmVersand
+    ''' <summary>Saves the profile as frmMain keeps it (registry "profil").</summary>
+    Private Sub Save()
         Dim file As String = Path.Combine(_dir, "profil.lpp")
         Serializer.SerializeProfile(_p, file)
         main.rw.Save("profil", file)
-        main.selectedProfile = _p
+    End Sub
+
+    ''' <summary>Saves the profile, then opens the module from its menu item.</summary>
+    Private Function Open() As frmVersand
+        Save()
         _host.Controls.Add(Ctl(Of SplitContainer)(_f, "SplitContainer1"))
         _host.Show()
-        CType(Ctl(Of MenuStrip)(_f, "MenuStrip").Items("VersandToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        ClickMenu(_f, "VersandToolStripMenuItem")
         Application.DoEvents()
         Return main.send
     End Function
@@ -175,10 +185,51 @@ Public Class VersandTests
     End Sub
 
     <Fact>
+    Public Sub LabelRunMailsTheDeliveryNoteAndTheInvoice()
+        MailServer()
+        Lieferart("Abholung", "Post")
+        _p.v_Ohne1Versandart = New ArrayList From {"Abholung"}
+        _p.AuftragsExPDFDir = _dir : _p.AuftragsExPDFDirRG = _dir : _p.Auftrag_drucken = True
+        _p.mail_LS_send = True : _p.mail_LS_Mailfrom = "versand@example.org" : _p.mail_LS_MailBetreff = "Ihre Lieferung" : _p.mail_LS_MailBody = "Anbei"
+        _p.v_chkVersandWeiterfRG = True : _p.v_chkVersandcreateRG = True
+        _p.mail_RG_send = True : _p.mail_RG_Mailfrom = "rechnung@example.org" : _p.mail_RG_MailBetreff = "Ihre Rechnung" : _p.mail_RG_MailBody = "Anbei"
+        Ship()
+        Dim m = Mails.OrderBy(Function(x) x.Contains("Ihre Rechnung")).ToArray
+        Assert.Equal(2, m.Length)
+        Assert.Contains("Lieferschein-LS-1.pdf", m(0))
+        Assert.Contains("JVBERi0", m(0))
+        Assert.Contains("Rechnung-", m(1))
+        Assert.Contains("JVBERi0", m(1))
+    End Sub
+
+    <Fact>
+    Public Sub DayEndListOfTwoDpdParcelsRendersToPdf()
+        _p.v_Versandabschluss = True : _p.AuftragsExPDFDir = _dir
+        For i = 1 To 2
+            Call New Lexware().AuftragNotizKontakt(i, "", "0998" & i, "Versand-ID DPD 0998" & i)
+        Next
+        Dim send = Open()
+        Ctl(Of ComboBox)(send, "cmbAbschluss").SelectedItem = "DPD"
+        ' The job looks for the template in the program's folder: here the test runner's.
+        Dim xsl As String = Path.Combine(Application.StartupPath, "VersandabschlussDPD.xsl")
+        File.Copy("VersandabschlussDPD.xsl", xsl, True)
+        Try
+            Ctl(Of Button)(send, "btnAbschluss").PerformClick()
+        Finally
+            File.Delete(xsl)
+        End Try
+        Dim xml As String = File.ReadAllText(Directory.GetFiles(_dir, "VersandabschlussDPD-*.xml").Single)
+        Assert.Contains("09981", xml)
+        Assert.Contains("09982", xml)
+        Assert.StartsWith("%PDF", File.ReadAllText(Directory.GetFiles(_dir, "VersandabschlussDPD-*.pdf").Single))
+        Assert.Equal({"Paketdienst", "Paketdienst"}, Column("SELECT szAnsprechpartner FROM FK_Kontakt"))
+    End Sub
+
+    <Fact>
     Public Sub SettingsTestMailReachesTheServer()
         MailServer()
         _p.mail_LS_Mailfrom = "versand@example.org"
-        Open()
+        Save()
         Dim started As Boolean
         Watch(Function(f)
                   If f.Name = "frmSelectVersand" AndAlso Not started Then
@@ -202,7 +253,7 @@ Public Class VersandTests
                   f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
                   Return True
               End Function)
-        CType(CType(Ctl(Of MenuStrip)(_f, "MenuStrip").Items("OptionenToolStripMenuItem"), ToolStripMenuItem).DropDownItems("EinstellungenVersandToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        ClickMenu(_f, "EinstellungenVersandToolStripMenuItem")
         Dim mail As String = Mails.Single
         Assert.Contains("To: kunde@example.org", mail)
         Assert.Contains("Subject: ZalleNor Test Mail", mail)
