@@ -35,7 +35,7 @@ Public Class VersandDHL
         ' Only the sandbox branch sets Url. Otherwise the proxy keeps whatever Url it currently
         ' has.
         If (selectedProfile.v_DHL_Sandbox = True) Then
-            GVAPI.Url = "https://cig.dhl.de/services/sandbox/soap"
+            GVAPI.Url = My.Settings.DHL_SandboxUrl
             GVAPI.Credentials = New NetworkCredential("<DHL_SANDBOX_USER>", "<DHL_SANDBOX_PASSWORD>")
         Else
             GVAPI.Credentials = New System.Net.NetworkCredential("<DHL_APP_ID>", "<DHL_APP_TOKEN>")
@@ -843,7 +843,7 @@ Public Class VersandDHL
     Function TestConnection() As Boolean
         Try
             If (selectedProfile.v_DHL_Sandbox = True) Then
-                GVAPI.Url = "https://cig.dhl.de/services/sandbox/soap"
+                GVAPI.Url = My.Settings.DHL_SandboxUrl
                 GVAPI.Credentials = New System.Net.NetworkCredential("<DHL_SANDBOX_USER>", "<DHL_SANDBOX_TEST_PASSWORD>")
             Else
                 GVAPI.Credentials = New System.Net.NetworkCredential("<DHL_TEST_APP_ID>", "<DHL_TEST_APP_TOKEN>")

@@ -284,7 +284,8 @@ Public Class VersandDPD
                             ' made.
                             If ShipmentResult.orderResult.shipmentResponses(0).faults Is Nothing Then
                                 'Labelin Datei schreiben
-                                Dim Etikettendatei As New System.IO.BinaryWriter(System.IO.File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & ShipmentResult.orderResult.shipmentResponses(0).identificationNumber & ".pdf", System.IO.FileMode.Create))
+                                Dim yie = Now.ToString("HHmmss") & "_"
+                                Dim Etikettendatei As New System.IO.BinaryWriter(System.IO.File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & yie & ShipmentResult.orderResult.shipmentResponses(0).identificationNumber & "_DPD.pdf", System.IO.FileMode.Create))
                                 Etikettendatei.Write(ShipmentResult.orderResult.output.content)
                                 Etikettendatei.Close()
                                 ' Paketliste starts with one empty entry at index 0, so the saved
@@ -292,7 +293,7 @@ Public Class VersandDPD
                                 ' entries and Count - 1 gives 3. The print job receives the array
                                 ' including that first entry.
                                 ReDim Preserve Paketliste(Paketliste.Count)
-                                Paketliste(Paketliste.Count - 1) = main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & ShipmentResult.orderResult.shipmentResponses(0).identificationNumber & ".pdf"
+                                Paketliste(Paketliste.Count - 1) = main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & yie & ShipmentResult.orderResult.shipmentResponses(0).identificationNumber & "_DPD.pdf"
                                 For Each info In ShipmentResult.orderResult.shipmentResponses(0).parcelInformation
                                     ' One note and one UPDATE are made per parcel.
                                     ' mpsCustomerReferenceNumber2 carries the SheetNr set in

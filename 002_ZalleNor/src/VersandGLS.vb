@@ -196,9 +196,9 @@ Public Class VersandGLS
                 ' The profile's sandbox flag chooses between the test host and the production
                 ' host.
                 If main.selectedProfile.v_GLS_Sandbox Then
-                    config = New RestClient("https://shipit-ralvevel-test01.gls-group.eu:8443/backend/rs/shipments")
+                    config = New RestClient(My.Settings.GLS_ShipIT_SandboxUrl)
                 Else
-                    config = New RestClient("https://shipit-ralvevel-de07.gls-group.eu:8443/backend/rs/shipments")
+                    config = New RestClient(My.Settings.GLS_ShipIT_Url)
                 End If
 
 
@@ -220,8 +220,9 @@ Public Class VersandGLS
                         Directory.CreateDirectory(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year)
                     End If
 
-                    'Labels ablegen
-                    ReDim Preserve labelFiles(response.CreatedShipment.PrintData.Count - 1)
+                    'Labels ablegen, hinter die der vorigen Aufträge
+                    Dim first As Integer = labelFiles.Count
+                    ReDim Preserve labelFiles(first + response.CreatedShipment.PrintData.Count - 1)
                     For i As Integer = 0 To response.CreatedShipment.PrintData.Count - 1
                         ' File names follow HHmmss_ParcelNumber_GLS.pdf. FileMode.Create
                         ' overwrites an existing file with the same name, and the parcel number
@@ -236,10 +237,10 @@ Public Class VersandGLS
                         Dim s As New BinaryWriter(File.Open(main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & filename & response.CreatedShipment.ParcelData(i).ParcelNumber & "_GLS.pdf", FileMode.Create))
                         s.Write(bytes)
                         s.Close()
-                        labelFiles(i) = main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & filename & response.CreatedShipment.ParcelData(i).ParcelNumber & "_GLS.pdf"
+                        labelFiles(first + i) = main.selectedProfile.v_Paketmarkenverzeichnis & "\" & Now.Year & "\" & filename & response.CreatedShipment.ParcelData(i).ParcelNumber & "_GLS.pdf"
                         ' ShipmentReference(1) is the SheetNr sent in the request. It identifies
                         ' the order that gets the label file and the note.
-                        lw.AuftragNotizKontakt(response.CreatedShipment.ShipmentReference(1), labelFiles(i), response.CreatedShipment.ParcelData(i).ParcelNumber, "Versand-ID GLS " & response.CreatedShipment.ParcelData(i).TrackID & " Tracking-URL " & response.CreatedShipment.ParcelData(i).ParcelNumber)
+                        lw.AuftragNotizKontakt(response.CreatedShipment.ShipmentReference(1), labelFiles(first + i), response.CreatedShipment.ParcelData(i).ParcelNumber, "Versand-ID GLS " & response.CreatedShipment.ParcelData(i).TrackID & " Tracking-URL " & response.CreatedShipment.ParcelData(i).ParcelNumber)
                     Next
 
                     ' Each parcel appends its number and a space to the user field. Two parcels
@@ -276,10 +277,10 @@ Public Class VersandGLS
             Next
 
             ' Errors from the licence counter are ignored so they never stop printing.
-            If labelFiles.Count > 1 Then
+            If labelFiles.Count > 0 Then
                 Try
                     'LexLicenser hochsetzen
-                    main.lic.SetUseCounter(LorviLia.Licenser.activitytype.Versandlabel, labelFiles.Count - 1)
+                    main.lic.SetUseCounter(LorviLia.Licenser.activitytype.Versandlabel, labelFiles.Count)
                 Catch ex As Exception
 
                 End Try
@@ -482,10 +483,10 @@ Public Class VersandGLS
                 'create Request
                 If main.selectedProfile.v_GLS_User = main.selectedProfile.v_GLS_Pass And main.selectedProfile.v_GLS_Pass = "shipmentsapi" Then
                     'Enviroment for Testing  https://api.gls-group.net/sandbox/public-ws
-                    request = Net.WebRequest.Create("https://api-sandbox.gls-group.net/public/v1/shipments")
+                    request = Net.WebRequest.Create(My.Settings.GLS_SandboxUrl)
                 Else
                     'Enviroment for Testing  https://api.gls-group.net/sandbox/public-ws
-                    request = Net.WebRequest.Create("https://api.gls-group.eu/public/v1/shipments")
+                    request = Net.WebRequest.Create(My.Settings.GLS_Url)
                 End If
 
                 'Create headerparameters with Basic Authentication

@@ -145,9 +145,9 @@ Public Class VersandUPS
                 ups = New UPS_Ship.ShipService
                 ups.UPSSecurityValue = New UPS_Ship.UPSSecurity
                 If main.selectedProfile.v_UPS_Sandbox Then
-                    ups.Url = "https://wwwcie.ups.com/api/webservices/Ship"
+                    ups.Url = My.Settings.UPS_SandboxUrl
                 Else
-                    ups.Url = "https://onlinetools.ups.com/api/webservices/Ship"
+                    ups.Url = My.Settings.UPS_Url
                 End If
                 req = New UPS_Ship.ShipmentRequest
                 req.Request = New UPS_Ship.RequestType
@@ -509,7 +509,7 @@ sb.ToString &
                     ' This protocol setting is process-wide and stays in effect for the later Ship
                     ' request too.
                     ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
-                    Dim cl As New RestClient("https://wwwcie.ups.com/security/v1/oauth/token")
+                    Dim cl As New RestClient(My.Settings.UPS_TokenUrl)
                     Dim rq As New RestRequest(Method.POST)
                     rq.AddHeader("x-merchant-id", main.selectedProfile.v_UPS_User)
                     ' Basic credentials are Base64 of "<ShipperNumber>:<AccesslicNumber>", in that

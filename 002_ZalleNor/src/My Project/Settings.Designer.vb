@@ -164,6 +164,70 @@ Namespace My
                 Return CType(Me("ZalleNor_com_dpd_cloudstage_DPDCloudService_v1"), String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://cig.dhl.de/services/sandbox/soap")>
+        Public ReadOnly Property DHL_SandboxUrl() As String
+            Get
+                Return CType(Me("DHL_SandboxUrl"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://shipit-ralvevel-test01.gls-group.eu:8443/backend/rs/shipments")>
+        Public ReadOnly Property GLS_ShipIT_SandboxUrl() As String
+            Get
+                Return CType(Me("GLS_ShipIT_SandboxUrl"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://shipit-ralvevel-de07.gls-group.eu:8443/backend/rs/shipments")>
+        Public ReadOnly Property GLS_ShipIT_Url() As String
+            Get
+                Return CType(Me("GLS_ShipIT_Url"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api-sandbox.gls-group.net/public/v1/shipments")>
+        Public ReadOnly Property GLS_SandboxUrl() As String
+            Get
+                Return CType(Me("GLS_SandboxUrl"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.gls-group.eu/public/v1/shipments")>
+        Public ReadOnly Property GLS_Url() As String
+            Get
+                Return CType(Me("GLS_Url"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://wwwcie.ups.com/api/webservices/Ship")>
+        Public ReadOnly Property UPS_SandboxUrl() As String
+            Get
+                Return CType(Me("UPS_SandboxUrl"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://onlinetools.ups.com/api/webservices/Ship")>
+        Public ReadOnly Property UPS_Url() As String
+            Get
+                Return CType(Me("UPS_Url"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://wwwcie.ups.com/security/v1/oauth/token")>
+        Public ReadOnly Property UPS_TokenUrl() As String
+            Get
+                Return CType(Me("UPS_TokenUrl"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
