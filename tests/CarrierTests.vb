@@ -74,13 +74,16 @@ Public Class CarrierTests
     End Function
 
     <Theory>
-    <InlineData("DHLAPI1", "DHL", "v_DHL_Sandbox=True", "v_DHLAPI1Key=22222222220101", "v_DHL_User=2222222222_01", "v_DHL_Pass=pass")>
-    <InlineData("DPD1", "DPD", "v_DPD_Service=0", "v_DPD_User=4711", "v_DPD_Pass=token")>
-    <InlineData("DPD1", "DPD", "v_DPD_Service=1", "v_DPD_User=delis", "v_DPD_Pass=pass")>
-    <InlineData("GLS3", "GLS", "v_GLS_ShipItApi=True", "v_GLS_ShipperID=276a45fkgH", "v_GLS_User=user", "v_GLS_Pass=pass")>
-    <InlineData("GLS3", "GLS", "v_GLS_ShipItApi=False", "v_GLS_ShipperID=2764200001", "v_GLS_User=user", "v_GLS_Pass=pass")>
-    <InlineData("UPS1", "UPS", "v_UPS_User=A1B2C3", "v_UPS_ShipperNumber=A1B2C3", "v_UPS_AccesslicNumber=key")>
-    Public Sub LabelRunShipsTwoOrders(slot As String, carrier As String, ParamArray settings As String())
+    <InlineData("DHLAPI1", "DHL", "FrankierteEtiketten", 2, "v_DHL_Sandbox=True", "v_DHLAPI1Key=22222222220101", "v_DHL_User=2222222222_01", "v_DHL_Pass=pass")>
+    <InlineData("DPD1", "DPD", "TESTVERSAND", 1, "v_DPD_Service=0", "v_DPD_User=4711", "v_DPD_Pass=token")>
+    <InlineData("DPD1", "DPD", "TESTVERSAND", 2, "v_DPD_Service=1", "v_DPD_User=delis", "v_DPD_Pass=pass")>
+    <InlineData("GLS3", "GLS", "Versandlabel", 2, "v_GLS_ShipItApi=True", "v_GLS_ShipperID=276a45fkgH", "v_GLS_User=user", "v_GLS_Pass=pass")>
+    <InlineData("GLS3", "GLS", "Versandlabel", 2, "v_GLS_ShipItApi=False", "v_GLS_ShipperID=2764200001", "v_GLS_User=user", "v_GLS_Pass=pass")>
+    <InlineData("UPS1", "UPS", "UPSSend", 2, "v_UPS_User=A1B2C3", "v_UPS_ShipperNumber=A1B2C3", "v_UPS_AccesslicNumber=key")>
+    Public Sub LabelRunShipsTwoOrders(slot As String, carrier As String, counter As String, labelFiles As Integer, ParamArray settings As String())
+        ' The licence's use counter keeps what it could not report: it grows by the label files saved.
+        Dim key As String = "License\" & CStr(GetType(Licenser).GetField("_guid", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main.lic)) & "\Counter"
+        Dim pending As Integer = CInt(New RegistryWorker("TormeLio\LorviLia").Read(counter, "0", key))
         Ship(slot, "Ringstraße", settings)
         For sheet As Integer = 1 To 2
             Assert.Equal(1, CInt(main.lc.GetValue("SELECT bStatus_frankiert FROM FK_Auftrag WHERE SheetNr = " & sheet)))
@@ -90,6 +93,7 @@ Public Class CarrierTests
             Assert.Contains("_" & carrier & ".", label)
             Assert.True(File.Exists(label), label)
         Next
+        Assert.Equal(pending + labelFiles, CInt(New RegistryWorker("TormeLio\LorviLia").Read(counter, "0", key)))
     End Sub
 
     <Fact>
