@@ -60,16 +60,14 @@ Public Class CarrierTests
         Next
         main.selectedProfile = p
         For Each o In {Tuple.Create(1, "LS-1", "Hauptstraße"), Tuple.Create(2, "LS-2", street)}
-            main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, Anschrift_Vorname, Anschrift_Name, Anschrift_Strasse, Anschrift_HausNr, Anschrift_Plz, Anschrift_Ort, Anschrift_Land, Konditionen_Lieferart, Datum_erfassung) " &
-                                    "VALUES (" & o.Item1 & ", 2, '" & o.Item2 & "', 'Erika', 'Muster', '" & o.Item3 & "', '7', '53113', 'Bonn', 'Deutschland', 'Paket', '" & Now.ToString("yyyy-MM-dd HH:mm:ss") & "')")
+            Insert("FK_Auftrag", "SheetNr", o.Item1, "AuftragsKennung", 2, "AuftragsNr", o.Item2, "Anschrift_Vorname", "Erika", "Anschrift_Name", "Muster",
+                   "Anschrift_Strasse", o.Item3, "Anschrift_HausNr", "7", "Anschrift_Plz", "53113", "Anschrift_Ort", "Bonn", "Anschrift_Land", "Deutschland",
+                   "Konditionen_Lieferart", "Paket", "Datum_erfassung", Now)
         Next
-        CType(Ctl(Of MenuStrip)(_f, "MenuStrip").Items("VersandToolStripMenuItem"), ToolStripMenuItem).PerformClick()
-        ' frmMain is not shown (its Load is the licence check), so the module's buttons can't be selected and
-        ' PerformClick does nothing: their Click is raised as a click does, after "Lieferschein" is chosen.
+        ClickMenu(_f, "VersandToolStripMenuItem")
         Ctl(Of ComboBox)(main.send, "cmbAuftragsart").SelectedIndex = 2
-        For Each b In {"btnAktualisieren", "btnEtikettenErstellen"}
-            GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl(Of Button)(main.send, b), {EventArgs.Empty})
-        Next
+        Press(main.send, "btnAktualisieren")
+        Press(main.send, "btnEtikettenErstellen")
         Return Ctl(Of Windows.Forms.ListView)(main.log, "lstLog")
     End Function
 
