@@ -62,7 +62,7 @@ Public Class MainWindowTests
         LexwareSetup.Installation.CreateCompany(CompanyDb.DataDir, "F2", "Zweitfirma")
         Dim profiles As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "/TormeLio/ZalleNor/Profiles"
         Directory.CreateDirectory(profiles)
-        Dim name As String = "Neu" & Guid.NewGuid.ToString("N")
+        Dim name As String = "Neu" & Guid.NewGuid.ToString("N"), before As String = main.rw.Read("profil")
         Watch(Function(f)
                   If f.Text = "neues Profil" Then ' the InputBox asking for the name
                       f.Controls.OfType(Of TextBox).Single.Text = name
@@ -80,6 +80,7 @@ Public Class MainWindowTests
               End Function)
         Click("NeuesProfilToolStripMenuItem")
         IO.File.Delete(profiles & "/" & name & ".lpp")
+        main.rw.Save("profil", before) ' later tests' dialogs save to it
         Assert.Equal({name, "F2"}, {main.selectedProfile.Profilname, main.selectedProfile.LexwareDatabase})
         Assert.Equal("Zweitfirma", main.lc.GetValue("SELECT szName FROM LX_FIRMA"))
     End Sub
