@@ -23,7 +23,8 @@ Partial Public Class Lexware
         Dim query As String = ""
         'Variable als Rückgabewert
         Dim neuerAuftrag As String = "0"
-        ' Auftragstyp 0 and 4 match by AuftragsNr, 1 and 5 by BestellNr. Other values leave the
+        ' Auftragstyp 0 and 4 match by AuftragsNr, 1, 3 and 5 by BestellNr (for 1 and 3 the one
+        ' Read kept, as it put the AuftragsNr into AuftragsKey). Other values leave the
         ' query empty. auftragscomp keeps the Kennung that was searched, for the grid check
         ' further down.
         Select Case main.selectedProfile.Auftragstyp
@@ -31,11 +32,11 @@ Partial Public Class Lexware
                 'Auswahl des Auftrags
                 query = "SELECT * FROM FK_Auftrag WHERE AuftragsKennung = " & WAAuftragsKennung & " AND bStatus_geliefert = 0 AND AuftragsNr = '" & EscapeSqlText(order.AuftragsKey) & "'"
                 auftragscomp = WAAuftragsKennung
-            Case Is = 1
+            Case 1, 3
                 If WAAuftragsKennung > 1 Then
-                    query = "SELECT * FROM FK_Auftrag WHERE AuftragsKennung = " & WAAuftragsKennung & " AND bStatus_geliefert = 0 AND BestellNr = '" & EscapeSqlText(order.AuftragsKey) & "'"
+                    query = "SELECT * FROM FK_Auftrag WHERE AuftragsKennung = " & WAAuftragsKennung & " AND bStatus_geliefert = 0 AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "'"
                 Else
-                    query = "SELECT * FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND bStatus_geliefert = 0 AND BestellNr = '" & EscapeSqlText(order.AuftragsKey) & "'"
+                    query = "SELECT * FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND bStatus_geliefert = 0 AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "'"
                 End If
 
                 auftragscomp = WAAuftragsKennung
@@ -64,11 +65,11 @@ Partial Public Class Lexware
                 Select Case main.selectedProfile.Auftragstyp
                     Case Is = 0
                         query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(order.AuftragsKey) & "' ORDER BY LfdNr"
-                    Case Is = 1
+                    Case 1, 3
                         If WAAuftragsKennung > 1 Then
-                            query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.AuftragsKey) & "') ORDER BY LfdNr"
+                            query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "') ORDER BY LfdNr"
                         Else
-                            query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung IN (0,1) AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.AuftragsKey) & "') ORDER BY LfdNr"
+                            query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung IN (0,1) AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "') ORDER BY LfdNr"
                         End If
 
                     Case Is = 4
@@ -87,11 +88,11 @@ Partial Public Class Lexware
                             ' same article in this order, so an article split over several
                             ' positions is compared against its combined amount.
                             query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(order.AuftragsKey) & "'"
-                        Case 1
+                        Case 1, 3
                             If WAAuftragsKennung > 1 Then
-                                query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.AuftragsKey) & "')"
+                                query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "')"
                             Else
-                                query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung IN (0,1) AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.AuftragsKey) & "')"
+                                query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung IN (0,1) AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "')"
                             End If
 
                         Case Is = 4
