@@ -610,8 +610,9 @@ CREATE TABLE LX_LAND (
     szName VARCHAR DEFAULT '' COLLATE NOCASE
 );
 
--- What a new company starts with: the company, its main warehouse, delivery types and its number regions
--- (szName as LexConnection.NumberRegionNextValue takes it, Kennung = AuftragsKennung).
+-- What a new company starts with: the company, its main warehouse, delivery types, its number regions
+-- (szName as LexConnection.NumberRegionNextValue takes it, Kennung = AuftragsKennung) and for each kind of
+-- document the defaults of a new one (FK_AuftragsVorgaben, lKennung = AuftragsKennung) with their header texts.
 INSERT INTO FK_Firma (lID_Firma) VALUES (1);
 INSERT INTO LX_FIRMA (lID_Firma) VALUES (1);
 INSERT INTO FK_Lager (lId, Name) VALUES (1, 'Hauptlager');
@@ -621,3 +622,8 @@ INSERT INTO FK_Nummerkreis (Kennung, szName, Bezeichnung, lNaechsteNr) VALUES
     (3, 'RG', 'Rechnung', 1), (4, 'GS', 'Gutschrift', 1), (5, 'B', 'Bestellung', 1),
     (8, 'IA', 'Internetauftrag', 1), (13, 'PR', 'PR', 1), (15, 'BA', 'BA', 1), (16, 'WE', 'Wareneingang', 1),
     (18, 'ER', 'Eingangsrechnung', 1), (19, 'LG', 'LG', 1), (34, 'GT', 'GT', 1), (-1, 'Vorg', 'Vorgang', 1);
+INSERT INTO FK_Textbaustein (LfNr, Text_Name, Text) VALUES
+    (1, 'Kopf Angebot', 'Wir bieten Ihnen an:'), (2, 'Kopf Auftrag', 'Wir bestätigen Ihren Auftrag:'),
+    (3, 'Kopf Lieferschein', 'Wir liefern Ihnen:'), (4, 'Kopf Rechnung', 'Wir berechnen Ihnen:'),
+    (5, 'Kopf Gutschrift', 'Wir schreiben Ihnen gut:'), (6, 'Kopf Bestellung', 'Wir bestellen:');
+INSERT INTO FK_AuftragsVorgaben (lKennung, lKopf, lWerbung) VALUES (0, 1, 0), (1, 2, 0), (2, 3, 0), (3, 4, 0), (4, 5, 0), (5, 6, 0);
