@@ -37,3 +37,10 @@ Friend Module Dialogs
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl(Of Button)(f, button), {EventArgs.Empty})
     End Sub
 End Module
+
+''' <summary>The main window as it stands after its Load, the licence check.</summary>
+Friend Class BehindTheCheck
+    Inherits ZalleNor.frmMain
+    Protected Overrides Sub OnLoad(e As EventArgs)
+    End Sub
+End Class

@@ -140,8 +140,6 @@ Public Class csvImport
         ' rows 1 to linecounter twice. The loop ends at the first row number past the last
         ' non-blank row.
         While SplitCSVString(txt, linecounter) IsNot Nothing
-            ' Keeps the form responsive on long files. UI events can run between rows.
-            Application.DoEvents()
             Try
                 Dim item As IPluginLP.item
                 line = SplitCSVString(txt, linecounter)
@@ -551,7 +549,6 @@ Public Class csvImport
 
         End If
 
-        Application.DoEvents()
         Return item
     End Function
 
