@@ -1,3 +1,4 @@
+Imports System.Xml.Linq
 Imports ZalleNor
 
 ''' <summary>
@@ -12,6 +13,7 @@ Public Class PackTests
     Private ReadOnly _f As New BehindTheCheck
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "pack-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly _config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+    Private ReadOnly _cwd As String = Environment.CurrentDirectory
 
     Public Sub New()
         ' The application data folder, under the test's folder, as the start's Load makes it.
@@ -21,6 +23,8 @@ Public Class PackTests
         main.selectedProfile.AuftragsExPDFDir = _dir
         main.rw.Save("profil", Path.Combine(_dir, "profil.lpp"))
         main.rw.Save("modul", "Pack")
+        ' FOP as the program starts it, in its folder (fop.jar, fop.xconf and the templates are built there).
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         main.pack.Dispose()
     End Sub
 
@@ -30,16 +34,18 @@ Public Class PackTests
         _f.Dispose()
         _order.Dispose()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _config)
+        Environment.CurrentDirectory = _cwd
         Directory.Delete(_dir, True)
     End Sub
 
-    ''' <summary>Shows the window and the Pack module, then lets the events of the given time run.</summary>
+    ''' <summary>Shows the window and the Pack module as its menu item does, and lets the window's events run.</summary>
     Private Sub ShowPack()
         _f.Show()
         ClickMenu(_f, "PackmodulToolStripMenuItem")
         Pump(500)
     End Sub
 
+    ''' <summary>Lets the window's events run for ms milliseconds, or until until holds.</summary>
     Private Shared Sub Pump(ms As Integer, Optional until As Func(Of Boolean) = Nothing)
         Dim t = Stopwatch.StartNew
         While t.ElapsedMilliseconds < ms AndAlso (until Is Nothing OrElse Not until())
@@ -50,6 +56,19 @@ Public Class PackTests
 
     Private Shared Function LogLines() As String()
         Return Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(3).Text).ToArray
+    End Function
+
+    ''' <summary>Scanner text into the input field, then einlesen.</summary>
+    Private Shared Sub Scan(text As String)
+        Ctl(Of TextBox)(main.pack, "txtInput").Text = text
+        Ctl(Of Button)(main.pack, "btnEinlesen").PerformClick()
+    End Sub
+
+    Private Shared Function PdfText(file As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("pdftotext", """" & file & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text As String = p.StandardOutput.ReadToEnd
+        p.WaitForExit()
+        Return text
     End Function
 
     <Fact>
@@ -74,15 +93,10 @@ Public Class PackTests
         w.Stop()
         Assert.False(asked)
         Assert.Equal(1, Ctl(Of ListView)(main.pack, "ListViewFiles").Items.Count)
-        Assert.Single(LogLines.Where(Function(l) l.StartsWith("Öffne Datei")))
+        Assert.Single(LogLines.Where(Function(l) l.StartsWith("Öffne Datei " & import)))
         Ctl(Of Button)(main.pack, "btnWeiterf").PerformClick()
         Assert.Equal(1L, main.lc.GetValue("SELECT COUNT(*) FROM FK_Auftrag WHERE AuftragsKennung = 2"))
         Assert.Empty(Directory.GetFiles(import))
-    End Sub
-
-    Private Shared Sub Scan(text As String)
-        Ctl(Of TextBox)(main.pack, "txtInput").Text = text
-        Ctl(Of Button)(main.pack, "btnEinlesen").PerformClick()
     End Sub
 
     <Fact>
@@ -94,5 +108,65 @@ Public Class PackTests
         Ctl(Of Button)(main.pack, "btnWeiterf").PerformClick()
         Assert.Equal("K-77", main.lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 2"))
         Assert.Equal({8.0, 7.0}, main.lc.GetTable("SELECT Bestand FROM FK_LagerBestand ORDER BY lArtikelId").Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
+    End Sub
+
+    <Fact>
+    Public Sub DeliveryNoteIsPrintedToPdfAfterWeiterfuehren()
+        main.selectedProfile.Auftrag_drucken = True
+        ShowPack()
+        Scan("1001" & vbCrLf & "A1,2" & vbCrLf & "A2,3")
+        Ctl(Of Button)(main.pack, "btnWeiterf").PerformClick()
+        Dim text As String = PdfText(Path.Combine(_dir, "Lieferschein-1.pdf"))
+        For Each s In {"Lieferschein Nr. 1", "Artikel A1", "2,0000", "Artikel A2", "3,0000"}
+            Assert.Contains(s, text)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub PackingListOfTwoOrdersPickedByPrefixAsXmlAndPdf()
+        ' Orders entered since PacklisteDatum (1970-01-01), each position with its own key LNr, as in Lexware.
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET Datum_erfassung = '2024-03-01 00:00:00.000'")
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET LNr = LfdNr")
+        For Each nr In {"1002", "2001"}
+            Insert("FK_Auftrag", "AuftragsKennung", 1, "AuftragsNr", nr, "KundenNr", "10001", "Anschrift_Firma", "Kunde AG", "Datum_erfassung", New Date(2024, 3, 1))
+            Insert("FK_AuftragPos", "AuftragsKennung", 1, "AuftragsNr", nr, "LNr", CInt(nr), "LfdNr", 1, "ArtikelNr", "A1", "Artikel_Bezeichnung", "Artikel A1", "Artikel_Menge", 4.0, "lLagerId", 1)
+        Next
+        main.selectedProfile.PacklisteXMLAdd = True
+        main.selectedProfile.PacklistePDFAblage = _dir
+        main.selectedProfile.FOPKommissionierscheinAllInOne = True
+        Watch(Function(f)
+                  If f.Name <> "frmPackliste" Then Return False
+                  Ctl(Of TextBox)(f, "TextBox1").Text = "100"
+                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
+                  f.Close()
+                  Return True
+              End Function)
+        ShowPack()
+        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        Dim xml = XDocument.Load(Directory.GetFiles(_dir, "Packliste*.xml").Single)
+        Assert.Equal({"1001|A1|2,0000", "1001|A2|3,0000", "1002|A1|4,0000"},
+                     xml.Descendants("PosNr").Select(Function(p) p.Element("PositionNr").Value & "|" & p.Element("Artikel_NR").Value & "|" & p.Element("Menge").Value))
+        Dim text As String = PdfText(Directory.GetFiles(_dir, "Packliste*.pdf").Single)
+        Assert.Contains("1002", text)
+        Assert.Contains("4,0000", text)
+    End Sub
+
+    <Fact>
+    Public Sub VdaSheetIsFilledWithTheDeliveryNotesValues()
+        main.selectedProfile.VDA_drucken = True
+        Dim vorlagen As String = Path.Combine(_dir, "TormeLio/ZalleNor/Vorlagen")
+        Directory.CreateDirectory(vorlagen)
+        Using mappe As New ClosedXML.Excel.XLWorkbook
+            mappe.AddWorksheet("VDA 4902").Cell(1, 1).Value = "Warenanhänger"
+            mappe.SaveAs(Path.Combine(vorlagen, "VDAVorlageEtikett.xlsx"))
+        End Using
+        ShowPack()
+        Scan("1001" & vbCrLf & "A1,2" & vbCrLf & "A2,3")
+        Ctl(Of Button)(main.pack, "btnWeiterf").PerformClick()
+        Using mappe As New ClosedXML.Excel.XLWorkbook(Path.Combine(_dir, "VDA1.xlsx"))
+            Dim blatt = mappe.Worksheet(1)
+            Assert.Equal({"Warenanhänger", "Kunde AG", "1", "A1", "2", "Artikel A1"},
+                         {blatt.Cell(1, 1), blatt.Cell(2, 2), blatt.Cell(2, 6), blatt.Cell(6, 2), blatt.Cell(6, 6), blatt.Cell(8, 2)}.Select(Function(c) c.GetString))
+        End Using
     End Sub
 End Class

@@ -213,7 +213,11 @@ Partial Public Class frmMain
             End Try
             ex.Save()
             ex.Close()
-            Process.Start(main.selectedProfile.AuftragsExPDFDir & "\VDA" & AuftragsNr & ".xlsx")
+            ' Opening is left to the program registered for .xlsx; without one the sheet stays saved.
+            Try
+                Process.Start(main.selectedProfile.AuftragsExPDFDir & "\VDA" & AuftragsNr & ".xlsx")
+            Catch ex2 As Exception
+            End Try
         Else
             AddLog("Fehler beim Öffnen der VDA Datei",, frmMain.LogIcons.Error)
             Return False
