@@ -565,15 +565,16 @@ Public Class frmEtikett
         Catch ex As Exception
         End Try
 
+        ' The file name carries the time to the second. A failed serialization is only logged;
+        ' the path is returned either way, and the caller hands it to FOP.
+        Dim xmlfile As String = selectedProfile.AuftragsExPDFDir & "\Etikett-" & Now.ToString("yyyyMMdd-HHmmss") & ".xml"
         Try
-            ' The file name carries the time to the second. A failed serialization is only logged;
-            ' the path is returned either way, and the caller hands it to FOP.
-            Serializer.SerializeProfile(lxLabel, selectedProfile.AuftragsExPDFDir & "\Etikett-" & Now.ToString("yyyyMMdd-HHmmss") & ".xml",
+            Serializer.SerializeProfile(lxLabel, xmlfile,
             GetType(Data), "", "", "")
         Catch ex As Exception
             AddLogEtikett(ex.Message, , frmLog.LogIcons.Error)
         End Try
-        Return selectedProfile.AuftragsExPDFDir & "\Etikett-" & Now.ToString("yyyyMMdd-HHmmss") & ".xml"
+        Return xmlfile
     End Function
 
     ''' <summary>
@@ -644,13 +645,14 @@ Public Class frmEtikett
         lxLabel.Auftrag.Auftragspos(0).AFF6 = PalettenNr
         lxLabel.Auftrag.Auftragspos(0).Menge = CStr(row("Artikel_Menge"))
         If lxLabel.Auftrag.Auftragspos(0).Pos_Etikettenanzahl = 0 Then lxLabel.Auftrag.Auftragspos(0).Pos_Etikettenanzahl = 1
+        Dim xmlfile As String = selectedProfile.AuftragsExPDFDir & "\Etikett-" & Now.ToString("yyyyMMdd-HHmmss") & ".xml"
         Try
-            Serializer.SerializeProfile(lxLabel, selectedProfile.AuftragsExPDFDir & "\Etikett-" & Now.ToString("yyyyMMdd-HHmmss") & ".xml",
+            Serializer.SerializeProfile(lxLabel, xmlfile,
             GetType(Data), "", "", "")
         Catch ex As Exception
             AddLogEtikett(ex.Message, , frmLog.LogIcons.Error)
         End Try
-        Return selectedProfile.AuftragsExPDFDir & "\Etikett-" & Now.ToString("yyyyMMdd-HHmmss") & ".xml"
+        Return xmlfile
     End Function
     ''' <summary>
     ''' Writes the label XML, renders it to PDF with FOP using the template Vorlage, optionally

@@ -228,7 +228,13 @@ Public Class frmWandeln
         dgvWandelnDest.Columns.Add("Einheit", "Einheit")
         dgvWandelnDest.Columns.Add("Menge", "Menge")
         For Each srcRow As Object In dgvWandelnSrc.DataSource.Rows
-            Dim artRow As DataRow = main.FixRow(main.lc.GetRow("Select a.bStatus_stueckliste,a.ArtikelNr,a.Bezeichnung,a.Einheit,(Select t.szText FROM FK_Text t WHERE t.lKennung = 18 And t.lID = a.lTextID_ebay) As ebay FROM FK_Artikel a WHERE a.ArtikelNr = '" & SqlText(srcRow("ArtikelNr")) & "'"))
+            Dim artRow As DataRow = main.lc.GetRow("Select a.bStatus_stueckliste,a.ArtikelNr,a.Bezeichnung,a.Einheit,(Select t.szText FROM FK_Text t WHERE t.lKennung = 18 And t.lID = a.lTextID_ebay) As ebay FROM FK_Artikel a WHERE a.ArtikelNr = '" & SqlText(srcRow("ArtikelNr")) & "'")
+            ' An article unknown to Lexware is taken over as it stands; Wandeln adds it as a manual position.
+            If artRow Is Nothing Then
+                PosWandelnDestAnzeigeRow(srcRow("ArtikelNr"), srcRow("Bezeichnung"), srcRow("Einheit"), srcRow("Menge"))
+                Continue For
+            End If
+            artRow = main.FixRow(artRow)
             Dim unterartikelEingetragen As Boolean = False
             'Stückliste
             If main.selectedProfile.chkWandelnUnterartikelverwenden AndAlso artRow("bStatus_stueckliste") = 1 Then
@@ -391,7 +397,8 @@ Public Class frmWandeln
             Next
         End If
         letztesLager = String.Empty
-        For Each waRow As DataRow In AuftragsSet.dtWA.Rows
+        ' A sub-order built without split lines has no dtWA (GetB).
+        For Each waRow As DataRow In If(AuftragsSet.dtWA, New DataTable).Rows
             Dim zielPos As New IPlugin.Item
             zielPos.ItemNo = waRow("ArtikelNr")
             zielPos.OrderQuantity = waRow("Menge")
@@ -839,7 +846,7 @@ Public Class frmWandeln
                     Dim artRow As DataRow = main.lc.GetRow("SELECT ArtikelNr, Einheit, Bezeichnung, (SELECT t.szText FROM FK_Text t WHERE t.lID = lTextID_ebay) AS ebay FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(unterArtikelNr) & "'")
                     If artRow Is Nothing Then
                         AddLogWandeln("Artikelnummer " & unterArtikelNr & " konnte nicht gefunden werden / ist nicht angelegt", , frmMain.LogIcons.Error)
-                    ElseIf String.IsNullOrEmpty(artRow("ebay")) = False AndAlso artRow("ebay").ToString().Contains("||") Then
+                    ElseIf String.IsNullOrEmpty(artRow("ebay").ToString()) = False AndAlso artRow("ebay").ToString().Contains("||") Then
                         ' Quantities multiply down the chain. Source quantity 2 and a line of 0.5
                         ' pass 1 to the nested call, and a line of 3 there then yields 3.
                         unter = GetSubeBay(artRow("ArtikelNr"), Menge * CDbl(unterMenge.Replace(".", ",")), artRow("ebay"))

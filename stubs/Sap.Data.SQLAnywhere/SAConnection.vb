@@ -8,6 +8,8 @@ Public Class SAConnection
     Friend Tables As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
     ' Column name -> True when every column of that name holds text.
     Friend TextColumns As New Dictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
+    ' Table name -> its column names.
+    Friend Columns As New Dictionary(Of String, HashSet(Of String))(StringComparer.OrdinalIgnoreCase)
 
     Public Property ConnectionString As String
 
@@ -36,10 +38,13 @@ Public Class SAConnection
         Sqlite.Open()
         Tables.Clear()
         TextColumns.Clear()
+        Columns.Clear()
         Using cmd As New SqliteCommand("SELECT m.name, p.name, p.type FROM sqlite_master m, pragma_table_info(m.name) p WHERE m.type = 'table'", Sqlite)
             Using r As SqliteDataReader = cmd.ExecuteReader()
                 While r.Read()
                     Tables.Add(r.GetString(0))
+                    If Not Columns.ContainsKey(r.GetString(0)) Then Columns(r.GetString(0)) = New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+                    Columns(r.GetString(0)).Add(r.GetString(1))
                     Dim text As Boolean = r.GetString(2).ToUpperInvariant Like "*CHAR*" OrElse r.GetString(2).ToUpperInvariant Like "*TEXT*"
                     Dim before As Boolean
                     TextColumns(r.GetString(1)) = text AndAlso (Not TextColumns.TryGetValue(r.GetString(1), before) OrElse before)

@@ -1,7 +1,8 @@
 ' Stand-in for SAP's SQL Anywhere ADO.NET provider (Sap.Data.SQLAnywhere): turns the SQL Anywhere forms that
 ' the code's SQL uses into SQLite before a command runs: backslash escapes in literals, names with #,
 ' owner-qualified tables (F1.FK_Auftrag), ISNULL, IFNULL with two or three arguments, RIGHT,
-' IF … THEN … ELSE … ENDIF / END IF, SELECT FIRST, multi-table UPDATE and + joining strings.
+' IF … THEN … ELSE … ENDIF / END IF, SELECT FIRST, a select list's own aliases used within it, multi-table UPDATE
+' and + joining strings.
 ' STRING(), STR(), CHARINDEX() and ISNUMERIC() are functions added to SQLite (SqliteFunctions.vb).
 Imports System.Globalization
 Imports System.Text
@@ -19,6 +20,7 @@ Friend Module SqlDialect
         IfExpressions(t)
         Functions(t)
         SelectFirst(t)
+        SelectAliases(t, conn)
         MultiTableUpdate(t)
         StringPlus(t, conn)
         Return String.Concat(t)
@@ -191,6 +193,43 @@ Friend Module SqlDialect
                 t.RemoveAt(f)
                 t.Insert(FindWord(t, i), " LIMIT 1")
             End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A select list may use its own aliases (ArtikelNr + ' ' + Bezeichnung AS Anzeige, …, Artikel_Bezeichnung AS
+    ''' Bezeichnung). A bare name in the list that is an alias there and no column of the FROM tables becomes the
+    ''' aliased expression. Subqueries keep their own names.
+    ''' </summary>
+    Private Sub SelectAliases(t As List(Of String), conn As SAConnection)
+        For i As Integer = t.Count - 1 To 0 Step -1
+            If Not IsWord(t, i, "SELECT") Then Continue For
+            Dim f As Integer = FindWord(t, i + 1, "FROM")
+            Dim columns As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+            For j As Integer = f + 1 To FindWord(t, f + 1, "WHERE", "GROUP", "HAVING", "ORDER", "UNION") - 1
+                If conn.Columns.ContainsKey(t(j)) Then columns.UnionWith(conn.Columns(t(j)))
+            Next
+            Dim aliases As New Dictionary(Of String, List(Of String))(StringComparer.OrdinalIgnoreCase)
+            For Each item As List(Of String) In SplitAtCommas(t, i + 1, f - 1)
+                Dim a As Integer = Skip(item, item.Count - 1, -1)
+                Dim asWord As Integer = Skip(item, a - 1, -1)
+                If IsWord(item, asWord, "AS") AndAlso IsName(item(a)) Then aliases(item(a)) = item.Take(asWord).ToList
+            Next
+            Dim k As Integer = i + 1
+            While k < f
+                Dim n As String = If(k + 1 < t.Count, t(k + 1), "")
+                If t(k) = "(" AndAlso IsWord(t, Skip(t, k + 1), "SELECT") Then
+                    k = Matching(t, k)
+                ElseIf aliases.ContainsKey(t(k)) AndAlso Not columns.Contains(t(k)) AndAlso t(k - 1) <> "." AndAlso n <> "." AndAlso n <> "(" AndAlso Not IsWord(t, Skip(t, k - 1, -1), "AS") Then
+                    Dim expr As List(Of String) = aliases(t(k)).Where(Function(x) x.Trim <> "").ToList
+                    Dim r As List(Of String) = If(expr.Count = 1, expr, {"("}.Concat(aliases(t(k))).Concat({")"}).ToList)
+                    t.RemoveAt(k)
+                    t.InsertRange(k, r)
+                    f += r.Count - 1
+                    k += r.Count - 1
+                End If
+                k += 1
+            End While
         Next
     End Sub
 

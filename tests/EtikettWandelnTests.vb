@@ -1,0 +1,92 @@
+Imports ZalleNor
+
+''' <summary>
+''' The label and conversion modules' jobs behind the licence check, through main.label and main.wandeln as the
+''' Etikettmodul and Wandelmodul items show them in the main window, on a stand-in company.
+''' </summary>
+Public Class EtikettWandelnTests
+    Implements IDisposable
+
+    ''' <summary>The main window as it stands after the check: shown, its Load (the start with the check) left out.</summary>
+    Private Class CheckedMain
+        Inherits frmMain
+        Protected Overrides Sub OnLoad(e As EventArgs)
+        End Sub
+        Protected Overrides Sub OnShown(e As EventArgs)
+        End Sub
+    End Class
+
+    Private ReadOnly _f As New CheckedMain
+
+    Public Sub New()
+        main.lc = CompanyDb.Connect()
+        main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .WandelnVonLieferantenNr = "70001", .WandelnZuKundenNr = "10001"}
+        main.lexV = 2021
+        main.lic.License.LicenseType = "7"
+        main.label = New frmEtikett
+        main.wandeln = New frmWandeln
+        Sql("INSERT INTO FK_Lieferant (SheetNr, LieferantenNr, Matchcode) VALUES (1, '70001', 'Lieferant')",
+            "INSERT INTO FK_Kunde (SheetNr, KundenNr, Matchcode, Konditionen_PreisgrpNr) VALUES (1, '10001', 'Kunde', 1)",
+            "INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, Einheit, Vk_Preisfaktor) VALUES (1, 'A1', 'Schraube', 'Stk', 1)",
+            "INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, Einheit, Vk_Preisfaktor) VALUES (2, 'A2', 'Mutter', 'Stk', 1)",
+            "INSERT INTO FK_Preismatrix (ArtikelNr, MengeNr, PreisgrpNr, Vk_preis_eur) VALUES ('A1', 1, 1, 2.5)",
+            "INSERT INTO FK_Preismatrix (ArtikelNr, MengeNr, PreisgrpNr, Vk_preis_eur) VALUES ('A2', 1, 1, 4)")
+        _f.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
+        _f.Dispose()
+        main.lc.Close()
+    End Sub
+
+    Private Shared Sub Sql(ParamArray statements As String())
+        For Each s In statements
+            main.lc.ExecuteNonQuery(s)
+        Next
+    End Sub
+
+    ''' <summary>An order (Kennung, number) with positions "article|quantity".</summary>
+    Private Shared Sub Auftrag(kennung As Integer, nr As String, ParamArray positions As String())
+        Sql($"INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, LieferantenNr, KundenNr) VALUES ({100 + kennung}, {kennung}, '{nr}', '70001', '10001')")
+        For i = 0 To positions.Length - 1
+            Dim p = positions(i).Split("|"c)
+            Sql($"INSERT INTO FK_AuftragPos (LNr, LfdNr, AuftragsKennung, AuftragsNr, ArtikelNr, Artikel_Bezeichnung, Artikel_Einheit, Artikel_Menge) " &
+                $"VALUES ({kennung * 10 + i + 1}, {i + 1}, {kennung}, '{nr}', '{p(0)}', (SELECT Bezeichnung FROM FK_Artikel WHERE ArtikelNr = '{p(0)}'), 'Stk', {p(1)})")
+        Next
+    End Sub
+
+    ''' <summary>The module as its menu item shows it.</summary>
+    Private Function Modul(item As String) As Form
+        Ctl(Of MenuStrip)(_f, "MenuStrip").Items(item & "ToolStripMenuItem").PerformClick()
+        Application.DoEvents()
+        Return Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.OfType(Of Form).Single
+    End Function
+
+    ''' <summary>The customer order (Kennung 1) made by the conversion, as "article|quantity|net price" in order.</summary>
+    Private Shared Function Zielpositionen() As String()
+        Return main.lc.GetTable("SELECT ArtikelNr, Artikel_Menge, dftArtikelpreisNetto FROM FK_AuftragPos WHERE AuftragsKennung = 1 ORDER BY LfdNr").Rows.Cast(Of DataRow).
+            Select(Function(r) $"{r(0)}|{r(1)}|{r(2)}").ToArray
+    End Function
+
+    <Fact>
+    Public Sub OrderPositionsAreListed()
+        Auftrag(1, "AB-1", "A1|3", "A2|5")
+        Dim f As Form = Modul("Etikettmodul")
+        Ctl(Of ComboBox)(f, "cmbEtikettAuftragsart").SelectedIndex = 1
+        Ctl(Of TextBox)(f, "txtEtikettAuftragsNr").Text = "AB-1"
+        Ctl(Of Button)(f, "btnEtikettVorauswahl").PerformClick()
+        Assert.Equal({"A1 Schraube|3", "A2 Mutter|5"}, Ctl(Of ListBox)(f, "lbArtikel4Etikett").Items.Cast(Of DataRowView).Select(Function(r) r("Anzeige") & "|" & CDbl(r("Menge"))))
+    End Sub
+
+    <Fact>
+    Public Sub SupplierOrderBecomesTheCustomersOrder()
+        Auftrag(5, "B-1", "A1|3", "A2|5")
+        Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
+        Assert.Equal({"A1|3|2,5", "A2|5|4"}, Zielpositionen())
+        Dim ab As String = main.lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 1")
+        Assert.Equal({"10001", "B-1", ab}, {main.lc.GetValue("SELECT KundenNr FROM FK_Auftrag WHERE AuftragsKennung = 1"),
+                     main.lc.GetValue("SELECT szUserdefined1 FROM FK_Auftrag WHERE AuftragsKennung = 1"),
+                     main.lc.GetValue("SELECT szUserdefined1 FROM FK_Auftrag WHERE AuftragsKennung = 5")})
+    End Sub
+End Class
