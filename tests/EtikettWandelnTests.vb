@@ -38,6 +38,7 @@ Public Class EtikettWandelnTests
         Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
         _f.Dispose()
         main.lc.Close()
+        Directory.Delete(CompanyDb.DataDir, True)
     End Sub
 
     Private Shared Sub Sql(ParamArray statements As String())
@@ -52,7 +53,7 @@ Public Class EtikettWandelnTests
         For i = 0 To positions.Length - 1
             Dim p = positions(i).Split("|"c)
             Sql($"INSERT INTO FK_AuftragPos (LNr, LfdNr, AuftragsKennung, AuftragsNr, ArtikelNr, Artikel_Bezeichnung, Artikel_Einheit, Artikel_Menge) " &
-                $"VALUES ({kennung * 10 + i + 1}, {i + 1}, {kennung}, '{nr}', '{p(0)}', (SELECT Bezeichnung FROM FK_Artikel WHERE ArtikelNr = '{p(0)}'), 'Stk', {p(1)})")
+                $"VALUES ({kennung * 10 + i + 1}, {i + 1}, {kennung}, '{nr}', '{p(0)}', COALESCE((SELECT Bezeichnung FROM FK_Artikel WHERE ArtikelNr = '{p(0)}'), 'Frei'), 'Stk', {p(1)})")
         Next
     End Sub
 
@@ -88,5 +89,60 @@ Public Class EtikettWandelnTests
         Assert.Equal({"10001", "B-1", ab}, {main.lc.GetValue("SELECT KundenNr FROM FK_Auftrag WHERE AuftragsKennung = 1"),
                      main.lc.GetValue("SELECT szUserdefined1 FROM FK_Auftrag WHERE AuftragsKennung = 1"),
                      main.lc.GetValue("SELECT szUserdefined1 FROM FK_Auftrag WHERE AuftragsKennung = 5")})
+    End Sub
+
+    <Fact>
+    Public Sub BillOfMaterialsArticleBecomesItsParts()
+        main.selectedProfile.chkWandelnUnterartikelverwenden = True
+        Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, bStatus_stueckliste) VALUES (3, 'A3', 'Set', 1)",
+            "INSERT INTO FK_Stueckliste (ArtikelNr, UnterartikelNr, Menge) VALUES ('A3', 'A1', 2)",
+            "INSERT INTO FK_Stueckliste (ArtikelNr, UnterartikelNr, Menge) VALUES ('A3', 'A2', 1)")
+        Auftrag(5, "B-1", "A3|2")
+        Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
+        Assert.Equal({"A1|4|2,5", "A2|2|4"}, Zielpositionen())
+    End Sub
+
+    <Fact>
+    Public Sub ArticleFileSplitsWithDecimalQuantities()
+        Dim dir As String = Path.Combine(Path.GetTempPath, "wandeln-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "A3.csv"), {"Pos;Text;ArtikelNr;Menge;Lager;Lieferant", "1;;A1;1.5;1;70001", "2;;A2;0.5;Hauptlager;70001"})
+        main.selectedProfile.chkWandelnUnterartikelausDateiverwenden = True
+        main.selectedProfile.chkWandelnProjektOnly = False
+        main.selectedProfile.UnterartikelausDateiPfad = dir
+        Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung) VALUES (3, 'A3', 'Set')")
+        Auftrag(5, "B-1", "A3|2")
+        Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
+        Directory.Delete(dir, True)
+        Assert.Equal({"A1|3|2,5", "A2|1|4"}, Zielpositionen())
+    End Sub
+
+    <Fact>
+    Public Sub EBayFieldSplitsTheArticle()
+        main.selectedProfile.chkWandelnUnterartikelauseBayverwenden = True
+        Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, lTextID_ebay) VALUES (3, 'A3', 'Set', 5)",
+            "INSERT INTO FK_Text (lID, lKennung, szText) VALUES (5, 18, '||A1|1.5|1' || char(13, 10) || '||A2|2|1')")
+        Auftrag(5, "B-1", "A3|2")
+        Auftrag(5, "B-0", "A1|1")
+        Dim btn As Button = Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln")
+        btn.PerformClick()
+        Assert.Equal({"A1|3|2,5", "A2|4|4"}, Zielpositionen())
+        ' The next one, an order without eBay lines, is converted too.
+        btn.PerformClick()
+        Assert.NotEqual("", main.lc.GetValue("SELECT szUserdefined1 FROM FK_Auftrag WHERE AuftragsKennung = 5 AND AuftragsNr = 'B-0'"))
+    End Sub
+
+    <Fact>
+    Public Sub ArticleUnknownToLexwareBecomesAManualPosition()
+        Auftrag(5, "B-1", "A1|3", "X9|2")
+        ' A manual position makes its goods group, which the program asks to check.
+        Watch(Function(f)
+                  If f.Text <> "Info" Then Return False
+                  f.Controls.OfType(Of Button).Single.PerformClick()
+                  Return True
+              End Function)
+        Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
+        Assert.Equal({"A1|3|2,5", "X9|2|0"}, Zielpositionen())
+        Assert.Contains(Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem), Function(i) i.SubItems(3).Text.StartsWith("Artikel X9 im Lexware nicht vorhanden"))
     End Sub
 End Class
