@@ -1,8 +1,6 @@
-Imports System.IO.Compression
 Imports System.Xml.Linq
 Imports PdfSharp.Pdf
 Imports PdfSharp.Pdf.IO
-Imports Sap.Data.SQLAnywhere
 Imports ZalleNor
 
 ''' <summary>
@@ -20,35 +18,17 @@ Public Class EInvoiceTests
 
     Public Sub New()
         Directory.CreateDirectory(_dir)
-        ' FOP as the program calls it, "java -jar fop.jar -c fop.xconf" in the working directory: a jar that starts
-        ' Debian's FOP with its libraries, a plain configuration and an invoice template.
-        Using jar As ZipArchive = ZipFile.Open(Path.Combine(_dir, "fop.jar"), ZipArchiveMode.Create)
-            Using w As New StreamWriter(jar.CreateEntry("META-INF/MANIFEST.MF").Open)
-                w.Write("Manifest-Version: 1.0" & vbLf & "Main-Class: org.apache.fop.cli.Main" & vbLf & "Class-Path: ")
-                For Each name In {"fop", "commons-io", "commons-logging", "xmlgraphics-commons", "batik-all", "fontbox2"}
-                    w.Write(vbLf & "  /usr/share/java/" & name & ".jar")
-                Next
-                w.Write(vbLf & vbLf)
-            End Using
-        End Using
-        File.WriteAllText(Path.Combine(_dir, "fop.xconf"), "<fop version=""1.0""/>")
-        File.WriteAllText(Path.Combine(_dir, "rechnung.xsl"),
-            "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform"" xmlns:fo=""http://www.w3.org/1999/XSL/Format""><xsl:template match=""/"">" &
-            "<fo:root><fo:layout-master-set><fo:simple-page-master master-name=""A4"" page-height=""29.7cm"" page-width=""21cm"" margin=""2cm""><fo:region-body/></fo:simple-page-master></fo:layout-master-set>" &
-            "<fo:page-sequence master-reference=""A4""><fo:flow flow-name=""xsl-region-body""><fo:block>Rechnung <xsl:value-of select=""//AuftragsNr""/></fo:block></fo:flow></fo:page-sequence></fo:root>" &
-            "</xsl:template></xsl:stylesheet>")
-        Environment.CurrentDirectory = _dir
+        ' FOP as the program calls it, "java -jar fop.jar -c fop.xconf" in its folder, where the build puts both and the invoice template.
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         ' A PDF that FOP did not make is offered again: the answer is No, so the test fails instead of waiting.
         _watch = Watch(Function(f)
                            f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "No")?.PerformClick()
                            Return False
                        End Function)
 
-        ' The export writes to the application data folder with backslashes, which Mono maps to folders; java reads
-        ' the name as written, so a link of that name leads to the XML.
+        ' The export writes to the application data folder, here under the test's folder.
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(_dir, "config"))
         _tmp = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\tmp"
-        Process.Start("ln", "-s """ & _tmp.Replace("\", "/") & "/Rechnung-RE-4711.xml"" """ & _tmp & "\Rechnung-RE-4711.xml""").WaitForExit()
 
         main.lc = CompanyDb.Connect()
         main.selectedProfile = New Profile With {.Zugferd = True, .ZugferdExportversion = Profile.ZugferdExportversionen.allDE,
@@ -81,15 +61,6 @@ Public Class EInvoiceTests
         Directory.Delete(_dir, True)
     End Sub
 
-    Private Shared Sub Insert(table As String, ParamArray fieldsAndValues As Object())
-        Dim cb As New LexCommandBuilder
-        For i = 0 To fieldsAndValues.Length - 1 Step 2
-            Dim v As Object = fieldsAndValues(i + 1)
-            cb.AddParameter(fieldsAndValues(i), v, If(TypeOf v Is Date, SADbType.TimeStamp, If(TypeOf v Is Double, SADbType.Double, If(TypeOf v Is Integer, SADbType.Integer, SADbType.VarChar))))
-        Next
-        main.lc.ExecuteNonQuery(cb.InsertCommand(table))
-    End Sub
-
     ''' <summary>The files embedded in the PDF, by name.</summary>
     Private Shared Function Attachments(pdfFile As String) As Dictionary(Of String, Byte())
         Dim result As New Dictionary(Of String, Byte())
@@ -105,7 +76,7 @@ Public Class EInvoiceTests
     <Fact>
     Public Sub InvoicePdfCarriesTheEInvoice()
         Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")
-        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, Path.Combine(_dir, "rechnung.xsl"), False, pdfFile)
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, pdfFile)
 
         Assert.Equal(Path.Combine(_dir, "ZF_Rechnung-RE-4711.pdf"), pdfFile.Replace("\", "/"))
         Assert.False(File.Exists(Path.Combine(_dir, "Rechnung-RE-4711.pdf")))
@@ -134,7 +105,7 @@ Public Class EInvoiceTests
     Public Sub ProfileWithoutEInvoicesWritesNone()
         main.selectedProfile.Zugferd = False
         Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")
-        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, Path.Combine(_dir, "rechnung.xsl"), False, pdfFile)
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, pdfFile)
 
         Assert.Equal(Path.Combine(_dir, "Rechnung-RE-4711.pdf"), pdfFile)
         Assert.Empty(Attachments(pdfFile))

@@ -671,7 +671,7 @@ Public Class frmEtikett
             Try
                 AddLogEtikett("Druckvorlage erfolgreich erstellt " & xmlfile, , frmLog.LogIcons.Success)
                 myProcess.StartInfo.FileName = "java"
-                myProcess.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl """ & Vorlage & """ -xml """ & xmlfile & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf"""
+                myProcess.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & Vorlage & """ -xml """ & xmlfile & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf""").Replace("\", IO.Path.DirectorySeparatorChar)
                 myProcess.StartInfo.ErrorDialog = True
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                 myProcess.Start()
@@ -745,7 +745,7 @@ Public Class frmEtikett
                         AddLogEtikett("Druckvorlage erfolgreich erstellt " & xmlfile, , frmLog.LogIcons.Success)
 
                         myProcess.StartInfo.FileName = "java"
-                        myProcess.StartInfo.Arguments = "-jar fop.jar -c fop.xconf -xsl """ & selectedProfile.FOPEtikettenVorlage & """ -xml """ & xmlfile & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf"""
+                        myProcess.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & selectedProfile.FOPEtikettenVorlage & """ -xml """ & xmlfile & """ -pdf """ & selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf""").Replace("\", IO.Path.DirectorySeparatorChar)
                         myProcess.StartInfo.ErrorDialog = True
                         myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                         myProcess.Start()
