@@ -1,3 +1,4 @@
+Imports System.Xml.Linq
 Imports ZalleNor
 
 ''' <summary>
@@ -17,14 +18,21 @@ Public Class EtikettWandelnTests
     End Class
 
     Private ReadOnly _f As New CheckedMain
+    Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "etikett-" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly _cwd As String = Environment.CurrentDirectory
 
     Public Sub New()
         main.lc = CompanyDb.Connect()
-        main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .WandelnVonLieferantenNr = "70001", .WandelnZuKundenNr = "10001"}
+        main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .WandelnVonLieferantenNr = "70001", .WandelnZuKundenNr = "10001",
+                                                 .AuftragsExPDFDir = _dir, .Logverzeichnis = _dir}
+        ' FOP as the program starts it, in its folder with fop.jar, fop.xconf and the label template.
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Directory.CreateDirectory(_dir)
         main.lexV = 2021
         main.lic.License.LicenseType = "7"
-        main.label = New frmEtikett
-        main.wandeln = New frmWandeln
+        ' Fresh module forms, as at the start: a disposed default instance is made anew.
+        main.label.Dispose()
+        main.wandeln.Dispose()
         Sql("INSERT INTO FK_Lieferant (SheetNr, LieferantenNr, Matchcode) VALUES (1, '70001', 'Lieferant')",
             "INSERT INTO FK_Kunde (SheetNr, KundenNr, Matchcode, Konditionen_PreisgrpNr) VALUES (1, '10001', 'Kunde', 1)",
             "INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, Einheit, Vk_Preisfaktor) VALUES (1, 'A1', 'Schraube', 'Stk', 1)",
@@ -39,6 +47,8 @@ Public Class EtikettWandelnTests
         _f.Dispose()
         main.lc.Close()
         Directory.Delete(CompanyDb.DataDir, True)
+        Environment.CurrentDirectory = _cwd
+        Directory.Delete(_dir, True)
     End Sub
 
     Private Shared Sub Sql(ParamArray statements As String())
@@ -59,7 +69,7 @@ Public Class EtikettWandelnTests
 
     ''' <summary>The module as its menu item shows it.</summary>
     Private Function Modul(item As String) As Form
-        Ctl(Of MenuStrip)(_f, "MenuStrip").Items(item & "ToolStripMenuItem").PerformClick()
+        ClickMenu(_f, item & "ToolStripMenuItem")
         Application.DoEvents()
         Return Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.OfType(Of Form).Single
     End Function
@@ -78,6 +88,49 @@ Public Class EtikettWandelnTests
         Ctl(Of TextBox)(f, "txtEtikettAuftragsNr").Text = "AB-1"
         Ctl(Of Button)(f, "btnEtikettVorauswahl").PerformClick()
         Assert.Equal({"A1 Schraube|3", "A2 Mutter|5"}, Ctl(Of ListBox)(f, "lbArtikel4Etikett").Items.Cast(Of DataRowView).Select(Function(r) r("Anzeige") & "|" & CDbl(r("Menge"))))
+    End Sub
+
+    ''' <summary>Previews the picked row with layout 1 and returns the label's data (its PosNr) as rendered.</summary>
+    Private Function Etikett(f As Form) As XElement
+        Ctl(Of Button)(f, "btnetikettPreview1").PerformClick()
+        Assert.StartsWith("%PDF", File.ReadAllText(Directory.GetFiles(_dir, "Etikett-*.pdf").Single))
+        Return XDocument.Load(Directory.GetFiles(Path.Combine(_dir, "EtikettenXML"), "Etikett-*.xml").Single).Descendants("PosNr").Single
+    End Function
+
+    <Fact>
+    Public Sub ArticleLabelIsRenderedWithItsFields()
+        Sql("INSERT INTO FK_LagerBestand (lArtikelId, lLagerId, Bestand) VALUES (1, 1, 7)")
+        Dim f As Form = Modul("Etikettmodul")
+        Ctl(Of ListBox)(f, "lbArtikel4Etikett").SelectedIndex = 0
+        Ctl(Of TextBox)(f, "txtEtikett_ArtikelCharge").Text = "C-42"
+        Dim pos As XElement = Etikett(f)
+        Assert.Equal({"A1", "Schraube", "C-42", "7", "Stk"}, {"Artikel_NR", "Artikel_Text", "Pos_Charge", "Menge", "Einheit"}.Select(Function(n) pos.Element(n).Value))
+    End Sub
+
+    <Fact>
+    Public Sub PalletLabelOfADeliveryNoteWithTwoBatches()
+        main.selectedProfile.Specialcode = "1034"
+        ' Batch entries as the profile's default layout builds them: charge|date (yyMMdd).
+        IPluginLP.item.Chargenaufbau = {0, 1, 2, 3}
+        IPluginLP.item.Chargentrennzeichen = "|"
+        Dim edi As String = Path.Combine(_dir, "order.edi")
+        File.WriteAllText(edi, "UNA:+.? 'UNH+1+ORDERS:D:96A:UN'RFF+ON:PO-4711'NAD+DP+4012345000009::9'")
+        Auftrag(1, "AB-7", "A1|10")
+        Auftrag(2, "LS-7", "A1|10")
+        Sql("UPDATE FK_Auftrag SET VorgangNr = 7, Anschrift_Firma = 'Kunde AG', Anschrift_Land = 'Deutschland'",
+            "INSERT INTO FK_SerienNr (lID, szSerienNr) VALUES (1, 'C1|250101'), (2, 'C2|250102')",
+            "INSERT INTO FK_SerNrAuftPos (lID, lSerienNrID, lAuftragsPosID, szAuftragsNr, dftMenge) VALUES (1, 1, 21, 'LS-7', 4), (2, 2, 21, 'LS-7', 6)",
+            "INSERT INTO FK_AuftragNotizKontakt (lAuftragID, lKontaktID) VALUES (101, 1)",
+            "INSERT INTO FK_KontaktDokument (lKontaktID, lDokumentID) VALUES (1, 1)",
+            $"INSERT INTO FK_Dokument (lID, szDokumentDateiPfad) VALUES (1, '{edi}')")
+        Dim f As Form = Modul("Etikettmodul")
+        Ctl(Of ComboBox)(f, "cmbEtikettAuftragsart").SelectedIndex = 2
+        Ctl(Of TextBox)(f, "txtEtikettAuftragsNr").Text = "LS-7"
+        Ctl(Of Button)(f, "btnEtikettVorauswahl").PerformClick()
+        Ctl(Of ListBox)(f, "lbArtikel4Etikett").SelectedIndex = 1
+        Dim pos As XElement = Etikett(f)
+        Assert.Equal({"PO-4711", "4012345000009", "2"}, {"AuftragsNr", "AFF1", "AFF2"}.Select(Function(n) pos.Parent.Parent.Element(n).Value))
+        Assert.Equal({"A1 - Schraube", "C2", "02.01.2025", "2"}, {"Artikel_Kurzbez", "Artikel_Charge", "Pos_MHD", "AFF6"}.Select(Function(n) pos.Element(n).Value))
     End Sub
 
     <Fact>
