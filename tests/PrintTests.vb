@@ -1,0 +1,71 @@
+Imports PdfSharp.Pdf.IO
+Imports ZalleNor
+
+''' <summary>
+''' Printing as the program prints (frmMain.SendToPrinter through System.Drawing to CUPS), to the printer stand-in:
+''' the cups-pdf queue "PDF" that stubs/printer.sh adds, which writes each job as a PDF into ~/PDF of the user.
+''' </summary>
+Public Class PrintTests
+    Implements IDisposable
+
+    ''' <summary>The main window as it stands after the check: shown, its Load (the start with the check) left out.</summary>
+    Private Class CheckedMain
+        Inherits frmMain
+        Protected Overrides Sub OnLoad(e As EventArgs)
+        End Sub
+        Protected Overrides Sub OnShown(e As EventArgs)
+        End Sub
+    End Class
+
+    Private ReadOnly _f As New CheckedMain
+    Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "print-" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly _cwd As String = Environment.CurrentDirectory
+
+    Public Sub New()
+        Directory.CreateDirectory(_dir)
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        main.lc = CompanyDb.Connect()
+        main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .Etikettendrucker = "PDF", .AuftragsExPDFDir = _dir, .Logverzeichnis = _dir}
+        main.lexV = 2021
+        main.lic.License.LicenseType = "7"
+        main.label = New frmEtikett
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, Einheit) VALUES (1, 'A1', 'Schraube', 'Stk')")
+        _f.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
+        _f.Dispose()
+        main.lc.Close()
+        Environment.CurrentDirectory = _cwd
+        Directory.Delete(_dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub LabelReachesThePrinterAsPdf()
+        Dim home As String = File.ReadAllLines("/etc/passwd").First(Function(l) l.StartsWith(Environment.UserName & ":")).Split(":"c)(5)
+        Dim cupsPdf As New DirectoryInfo(Path.Combine(home, "PDF"))
+        Dim before As Date = Date.Now
+        Ctl(Of MenuStrip)(_f, "MenuStrip").Items("EtikettmodulToolStripMenuItem").PerformClick()
+        Application.DoEvents()
+        Ctl(Of ListBox)(main.label, "lbArtikel4Etikett").SelectedIndex = 0
+        Ctl(Of NumericUpDown)(main.label, "NumericUpDownEtikett").Value = 2
+        Ctl(Of Button)(main.label, "btnEtikettmodul_erstellen1").PerformClick()
+
+        ' cups-pdf writes the job's PDF there: it is done when its length stays.
+        Dim printed As FileInfo = Nothing, length As Long = 0
+        For i = 1 To 100
+            Threading.Thread.Sleep(300)
+            Application.DoEvents()
+            cupsPdf.Refresh()
+            printed = If(cupsPdf.Exists, cupsPdf.GetFiles("*.pdf").FirstOrDefault(Function(p) p.LastWriteTime >= before.AddSeconds(-1)), Nothing)
+            If printed IsNot Nothing AndAlso printed.Length > 0 AndAlso printed.Length = length Then Exit For
+            length = If(printed?.Length, 0)
+        Next
+        Assert.NotNull(printed)
+        ' Two labels of the one article: two pages through FOP, the stand-in viewer and CUPS.
+        Using pdf = PdfReader.Open(printed.FullName, PdfDocumentOpenMode.Import)
+            Assert.Equal(2, pdf.PageCount)
+        End Using
+    End Sub
+End Class
