@@ -1,6 +1,6 @@
 <?xml version="1.0" encoding="UTF-8"?>
 <!-- Day-end list of a carrier (frmVersand's Versandabschluss, VersandabschlussXML): date, parcel count, one line per
-     parcel. The other carriers' lists import this one with their name. -->
+     parcel (none when the list is empty). The other carriers' lists import this one with their name. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform" xmlns:fo="http://www.w3.org/1999/XSL/Format">
   <xsl:variable name="Paketdienst">DHL</xsl:variable>
   <xsl:template match="/VersandabschlussXML/Versandliste">
@@ -14,10 +14,11 @@
         <fo:flow flow-name="xsl-region-body">
           <fo:block font-size="14pt" font-weight="bold">Versandabschluss <xsl:value-of select="$Paketdienst"/></fo:block>
           <fo:block space-after="5mm"><xsl:value-of select="Datum"/>, Pakete: <xsl:value-of select="Parcelcount"/></fo:block>
+          <xsl:if test="Parcellist/Parcel">
           <fo:table table-layout="fixed" width="100%">
             <fo:table-column column-width="10mm"/>
-            <fo:table-column column-width="25mm"/>
-            <fo:table-column column-width="35mm"/>
+            <fo:table-column column-width="22mm"/>
+            <fo:table-column column-width="42mm"/>
             <fo:table-column column-width="proportional-column-width(1)"/>
             <fo:table-column column-width="25mm"/>
             <fo:table-header font-weight="bold">
@@ -41,6 +42,7 @@
               </xsl:for-each>
             </fo:table-body>
           </fo:table>
+          </xsl:if>
         </fo:flow>
       </fo:page-sequence>
     </fo:root>
