@@ -8,7 +8,10 @@ Imports ZalleNor
 Public Class PrintTests
     Implements IDisposable
 
-    ''' <summary>The main window as it stands after the check: shown, its Load (the start with the check) left out.</summary>
+    ''' <summary>
+    ''' The main window as it stands after the check: shown, so that the label module lists its articles and order types
+    ''' when it is first shown, with its Load (the start with the check) left out.
+    ''' </summary>
     Private Class CheckedMain
         Inherits frmMain
         Protected Overrides Sub OnLoad(e As EventArgs)
@@ -28,8 +31,9 @@ Public Class PrintTests
         main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .Etikettendrucker = "PDF", .AuftragsExPDFDir = _dir, .Logverzeichnis = _dir}
         main.lexV = 2021
         main.lic.License.LicenseType = "7"
-        main.label = New frmEtikett
-        main.lc.ExecuteNonQuery("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, Einheit) VALUES (1, 'A1', 'Schraube', 'Stk')")
+        Insert("FK_Artikel", "SheetNr", 1, "ArtikelNr", "A1", "Bezeichnung", "Schraube", "Einheit", "Stk")
+        ' A label module as a new start has it: another test's one was first shown in a hidden window.
+        main.label.Dispose()
         _f.Show()
     End Sub
 
@@ -46,13 +50,14 @@ Public Class PrintTests
         Dim home As String = File.ReadAllLines("/etc/passwd").First(Function(l) l.StartsWith(Environment.UserName & ":")).Split(":"c)(5)
         Dim cupsPdf As New DirectoryInfo(Path.Combine(home, "PDF"))
         Dim before As Date = Date.Now
-        Ctl(Of MenuStrip)(_f, "MenuStrip").Items("EtikettmodulToolStripMenuItem").PerformClick()
-        Application.DoEvents()
+        ClickMenu(_f, "EtikettmodulToolStripMenuItem")
+        Ctl(Of TextBox)(main.label, "txtEtikettArtikelNrVorauswahl").Text = "A1"
         Ctl(Of ListBox)(main.label, "lbArtikel4Etikett").SelectedIndex = 0
         Ctl(Of NumericUpDown)(main.label, "NumericUpDownEtikett").Value = 2
-        Ctl(Of Button)(main.label, "btnEtikettmodul_erstellen1").PerformClick()
+        Press(main.label, "btnEtikettmodul_erstellen1")
 
-        ' cups-pdf writes the job's PDF there: it is done when its length stays.
+        ' cups-pdf writes the job's PDF there: it is done when its length stays. The messages are pumped meanwhile
+        ' (the module's progress worker reports its end through them).
         Dim printed As FileInfo = Nothing, length As Long = 0
         For i = 1 To 100
             Threading.Thread.Sleep(300)
