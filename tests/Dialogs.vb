@@ -37,3 +37,15 @@ Friend Module Dialogs
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl(Of Button)(f, button), {EventArgs.Empty})
     End Sub
 End Module
+
+''' <summary>
+''' The main window as it stands after the check: shown, so that a module shown in it is visible (the label module lists
+''' its articles and order types when it is first shown), with its Load (the start with the check) left out.
+''' </summary>
+Friend Class CheckedMain
+    Inherits ZalleNor.frmMain
+    Protected Overrides Sub OnLoad(e As EventArgs)
+    End Sub
+    Protected Overrides Sub OnShown(e As EventArgs)
+    End Sub
+End Class

@@ -8,15 +8,6 @@ Imports ZalleNor
 Public Class EtikettWandelnTests
     Implements IDisposable
 
-    ''' <summary>The main window as it stands after the check: shown, its Load (the start with the check) left out.</summary>
-    Private Class CheckedMain
-        Inherits frmMain
-        Protected Overrides Sub OnLoad(e As EventArgs)
-        End Sub
-        Protected Overrides Sub OnShown(e As EventArgs)
-        End Sub
-    End Class
-
     Private ReadOnly _f As New CheckedMain
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "etikett-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly _cwd As String = Environment.CurrentDirectory

@@ -8,18 +8,6 @@ Imports ZalleNor
 Public Class PrintTests
     Implements IDisposable
 
-    ''' <summary>
-    ''' The main window as it stands after the check: shown, so that the label module lists its articles and order types
-    ''' when it is first shown, with its Load (the start with the check) left out.
-    ''' </summary>
-    Private Class CheckedMain
-        Inherits frmMain
-        Protected Overrides Sub OnLoad(e As EventArgs)
-        End Sub
-        Protected Overrides Sub OnShown(e As EventArgs)
-        End Sub
-    End Class
-
     Private ReadOnly _f As New CheckedMain
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "print-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly _cwd As String = Environment.CurrentDirectory
