@@ -3,6 +3,8 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all LANG=de_DE.UTF-8
+# HKLM (the tests' Lexware installations) in a folder of this run: Mono reads the variable once, at its first registry use.
+export MONO_REGISTRY_PATH="$(mktemp -d)"
 dotnet build ZalleNor.sln -nologo -v q
 runner="$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: *//')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 log="$(mktemp)"
