@@ -10,7 +10,7 @@ Public Class PackTests
     Implements IDisposable
 
     Private ReadOnly _order As New ModuleFormTests
-    Private ReadOnly _f As New BehindTheCheck
+    Private ReadOnly _f As New CheckedMain
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "pack-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly _config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
     Private ReadOnly _cwd As String = Environment.CurrentDirectory
@@ -22,7 +22,6 @@ Public Class PackTests
         main.selectedProfile.Logverzeichnis = Path.Combine(_dir, "log")
         main.selectedProfile.AuftragsExPDFDir = _dir
         main.rw.Save("profil", Path.Combine(_dir, "profil.lpp"))
-        main.rw.Save("modul", "Pack")
         ' FOP as the program starts it, in its folder (fop.jar, fop.xconf and the templates are built there).
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         main.pack.Dispose()
