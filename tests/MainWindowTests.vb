@@ -19,7 +19,7 @@ Public Class MainWindowTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ' The module forms are globals: they leave the window before it goes.
-        If Not _f.IsDisposed Then Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
+        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
         _f.Dispose()
         main.lc.Close()
     End Sub
@@ -86,22 +86,26 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
-    ''' frmMain's closing keeps the window for the next start, which reads it from a new My.Settings. The window is
-    ''' closed unshown: its Load (the start with the licence check) does not run.
+    ''' Beenden ends the program through Application.Exit: the closing main window and Pack module keep their sizes for
+    ''' the next start, which reads them from a new My.Settings.
     ''' </summary>
     <Fact>
     Public Sub SettingsSavedAtClosingComeBackAtTheNextStart()
         Dim file As String = Path.GetTempFileName()
         main.rw.Save("profil", file) ' where the closing saves the profile
-        Dim handle As IntPtr = _f.Handle ' a window to close
-        _f.Size = New Size(900, 650)
-        Ctl(Of SplitContainer)(_f, "SplitContainer1").SplitterDistance = 300
-        _f.Close()
+        Dim w As Integer = New Random().Next(760, 830) ' not what a run before saved
+        Dim f As New CheckedMain With {.Size = New Size(w, 650)}
+        f.Show()
+        ClickMenu(f, "PackmodulToolStripMenuItem")
+        Ctl(Of SplitContainer)(f, "SplitContainer1").SplitterDistance = w - 460
+        Ctl(Of SplitContainer)(main.pack, "SplitContainer1").SplitterDistance = w - 700
+        ClickMenu(f, "BeendenToolStripMenuItem")
+        Application.DoEvents() ' takes Application.Exit's quit message, which would end later tests' dialogs
         IO.File.Delete(file)
         Dim settings As Type = GetType(frmMain).Assembly.GetType("ZalleNor.My.MySettings")
         CType(settings.GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase).Save() ' as at the program's end
         Dim nextStart = CType(Activator.CreateInstance(settings), Configuration.ApplicationSettingsBase)
-        Assert.Equal({New Size(900, 650), 300}, {nextStart("Size"), nextStart("SplitterdistanceMain")})
+        Assert.Equal({New Size(w, 650), w - 460, w - 700}, {nextStart("Size"), nextStart("SplitterdistanceMain"), nextStart("SplitterdistancePackVerti")})
     End Sub
 
     <Fact>
@@ -169,8 +173,6 @@ Public Class MainWindowTests
             Xdo("search --onlyvisible --name ^OK$ mousemove --window %1 5 5 click 1")
             Assert.True(p.WaitForExit(30000), "ZalleNor did not end after the refusal")
             Assert.Equal(0, p.ExitCode)
-            ' Ending through Application.Exit, as Beenden does, the window's closing kept its size in user.config.
-            Assert.Matches("name=""Size"".*\s*<value>\d+, \d+<", IO.File.ReadAllText(Directory.GetFiles(home & "/.local/share", "user.config", SearchOption.AllDirectories).Single))
         Finally
             If Not p.HasExited Then p.Kill()
             server.Stop()
