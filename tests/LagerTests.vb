@@ -8,14 +8,7 @@ Imports ZalleNor
 Public Class LagerTests
     Implements IDisposable
 
-    ''' <summary>The main window as it stands after its Load, the licence check.</summary>
-    Private Class BehindTheCheck
-        Inherits frmMain
-        Protected Overrides Sub OnLoad(e As EventArgs)
-        End Sub
-    End Class
-
-    Private ReadOnly _f As New BehindTheCheck
+    Private ReadOnly _f As New CheckedMain
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "lager-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
