@@ -6,5 +6,5 @@
 set -euo pipefail
 name="${1:-PDF}"
 pgrep -x cupsd >/dev/null || cupsd
-for _ in $(seq 50); do [ -S /run/cups/cups.sock ] && break; sleep 0.2; done
+for _ in $(seq 50); do [ "$(lpstat -r 2>/dev/null)" = "scheduler is running" ] && break; sleep 0.2; done
 lpadmin -p "$name" -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd -E
