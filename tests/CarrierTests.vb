@@ -37,9 +37,7 @@ Public Class CarrierTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
-        _f.Dispose()
-        main.lc.Close()
+        CloseMain(_f)
         Directory.Delete(_dir, True)
     End Sub
 

@@ -40,4 +40,15 @@ Friend Module CompanyDb
         Next
         main.lc.ExecuteNonQuery(cb.InsertCommand(table))
     End Sub
+
+    ''' <summary>
+    ''' The globals as the start sets them after the licence check: main.lc connected to a new stand-in company (F1),
+    ''' the profile, Lexware 2021 and the licence type.
+    ''' </summary>
+    Friend Sub AfterTheCheck(profile As Profile)
+        main.lc = Connect()
+        main.selectedProfile = profile
+        main.lexV = 2021
+        main.lic.License.LicenseType = "7"
+    End Sub
 End Module

@@ -36,6 +36,13 @@ Friend Module Dialogs
     Friend Sub Press(f As Form, button As String)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl(Of Button)(f, button), {EventArgs.Empty})
     End Sub
+
+    ''' <summary>Ends a test of the main window: the module forms are globals and leave it before it goes; then the company closes.</summary>
+    Friend Sub CloseMain(f As ZalleNor.frmMain)
+        Ctl(Of SplitContainer)(f, "SplitContainer1").Panel1.Controls.Clear()
+        f.Dispose()
+        ZalleNor.main.lc.Close()
+    End Sub
 End Module
 
 ''' <summary>

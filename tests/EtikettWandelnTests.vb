@@ -13,14 +13,11 @@ Public Class EtikettWandelnTests
     Private ReadOnly _cwd As String = Environment.CurrentDirectory
 
     Public Sub New()
-        main.lc = CompanyDb.Connect()
-        main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .WandelnVonLieferantenNr = "70001", .WandelnZuKundenNr = "10001",
-                                                 .AuftragsExPDFDir = _dir, .Logverzeichnis = _dir}
+        AfterTheCheck(New Profile With {.LexwareDatabase = "F1", .WandelnVonLieferantenNr = "70001", .WandelnZuKundenNr = "10001",
+                                        .AuftragsExPDFDir = _dir, .Logverzeichnis = _dir})
         ' FOP as the program starts it, in its folder with fop.jar, fop.xconf and the label template.
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         Directory.CreateDirectory(_dir)
-        main.lexV = 2021
-        main.lic.License.LicenseType = "7"
         ' Fresh module forms, as at the start: a disposed default instance is made anew.
         main.label.Dispose()
         main.wandeln.Dispose()
@@ -34,9 +31,7 @@ Public Class EtikettWandelnTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
-        _f.Dispose()
-        main.lc.Close()
+        CloseMain(_f)
         Directory.Delete(CompanyDb.DataDir, True)
         Environment.CurrentDirectory = _cwd
         Directory.Delete(_dir, True)

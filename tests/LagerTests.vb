@@ -12,10 +12,7 @@ Public Class LagerTests
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath, "lager-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
-        main.lc = CompanyDb.Connect()
-        main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .Logverzeichnis = _dir, .LagerBuchungsartSpeichern = True}
-        main.lexV = 2021
-        main.lic.License.LicenseType = "7"
+        AfterTheCheck(New Profile With {.LexwareDatabase = "F1", .Logverzeichnis = _dir, .LagerBuchungsartSpeichern = True})
         ' The window saves the profile to "profil" when it closes and shows the module saved under "modul" when it opens.
         main.rw.Save("profil", Path.Combine(_dir, "profil.lpp"))
         main.rw.Save("modul", "Lager")
@@ -28,9 +25,7 @@ Public Class LagerTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Ctl(Of RadioButton)(main.lager, "rbLagerEinzelbuchung").Checked = True
         main.lager.Hide()
-        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
-        _f.Dispose()
-        main.lc.Close()
+        CloseMain(_f)
         If Directory.Exists(_dir) Then Directory.Delete(_dir, True)
     End Sub
 

@@ -11,17 +11,11 @@ Public Class MainWindowTests
     Private ReadOnly _f As New frmMain
 
     Public Sub New()
-        main.lc = CompanyDb.Connect()
-        main.selectedProfile = New Profile With {.LexwareDatabase = "F1"}
-        main.lexV = 2021
-        main.lic.License.LicenseType = "7"
+        AfterTheCheck(New Profile With {.LexwareDatabase = "F1"})
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' The module forms are globals: they leave the window before it goes.
-        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
-        _f.Dispose()
-        main.lc.Close()
+        CloseMain(_f)
     End Sub
 
     Private Sub Click(item As String)

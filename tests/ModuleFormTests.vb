@@ -10,10 +10,7 @@ Public Class ModuleFormTests
     Private ReadOnly _f As New frmMain
 
     Public Sub New()
-        main.lc = CompanyDb.Connect()
-        main.selectedProfile = New Profile With {.LexwareDatabase = "F1"}
-        main.lexV = 2021
-        main.lic.License.LicenseType = "7"
+        AfterTheCheck(New Profile With {.LexwareDatabase = "F1"})
         ' An order confirmation 1001 with A1 ×2 and A2 ×3, both in stock in warehouse 1.
         Insert("FK_Kunde", "KundenNr", "10001", "Anschrift_Firma", "Kunde AG")
         For Each a In {Tuple.Create(1, "A1", 2.0), Tuple.Create(2, "A2", 3.0)}
@@ -26,9 +23,7 @@ Public Class ModuleFormTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
-        _f.Dispose()
-        main.lc.Close()
+        CloseMain(_f)
     End Sub
 
     Private Function Scan(text As String) As DataGridView

@@ -15,10 +15,7 @@ Public Class PrintTests
     Public Sub New()
         Directory.CreateDirectory(_dir)
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
-        main.lc = CompanyDb.Connect()
-        main.selectedProfile = New Profile With {.LexwareDatabase = "F1", .Etikettendrucker = "PDF", .AuftragsExPDFDir = _dir, .Logverzeichnis = _dir}
-        main.lexV = 2021
-        main.lic.License.LicenseType = "7"
+        AfterTheCheck(New Profile With {.LexwareDatabase = "F1", .Etikettendrucker = "PDF", .AuftragsExPDFDir = _dir, .Logverzeichnis = _dir})
         Insert("FK_Artikel", "SheetNr", 1, "ArtikelNr", "A1", "Bezeichnung", "Schraube", "Einheit", "Stk")
         ' A label module as a new start has it: another test's one was first shown in a hidden window.
         main.label.Dispose()
@@ -26,9 +23,7 @@ Public Class PrintTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Ctl(Of SplitContainer)(_f, "SplitContainer1").Panel1.Controls.Clear()
-        _f.Dispose()
-        main.lc.Close()
+        CloseMain(_f)
         Environment.CurrentDirectory = _cwd
         Directory.Delete(_dir, True)
     End Sub

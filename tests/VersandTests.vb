@@ -28,10 +28,7 @@ Public Class VersandTests
         ' FOP and the templates are in the program's folder, where the build puts them (here the tests' folder).
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         _p.Logverzeichnis = _dir
-        main.selectedProfile = _p
-        main.lc = CompanyDb.Connect()
-        main.lexV = 2021
-        main.lic.License.LicenseType = "7"
+        AfterTheCheck(_p)
         Insert("FK_Artikel", "SheetNr", 1, "ArtikelNr", "A-1", "Bezeichnung", "Schraube")
         For i = 1 To 2
             Insert("FK_Kunde", "KundenNr", "1000" & i, "Anschrift_Firma", "Kunde " & i, "Anschrift_Email", "kunde" & i & "@example.org")
