@@ -43,9 +43,10 @@ Friend Module CompanyDb
 
     ''' <summary>
     ''' The globals as the start sets them after the licence check: main.lc connected to a new stand-in company (F1),
-    ''' the profile, Lexware 2021 and the licence type.
+    ''' the profile, Lexware 2021 and the licence type; and the profiles folder, which frmMain's Load makes.
     ''' </summary>
     Friend Sub AfterTheCheck(profile As Profile)
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "/TormeLio/ZalleNor/Profiles")
         main.lc = Connect()
         main.selectedProfile = profile
         main.lexV = 2021

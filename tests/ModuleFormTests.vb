@@ -45,8 +45,8 @@ Public Class ModuleFormTests
 
     <Fact>
     Public Sub MoreScannedThanOrderedShowsTheScannedQuantityInRed()
-        Dim row = Scan("1001" & vbCrLf & "A1,5" & vbCrLf & "A2,3").Rows(0)
-        Assert.Equal({"A1", "5", "2"}, {row.Cells("Artikel").Value, row.Cells("Menge ist").Value, row.Cells("Menge soll").Value}.Select(Function(v) CStr(v)))
+        Dim row = Scan("1001" & vbCrLf & "A1,3" & vbCrLf & "A2,3").Rows(0)
+        Assert.Equal({"A1", "3", "2"}, {row.Cells("Artikel").Value, row.Cells("Menge ist").Value, row.Cells("Menge soll").Value}.Select(Function(v) CStr(v)))
         Assert.Equal(2, CInt(row.Cells("Status").Tag))
     End Sub
 

@@ -393,24 +393,20 @@ Partial Public Class frmPack
                         Exit For
                     Else
 
-                        ' Without this, an item placed completely by the distribution would be
-                        ' compared as quantity 0 and marked short.
-                        If it.qty = 0 Then it.qty = vpeQty  'Restmengenmerker übernehmen
-
                         ' The row is OK when the quantity lies between Soll*(1 - neg/100) and
                         ' Soll*(1 + pos/100). Example: Soll 100, pos 5, neg 10 gives OK for 90 to
                         ' 105, Tag 2 for 106 and Tag 1 for 89.
-                        If dgv.Rows(idx).Cells(Sollspalte).Value + (dgv.Rows(idx).Cells(Sollspalte).Value * (selectedProfile.erlaubte_Abweichung_pos / 100)) >= it.qty And dgv.Rows(idx).Cells(Sollspalte).Value - (dgv.Rows(idx).Cells("Menge Soll").Value * (selectedProfile.erlaubte_Abweichung_neg / 100)) <= it.qty Then
+                        If dgv.Rows(idx).Cells(Sollspalte).Value + (dgv.Rows(idx).Cells(Sollspalte).Value * (selectedProfile.erlaubte_Abweichung_pos / 100)) >= dgv.Rows(idx).Cells("Menge ist").Value And dgv.Rows(idx).Cells(Sollspalte).Value - (dgv.Rows(idx).Cells("Menge Soll").Value * (selectedProfile.erlaubte_Abweichung_neg / 100)) <= dgv.Rows(idx).Cells("Menge ist").Value Then
                             dgv.Rows(idx).Cells("Status").Value = frmMain.imgIcons.Images(0)
                             dgv.Rows(idx).Cells("Status").Tag = 0
                             gefunden = True
                             Exit For
-                        ElseIf dgv.Rows(idx).Cells(Sollspalte).Value + (dgv.Rows(idx).Cells(Sollspalte).Value * (selectedProfile.erlaubte_Abweichung_pos / 100)) < it.qty Then
+                        ElseIf dgv.Rows(idx).Cells(Sollspalte).Value + (dgv.Rows(idx).Cells(Sollspalte).Value * (selectedProfile.erlaubte_Abweichung_pos / 100)) < dgv.Rows(idx).Cells("Menge ist").Value Then
                             dgv.Rows(idx).Cells("Status").Value = frmMain.imgIcons.Images(2)
                             dgv.Rows(idx).Cells("Status").Tag = 2
                             gefunden = True
                             Exit For
-                        ElseIf dgv.Rows(idx).Cells(Sollspalte).Value - (dgv.Rows(idx).Cells(Sollspalte).Value * (selectedProfile.erlaubte_Abweichung_neg / 100)) > it.qty Then
+                        ElseIf dgv.Rows(idx).Cells(Sollspalte).Value - (dgv.Rows(idx).Cells(Sollspalte).Value * (selectedProfile.erlaubte_Abweichung_neg / 100)) > dgv.Rows(idx).Cells("Menge ist").Value Then
                             dgv.Rows(idx).Cells("Status").Value = frmMain.imgIcons.Images(1)
                             dgv.Rows(idx).Cells("Status").Tag = 1
                             gefunden = True
