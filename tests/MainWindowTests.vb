@@ -73,6 +73,8 @@ Public Class MainWindowTests
                   Return False
               End Function)
         Click("NeuesProfilToolStripMenuItem")
+        Dim checkedItems = CType(Ctl(Of MenuStrip)(_f, "MenuStrip").Items("ProfileToolStripMenuItem"), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripMenuItem).Where(Function(i) i.Checked)
+        Assert.Equal({name}, checkedItems.Select(Function(i) i.Text))
         IO.File.Delete(profiles & "/" & name & ".lpp")
         main.rw.Save("profil", before) ' later tests' dialogs save to it
         Assert.Equal({name, "F2"}, {main.selectedProfile.Profilname, main.selectedProfile.LexwareDatabase})

@@ -145,6 +145,8 @@ Public Class VersandTests
             Threading.Thread.Sleep(100)
         Next
         Assert.Equal({"DPD 09981 ", "DPD 09982 "}, Column("SELECT szUserdefined1 FROM FK_Auftrag WHERE bStatus_frankiert = 1 ORDER BY SheetNr"))
+        ' The watcher's thread writes its messages to the one log pane.
+        Assert.Contains(Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem), Function(i) i.SubItems(3).Text.StartsWith("Auftrag wurde gedruckt , Sendungsnummer: 09982"))
     End Sub
 
     <Fact>

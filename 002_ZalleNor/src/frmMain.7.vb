@@ -322,8 +322,8 @@ Partial Public Class frmMain
             profilitem.Text = Path.GetFileName(Datei.Replace(".lpp", ""))
             profilitem.Tag = Datei
 
-            ' This is an exact, case-sensitive comparison with the stored full path.
-            If Datei = rw.Read("profil") Then
+            ' A case-sensitive comparison with the stored full path, whatever its separators ("\" stored, "/" from Mono).
+            If Datei.Replace("\", "/") = rw.Read("profil").Replace("\", "/") Then
                 profilitem.Checked = True
             End If
 

@@ -47,12 +47,9 @@ Public Module main
     Public rw As New LorviLia.RegistryWorker("TormeLio\ZalleNor")
     Public lic As New LorviLia.Licenser
 
-    ' Die Modulformulare sind die Standardinstanzen der Formulare: so erreicht jeder Name das Formular, das der Benutzer sieht.
-    Public ReadOnly Property log As frmLog
-        Get
-            Return frmLog
-        End Get
-    End Property
+    ' Das Protokoll ist ein Formular für alle Threads (auch der FileSystemWatcher des Versands schreibt hinein).
+    Public log As New frmLog
+    ' Die übrigen Modulformulare sind die Standardinstanzen der Formulare: so erreicht jeder Name das Formular, das der Benutzer sieht.
     Public ReadOnly Property pack As frmPack
         Get
             Return frmPack
