@@ -55,5 +55,11 @@ Public Class PrintTests
         Using pdf = PdfReader.Open(printed.FullName, PdfDocumentOpenMode.Import)
             Assert.Equal(2, pdf.PageCount)
         End Using
+        ' Not blank: its first page, rendered by pdftoppm at a low resolution, holds dark pixels.
+        Dim png As String = Path.Combine(_dir, "printed")
+        Process.Start(New ProcessStartInfo("pdftoppm", "-r 20 -f 1 -singlefile -png """ & printed.FullName & """ """ & png & """") With {.UseShellExecute = False}).WaitForExit()
+        Using page As New Bitmap(png & ".png")
+            Assert.True(Enumerable.Range(0, page.Width * page.Height).Any(Function(i) page.GetPixel(i Mod page.Width, i \ page.Width).GetBrightness < 0.5))
+        End Using
     End Sub
 End Class
