@@ -3,7 +3,7 @@ Imports ZalleNor
 ''' <summary>
 ''' The Lager module's bookings behind the licence check, as the Lagermodul item shows main.lager. frmMain's Load is
 ''' the licence check, so the window is shown as after it (the module's buttons click only on a shown window). Warehouses
-''' 1 and 2; articles A1 without batches and B1 with batches.
+''' 1, 2 and 3; articles A1 without batches and B1 with batches.
 ''' </summary>
 Public Class LagerTests
     Implements IDisposable
@@ -16,7 +16,7 @@ Public Class LagerTests
         ' The window saves the profile to "profil" when it closes and shows the module saved under "modul" when it opens.
         main.rw.Save("profil", Path.Combine(_dir, "profil.lpp"))
         main.rw.Save("modul", "Lager")
-        main.lc.ExecuteNonQuery("INSERT INTO FK_Lager (lId, Name) VALUES (2, 'Außenlager')")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Lager (lId, Name) VALUES (2, 'Außenlager'), (3, 'Lager 3')")
         main.lc.ExecuteNonQuery("INSERT INTO FK_Artikel (ArtikelNr, SheetNr, bStatus_lager, fSerienChargenNr) VALUES ('A1', 1, 1, 0), ('B1', 2, 1, 1)")
         _f.Show()
         Click("LagermodulToolStripMenuItem")
@@ -80,27 +80,41 @@ Public Class LagerTests
 
     <Fact>
     Public Sub AusbuchungBooksOutBatchByBatchAndRefusesTooMuch()
-        Seed("(1, 1, 5), (2, 1, 7)", "(1, 2, 1, 'CH1', 3, 3, 1), (2, 2, 1, 'CH2', 4, 4, 1)")
+        Seed("(1, 1, 5), (2, 1, 11)", "(1, 2, 1, 'CH1', 3, 3, 1), (2, 2, 1, 'CH2', 4, 4, 1), (3, 2, 1, 'L5#251201', 4, 4, 1)")
+        ' A batch named as the Pack module names it, scanned without its date: the scanner's Enter books out.
+        Ctl(Of RadioButton)(main.lager, "rbAusbuchen").Checked = True
+        Ctl(Of TextBox)(main.lager, "txtumbArtikel").Text = "B1"
+        Ctl(Of TextBox)(main.lager, "txtumbMenge").Text = "3"
+        Ctl(Of TextBox)(main.lager, "txtumbLagerVon").Text = "L5" & vbNewLine
         Book("rbAusbuchen", "btnAusbuchen", "A1", "2")
         Book("rbAusbuchen", "btnAusbuchen", "B1", "5", von:="CH%")
         Book("rbAusbuchen", "btnAusbuchen", "B1", "3", von:="CH%")
         Book("rbAusbuchen", "btnAusbuchen", "A1", "4")
-        Assert.Equal({"1|1|3", "2|1|2"}, Stock())
-        Assert.Equal({"2|1|CH1|0", "2|1|CH2|2"}, Batches())
-        Assert.Equal({"A1|1|-2|", "B1|1|-3|CH1", "B1|1|-2|CH2"}, Journal())
+        Assert.Equal({"1|1|3", "2|1|3"}, Stock())
+        Assert.Equal({"2|1|CH1|0", "2|1|CH2|2", "2|1|L5#251201|1"}, Batches())
+        Assert.Equal({"B1|1|-3|L5#251201", "A1|1|-2|", "B1|1|-3|CH1", "B1|1|-2|CH2"}, Journal())
         Assert.Contains("Artikelmenge im Lager CH% (2) kleiner als zu entnehmende Menge (3)", LogText())
         Assert.Contains("Lagerbestand in Lager 1 für Artikelnummer A1 wird nach Abzug von 4 negativ", LogText())
     End Sub
 
     <Fact>
     Public Sub UmbuchungMovesBetweenWarehouses()
-        Seed("(1, 1, 5), (2, 1, 7), (2, 2, 1)", "(1, 2, 1, 'CH1', 3, 3, 1), (2, 2, 1, 'CH2', 4, 4, 1), (3, 2, 2, 'CH1', 1, 1, 1)")
+        With main.selectedProfile
+            .Specialcode = "1012,1039" : .Trennzeichen = 1
+        End With
+        Seed("(1, 1, 5), (2, 1, 7), (2, 2, 3), (2, 3, 4)", "(1, 2, 1, 'CH1', 3, 3, 1), (2, 2, 1, 'CH2', 4, 4, 1), (3, 2, 2, 'CH1', 1, 1, 1), (4, 2, 2, 'CH3', 2, 2, 1), (5, 2, 3, 'CH1', 4, 4, 1)")
         Ctl(Of ComboBox)(main.lager, "cmbLagerLxLagerZu").SelectedIndex = 1
         Book("rbUmbuchen", "btnUmbuchen", "B1", "5", "CH%", "CH1")
         Book("rbUmbuchen", "btnUmbuchen", "A1", "2", zu:="Regal 2")
-        Assert.Equal({"1|1|3", "1|2|2", "2|1|2", "2|2|6"}, Stock())
-        Assert.Equal({"2|1|CH1|0", "2|1|CH2|2", "2|2|CH1|6"}, Batches())
-        Assert.Equal({"B1|1|-3|CH1", "B1|2|3|CH1", "B1|1|-2|CH2", "B1|2|2|CH1", "A1|1|-2|", "A1|2|2|"}, Journal())
+        ' From 2 to 3, chosen by the UMB header typed a key at a time, with the Lager combo on 2: warehouse 1 keeps its stock.
+        For Each key As Char In "UMB;;2>3" & vbNewLine
+            Ctl(Of TextBox)(main.lager, "txtLagerInputbox").Text &= key
+        Next
+        Ctl(Of ComboBox)(main.lager, "cmbLagerLxLager").SelectedIndex = 1
+        Book("rbUmbuchen", "btnUmbuchen", "B1", "7", "CH%", "CH1")
+        Assert.Equal({"1|1|3", "1|2|2", "2|1|2", "2|2|1", "2|3|11"}, Stock())
+        Assert.Equal({"2|1|CH1|0", "2|1|CH2|2", "2|2|CH1|0", "2|2|CH3|1", "2|3|CH1|11"}, Batches())
+        Assert.Equal({"B1|1|-3|CH1", "B1|2|3|CH1", "B1|1|-2|CH2", "B1|2|2|CH1", "A1|1|-2|", "A1|2|2|", "B1|2|-6|CH1", "B1|3|6|CH1", "B1|2|-1|CH3", "B1|3|1|CH1"}, Journal())
     End Sub
 
     <Fact>

@@ -116,7 +116,7 @@ Partial Public Class frmLager
 
 
                         If Not rbnKorrektur.Checked Then
-                            If Not lc.CheckExistance("SELECT * FROM FK_SerienNr WHERE dftMengeFrei > 0 AND " & "szSerienNr LIKE '" & txtumbLagerVon.Text.Replace("'", "''") & addpraefix & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))") Then
+                            If Not lc.CheckExistance("SELECT * FROM FK_SerienNr WHERE dftMengeFrei > 0 AND " & "(szSerienNr LIKE '" & txtumbLagerVon.Text.Replace("'", "''") & "' OR szSerienNr LIKE '" & txtumbLagerVon.Text.Replace("'", "''") & "#______') AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))") Then
                                 AddLogLager("Artikel im Lager " & txtumbLagerVon.Text & " nicht gefunden", "", frmMain.LogIcons.Error)
                                 txtumbLagerVon.Text = String.Empty
                                 Exit Sub
@@ -125,7 +125,7 @@ Partial Public Class frmLager
 
                         If IsNumeric(txtumbMenge.Text) AndAlso Not rbnKorrektur.Checked Then
                             Dim lagervonmenge As Double = CDbl(txtumbMenge.Text.Replace(".", ","))
-                            Dim Menge As Double = lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE dftMengeFrei > 0 AND " & "szSerienNr LIKE '" & txtumbLagerVon.Text.Replace("'", "''") & addpraefix & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))")
+                            Dim Menge As Double = lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE dftMengeFrei > 0 AND " & "(szSerienNr LIKE '" & txtumbLagerVon.Text.Replace("'", "''") & "' OR szSerienNr LIKE '" & txtumbLagerVon.Text.Replace("'", "''") & "#______') AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))")
                             If Menge < lagervonmenge Then
                                 AddLogLager("Artikelmenge im Lager " & txtumbLagerVon.Text & " (" & Menge & ") kleiner als zu entnehmende Menge (" & lagervonmenge & ")", "", frmMain.LogIcons.Error)
                             Else

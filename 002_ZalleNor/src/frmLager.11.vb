@@ -251,9 +251,13 @@ Partial Public Class frmLager
                 cmbLagerLxLagerVon.SelectedIndex = 0
                 cmbLagerLxLagerZu.SelectedIndex = 0
 
-                ' This needs a line break after the header: IndexOf returns -1 and Substring then
-                ' throws, and this call is not inside a Try.
-                Dim temp As String() = Split(txtLagerInputbox.Text.Substring(0, txtLagerInputbox.Text.IndexOf(vbNewLine)), csvImport.csvTrennzeichen)
+                ' Until the line break after the header arrives, IndexOf returns -1 and Substring
+                ' throws. The Try then leaves temp empty and both lists on their first entry.
+                Dim temp As String() = {}
+                Try
+                    temp = Split(txtLagerInputbox.Text.Substring(0, txtLagerInputbox.Text.IndexOf(vbNewLine)), csvImport.csvTrennzeichen)
+                Catch ex As Exception
+                End Try
                 If temp.Count > 2 Then
                     ' The third field holds source and target as "from>to". For example, "2>5"
                     ' moves stock from lId 2 to lId 5. Without ">" both lists stay on their first

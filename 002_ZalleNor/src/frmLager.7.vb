@@ -66,14 +66,14 @@ Partial Public Class frmLager
 
                         ' Checks the free total of all matching batches before anything is booked,
                         ' so a short stock books nothing instead of part of the quantity.
-                        Dim bestand As Double = main.lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & lagerId.Replace("'", "''") & "' AND dftMengeFrei > 0 AND szSerienNr LIKE '" & chargenNr.Replace("'", "''") & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))")
+                        Dim bestand As Double = main.lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & lagerId.Replace("'", "''") & "' AND dftMengeFrei > 0 AND (szSerienNr LIKE '" & chargenNr.Replace("'", "''") & "' OR szSerienNr LIKE '" & chargenNr.Replace("'", "''") & "#______') AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))")
                         If bestand < restmenge Then
                             AddLogLager("Artikelmenge im Lager " & txtumbLagerVon.Text & " (" & bestand & ") kleiner als zu entnehmende Menge (" & restmenge & ")", , frmMain.LogIcons.Error)
                         Else
 
                             ' Batches are drawn in order of the last six characters of the batch
                             ' number, not the whole number.
-                            Dim mengenT As DataTable = main.lc.GetTable("SELECT szSerienNr, dftMengeFrei FROM FK_SerienNr WHERE lLagerId = '" & lagerId.Replace("'", "''") & "' AND dftMengeFrei > 0 AND szSerienNr LIKE '" & chargenNr.Replace("'", "''") & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "')) ORDER BY RIGHT(szSerienNr,6)")
+                            Dim mengenT As DataTable = main.lc.GetTable("SELECT szSerienNr, dftMengeFrei FROM FK_SerienNr WHERE lLagerId = '" & lagerId.Replace("'", "''") & "' AND dftMengeFrei > 0 AND (szSerienNr LIKE '" & chargenNr.Replace("'", "''") & "' OR szSerienNr LIKE '" & chargenNr.Replace("'", "''") & "#______') AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "')) ORDER BY RIGHT(szSerienNr,6)")
                             For Each mengenR In mengenT.Rows
 
                                 ' A batch holding less than the remaining quantity is emptied

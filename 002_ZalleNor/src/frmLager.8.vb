@@ -31,13 +31,10 @@ Partial Public Class frmLager
         Dim lagerVon As String
         Dim lagerZu As String
 
-        ' Unless the source text is listed in the profile's Chargenliste or special code 1012 or
-        ' 1013 is set, the text becomes a LIKE pattern. Each "_" matches exactly one character, so
-        ' "A01" turns into "A01#______" and matches "A01#" followed by any six characters. That is
-        ' the same width as the yyMMdd batch code this screen writes.
-        If Not selectedProfile.Chargenliste.Contains("'" & txtumbLagerVon.Text & "'") And Not (selectedProfile.Specialcode.Contains("1012") Or selectedProfile.Specialcode.Contains("1013")) Then
-            szChargeVon = szChargeVon & "#______"
-        End If
+        ' The source text is matched by the LIKE conditions below as it is and with "#______"
+        ' added. Each "_" matches exactly one character, so "A01" finds "A01" and also "A01#"
+        ' followed by any six characters. That is the same width as the yyMMdd batch code this
+        ' screen writes.
         ' An empty target field is refused before any location is resolved or any booking is made.
         If String.IsNullOrEmpty(txtumbLagerZu.Text) Then
             AddLogLager("Lagerort für Zubuchung leer", "", frmMain.LogIcons.Error)
@@ -87,7 +84,7 @@ Partial Public Class frmLager
                 ' source location, free quantity above 0, matching batch pattern, and the article
                 ' found by number or barcode. If one of them is changed, all three have to be
                 ' changed together, or they stop agreeing.
-                If lc.CheckExistance($"SELECT * FROM FK_SerienNr WHERE lLagerId = '{Replace(lagerVon, "'", "''")}' AND dftMengeFrei > 0 AND szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}'))") = True Then
+                If lc.CheckExistance($"SELECT * FROM FK_SerienNr WHERE lLagerId = '{Replace(lagerVon, "'", "''")}' AND dftMengeFrei > 0 AND (szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}' OR szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}#______') AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}'))") = True Then
                     If IsNumeric(txtumbMenge.Text) Then
                         ' IsNumeric checks the raw text. Dots are then turned into commas before
                         ' the implicit conversion, so the conversion depends on a culture that
@@ -96,7 +93,7 @@ Partial Public Class frmLager
                         ' The check covers the whole request against all matching batches
                         ' together. Because of this the loop never runs out of rows before the
                         ' request is fully covered.
-                        Dim mengeOverAll As Double = lc.GetValue($"SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '{Replace(lagerVon, "'", "''")}' AND dftMengeFrei > 0 AND szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}'))")
+                        Dim mengeOverAll As Double = lc.GetValue($"SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '{Replace(lagerVon, "'", "''")}' AND dftMengeFrei > 0 AND (szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}' OR szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}#______') AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}'))")
 
                         ' The request is refused before any booking, so a shortfall leaves stock
                         ' and batches unchanged.
@@ -108,7 +105,7 @@ Partial Public Class frmLager
                             ' ending in a yyMMdd stamp, the oldest batch is drawn first. The loop
                             ' below depends on this order to decide which batch is emptied
                             ' completely and which one gives only part of its quantity.
-                            dt = lc.GetTable($"SELECT szSerienNr, dftMengeFrei FROM FK_SerienNr WHERE lLagerId = '{Replace(lagerVon, "'", "''")}' AND dftMengeFrei > 0 AND szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}')) ORDER BY RIGHT(szSerienNr,6)")
+                            dt = lc.GetTable($"SELECT szSerienNr, dftMengeFrei FROM FK_SerienNr WHERE lLagerId = '{Replace(lagerVon, "'", "''")}' AND dftMengeFrei > 0 AND (szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}' OR szSerienNr LIKE '{Replace(szChargeVon, "'", "''")}#______') AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '{txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''")}')) ORDER BY RIGHT(szSerienNr,6)")
                             For Each SNRrow As DataRow In dt.Rows
                                 ' The part after "#" becomes the batch code at the target
                                 ' location. For a source code without "#", today's yyMMdd is used.
@@ -170,7 +167,7 @@ Partial Public Class frmLager
                                         End If
 
                                     Else
-                                        frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & cmbLagerLxLager.SelectedItem("lId") & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", 1)
+                                        frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & Replace(lagerVon, "'", "''") & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", lagerVon)
                                         lw.Chargenabbuchungmanuell(datArtikel("SheetNr"), SNRrow("szSerienNr"), SNRrow("dftMengeFrei"), False, lagerVon)
                                         lw.Chargenzubuchungmanuell(datArtikel("SheetNr"), txtumbLagerZu.Text, szCharge2, SNRrow("dftMengeFrei"), "", False, lagerZu)
                                         lw.Lagerbuchung(datArtikel("ArtikelNr"), -SNRrow("dftMengeFrei"), Now, "Umbuchung zu Lager " & txtumbLagerZu.Text & ", Menge " & SNRrow("dftMengeFrei"), False, SNRrow("szSerienNr"), lagerVon)
