@@ -12,7 +12,6 @@ Partial Public Class frmPack
     ''' row as still open; once a Tag is set, later items skip that row.
     ''' </summary>
     Private Sub matchAuftrag()
-        Dim vpeQty As Double
         Dim idx As Integer
         Dim idx2 As Integer
         Dim anzahlvergleich As Boolean
@@ -50,7 +49,6 @@ Partial Public Class frmPack
         selectedProfile.Pos_Menge_verteilen = False
 
         For Each it As IPluginLP.item In ordermain.Items
-            vpeQty = 0
             anzahlvergleich = False
             ' Index 0 means no storage is chosen, and only then does the item keep its own
             ' LagerID.
@@ -310,7 +308,6 @@ Partial Public Class frmPack
                                             ix2.qty = it.qty
                                             collectionabladung.Add(ix2)
 
-                                            vpeQty = it.qty
                                             it.qty = 0
                                         Else
                                             dgv.Rows(idx2).Cells("Menge ist").Value = dgv.Rows(idx2).Cells("Menge soll").Value
