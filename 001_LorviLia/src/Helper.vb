@@ -63,6 +63,7 @@ Public Class Helper
         End If
 
         Dim DigitalProductId As Byte() = DirectCast(regKey.GetValue("DigitalProductId", New Byte() {}), Byte())
+        regKey.Close()
         Dim ProductKeyOffset As Integer = 52
         Dim KeyChars As Char() = "BCDFGHJKMPQRTVWXY2346789".ToCharArray()
         Dim DecodeLength As Integer = 15
@@ -143,6 +144,7 @@ Public Class Helper
         Try
             myWebResponse = CType(myWebRequest.GetResponse(), HttpWebResponse)
         Catch ex As WebException
+            myRequestStream.Close()
             myWebResult.answer = "+201 Critical Error"
             myWebResult.data = ""
             Return myWebResult
