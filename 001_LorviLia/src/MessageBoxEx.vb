@@ -35,10 +35,11 @@ Public Class MessageBoxEx
         End Select
 
 
-        frmBox.ShowDialog()
+        Dim result As DialogResult = frmBox.ShowDialog()
+        frmBox.Dispose()
 
 
-        Return frmBox.DialogResult
+        Return result
     End Function
 
 End Class
