@@ -11,7 +11,7 @@ Public Class RegistryWorker
         If subKey <> "" Then
             path += "\" & subKey
         End If
-        Registry.CurrentUser.CreateSubKey("Software\" & path)
+        Registry.CurrentUser.CreateSubKey("Software\" & path).Close()
 
         Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\" & path, True)
         reg.SetValue(valueName, value)
@@ -23,7 +23,7 @@ Public Class RegistryWorker
         If subKey <> "" Then
             path += "\" & subKey
         End If
-        Registry.CurrentUser.CreateSubKey("Software\" & path)
+        Registry.CurrentUser.CreateSubKey("Software\" & path).Close()
 
         Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\" & path, True)
         Dim val As String = CStr(reg.GetValue(valueName, defaultValue))
