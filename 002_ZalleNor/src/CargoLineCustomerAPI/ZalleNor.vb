@@ -138,10 +138,12 @@ Public Class FileClass
     Public Function Close() As Boolean
         Select Case Me.Transfertyp
             Case Destinationtype.sftp
-                If sftpConnected() Then
+                If Me._connected AndAlso Me._sftpClient IsNot Nothing AndAlso Me._sftpClient.IsConnected Then
                     Try
                         Me._sftpClient.Disconnect()
                         Me._sftpClient.Dispose()
+                        Me._connected = False
+                        Return True
 
                     Catch ex As Exception
 
@@ -265,8 +267,8 @@ Public Class FileClass
             If String.IsNullOrEmpty(_filename) Then
                 ' A new timestamp is built on every read while no name is set. The temporary copy
                 ' and the target written by one Write call can therefore get different names. The
-                ' pattern holds 12-hour hours, seconds and milliseconds, but no minutes.
-                Return Now.ToString("yyyy-MM-dd-hh-ss-fff")
+                ' pattern holds 24-hour hours, minutes, seconds and milliseconds.
+                Return Now.ToString("yyyy-MM-dd-HH-mm-ss-fff")
             Else
                 Return _filename
             End If
@@ -305,8 +307,8 @@ Public Class FileClass
         End Select
     End Function
     ''' <summary>
-    ''' Reading this property can open a new connection. Close calls it too, so closing an
-    ''' unconnected instance first connects and then disconnects. A failed Connect shows a message
+    ''' Reading this property can open a new connection. Close does not call it, so closing an
+    ''' unconnected instance opens no connection. A failed Connect shows a message
     ''' box and returns False.
     ''' </summary>
     Private ReadOnly Property sftpConnected() As Boolean
@@ -323,6 +325,7 @@ Public Class FileClass
                 End Try
 
             End If
+            If Me._sftpClient IsNot Nothing Then Me._sftpClient.Dispose()
             Me._sftpClient = New Renci.SshNet.SftpClient(Server, Port, User, Pass)
             Try
                 Me._sftpClient.Connect()
@@ -373,9 +376,10 @@ Public Class FileClass
     Private Function fileWrite(ByVal Inputstream As IO.Stream, ByVal localdirectory As String) As Boolean
         Try
             IO.Directory.CreateDirectory(localdirectory)
-            Dim fs As IO.FileStream = IO.File.Create(localdirectory & "\" & Filename & "." & System.Enum.GetName(GetType(FileExtension), Me._extension))
-            Inputstream.CopyTo(fs)
-            fs.Close()
+            Using fs As IO.FileStream = IO.File.Create(localdirectory & "\" & Filename & "." & System.Enum.GetName(GetType(FileExtension), Me._extension))
+                Inputstream.CopyTo(fs)
+                fs.Close()
+            End Using
             Return True
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -388,9 +392,10 @@ Public Class FileClass
     Private Function fileWrite(ByVal Inputstream As IO.Stream) As Boolean
         If Me.Open() Then
             Try
-                Dim fs As IO.FileStream = IO.File.Create(Me._path & "\" & Filename & "." & System.Enum.GetName(GetType(FileExtension), Me._extension))
-                Inputstream.CopyTo(fs)
-                fs.Close()
+                Using fs As IO.FileStream = IO.File.Create(Me._path & "\" & Filename & "." & System.Enum.GetName(GetType(FileExtension), Me._extension))
+                    Inputstream.CopyTo(fs)
+                    fs.Close()
+                End Using
                 Return True
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
