@@ -29,7 +29,7 @@ Public Class DHLEasyLogcsv
     Private isocodes() As String = {
             "Afghanistan;AF;AFG;4;.af;AFG;AF;AF",
             "Ägypten;EG;EGY;818;.eg;EGY;EG;EG",
-            ChrW(&H8F) & "Aland;AX;ALA;248;.ax;;;",
+            "Aland;AX;ALA;248;.ax;;;",
             "Albanien;AL;ALB;8;.al;ALB;AL;AL",
             "Algerien;DZ;DZA;12;.dz;ALG;DZ;DZ",
             "Amerikanisch-Samoa;AS;ASM;16;.as;ASA;AS;AS",
@@ -73,15 +73,15 @@ Public Class DHLEasyLogcsv
             "Ceuta, Melilla;EA[1];;;;;;",
             "Chile;CL;CHL;152;.cl;CHI;CL;CL",
             "China, Volksrepublik;CN;CHN;156;.cn;CHN;CN;CN",
-            "Clipperton (reserviert f" & ChrW(&H81) & "r ITU);CP[1];CPT;;;;;",
+            "Clipperton (reserviert für ITU);CP[1];CPT;;;;;",
             "Cookinseln;CK;COK;184;.ck;COK;CK;CK",
             "Costa Rica;CR;CRI;188;.cr;CRC;CR;CR",
-            "Côte d´Ivoire (Elfenbeink" & ChrW(&H81) & "ste);CI;CIV;384;.ci;CIV;CI;CI",
+            "Côte d´Ivoire (Elfenbeinküste);CI;CIV;384;.ci;CIV;CI;CI",
             "Curaçao;CW;CUW;531;.cw;;CW;",
             "Dänemark;DK;DNK;208;.dk;DEN;DK;DK",
             "Deutsche Demokratische Republik (historisch);DD;;;.dd;GDR;DD;DD",
             "Deutschland;DE;DEU;276;.de;GER;DE;DE",
-            "Diego Garcia (reserviert f" & ChrW(&H81) & "r ITU);DG;DGA;;;;;",
+            "Diego Garcia (reserviert für ITU);DG;DGA;;;;;",
             "Dominica;DM;DMA;212;.dm;DMA;DM;DM",
             "Dominikanische Republik;DO;DOM;214;.do;DOM;DO;DO",
             "Dschibuti;DJ;DJI;262;.dj;DJI;DJ;DJ",
@@ -100,7 +100,7 @@ Public Class DHLEasyLogcsv
             "France métropolitaine;FX;FXX;249;;;;",
             "Französisch-Guayana;GF;GUF;254;.gf;;GF;GF",
             "Französisch-Polynesien;PF;PYF;258;.pf;;PF;PF",
-            "Französische S" & ChrW(&H81) & "d- und Antarktisgebiete;TF;ATF;260;.tf;;TF;",
+            "Französische Süd- und Antarktisgebiete;TF;ATF;260;.tf;;TF;",
             "Gabun;GA;GAB;266;.ga;GAB;GA;GA",
             "Gambia;GM;GMB;270;.gm;GAM;GM;GM",
             "Germany;DE;DEU;276;.de;GER;DE;DE",
@@ -154,7 +154,7 @@ Public Class DHLEasyLogcsv
             "Kongo, Demokratische Republik (ehem. Zaire);CD;COD;180;.cd;COD;CD;CD",
             "Republik Kongo;CG;COG;178;.cg;CGO;CG;CG",
             "Korea, Demokratische Volksrepublik (Nordkorea);KP;PRK;408;.kp;PRK;KP;KP",
-            "Korea, Republik (S" & ChrW(&H81) & "dkorea);KR;KOR;410;.kr;KOR;KR;KR",
+            "Korea, Republik (Südkorea);KR;KOR;410;.kr;KOR;KR;KR",
             "Kosovo;;;;;;;",
             "Kroatien;HR;HRV;191;.hr;CRO;HR;HR",
             "Kuba;CU;CUB;192;.cu;CUB;CU;CU",
@@ -254,10 +254,10 @@ Public Class DHLEasyLogcsv
             "St. Lucia;LC;LCA;662;.lc;LCA;LC;LC",
             "Saint-Pierre und Miquelon;PM;SPM;666;.pm;;PM;PM",
             "St. Vincent und die Grenadinen;VC;VCT;670;.vc;VIN;VC;VC",
-            "S" & ChrW(&H81) & "dafrika;ZA;ZAF;710;.za;RSA;ZA;ZA",
+            "Südafrika;ZA;ZAF;710;.za;RSA;ZA;ZA",
             "Sudan;SD;SDN;729;.sd;SUD;SD;SD",
-            "S" & ChrW(&H81) & "dgeorgien und die S" & ChrW(&H81) & "dlichen Sandwichinseln;GS;SGS;239;.gs;;GS;GS",
-            "S" & ChrW(&H81) & "dsudan;SS;SSD;728;.ss;;SS;",
+            "Südgeorgien und die Südlichen Sandwichinseln;GS;SGS;239;.gs;;GS;GS",
+            "Südsudan;SS;SSD;728;.ss;;SS;",
             "Suriname;SR;SUR;740;.sr;SUR;SR;SR",
             "Svalbard und Jan Mayen;SJ;SJM;744;.sj;;SJ;SJ",
             "Swasiland;SZ;SWZ;748;.sz;SWZ;SZ;SZ",
@@ -275,7 +275,7 @@ Public Class DHLEasyLogcsv
             "Tschechien;CZ;CZE;203;.cz;CZE;CZ;CZ",
             "Tschechoslowakei;CS;CSK;200;.cs;TCH;CS;",
             "Tunesien;TN;TUN;788;.tn;TUN;TN;TN",
-            "T" & ChrW(&H81) & "ürkei;TR;TUR;792;.tr;TUR;TR;TR",
+            "Türkei;TR;TUR;792;.tr;TUR;TR;TR",
             "Turkmenistan;TM;TKM;795;.tm;TKM;TM;TM",
             "Turks- und Caicosinseln;TC;TCA;796;.tc;;TC;TC",
             "Tuvalu;TV;TUV;798;.tv;TUV;TV;TV",
@@ -341,7 +341,7 @@ Public Class DHLEasyLogcsv
             line = order("BestellNr") & ";"
             ' A missing order number is only warned about. The line is still written, with an
             ' empty first column.
-            If String.IsNullOrEmpty(order("BestellNr")) Then
+            If String.IsNullOrEmpty(order("BestellNr").ToString()) Then
                 RaiseEvent Message("keine Bestellnummer im Lieferschein " & order("AuftragsNr") & " angegeben", "", frmMain.LogIcons.Exclamation)
             End If
             line = line + GetPOOL_V_ABS_REFNR(main.lc.Company) & ";"
@@ -425,6 +425,7 @@ Public Class DHLEasyLogcsv
             stream.Close()
         Catch ex As Exception
             RaiseEvent Message(ex.Message, "", frmMain.LogIcons.Error)
+            stream.Close()
         End Try
     End Sub
     Private Function GetPOOL_V_EXTRASLST(ByVal Mandant As String, ByVal country As String) As String
@@ -514,9 +515,9 @@ Public Class DHLEasyLogcsv
     ''' </summary>
     Private Function GetIsoCode(ByVal country As String, ByVal code As isocode) As String
         If String.IsNullOrEmpty(country) Then country = "Deutschland"
-        ' Any two-letter input is returned unchanged whatever code was requested, so "at" comes
-        ' back as "at" even when ISO_3166_ALPHA_3 is asked for.
-        If country.Length = 2 Then Return country
+        ' Any two-letter input is returned upper-cased whatever code was requested, so "at" comes
+        ' back as "AT" even when ISO_3166_ALPHA_3 is asked for.
+        If country.Length = 2 Then Return country.ToUpper
         For Each item As String In isocodes
             If item.ToLower.StartsWith(country.ToLower) Then
                 ' The enum value is used directly as the field index. For example, Österreich with
