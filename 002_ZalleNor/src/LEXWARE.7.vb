@@ -133,11 +133,11 @@ Partial Public Class Lexware
                             qty = row.Item("Artikel_Menge")
                         End If
 
-                        If (row.Item("PosTyp") = 0 And row.Item("Artikel_Menge") > 0 And qty > 0 And row.Item(i) <> 0) Or (row.Item("PosTyp") = 0 And Gesamtartikelmenge < 0 And qty <> 0) Or row.Item("PosTyp") = 1 Then
+                        If row.Item("Artikel_Menge") <> 0 And ((row.Item("PosTyp") = 0 And row.Item("Artikel_Menge") > 0 And qty > 0 And row.Item(i) <> 0) Or (row.Item("PosTyp") = 0 And Gesamtartikelmenge < 0 And qty <> 0) Or row.Item("PosTyp") = 1) Then
                             ' Scales the source amount to the quantity taken over. Example:
                             ' Summen_netto 100 for Artikel_Menge 4 and qty 3 gives 3 * 25 = 75.00.
                             data.AddParameter(row.Table.Columns(i).ColumnName, Math.Round(qty * (row.Item(i) / row.Item("Artikel_Menge")), 2), SADbType.Double)
-                        ElseIf (row.Item("Artikel_Menge") > 0 And row.Item(i) <> 0) Or Gesamtartikelmenge < 0 Then
+                        ElseIf (row.Item("Artikel_Menge") > 0 And row.Item(i) <> 0) Or (Gesamtartikelmenge < 0 And row.Item("Artikel_Menge") <> 0) Then
                             ' Writes the per-unit amount, e.g. 100 / 4 = 25.00, without
                             ' multiplying by qty.
                             data.AddParameter(row.Table.Columns(i).ColumnName, Math.Round((row.Item(i) / row.Item("Artikel_Menge")), 2), SADbType.Double)
@@ -249,15 +249,16 @@ Partial Public Class Lexware
 
                             ' Batches are used in order of the last six characters of szSerienNr,
                             ' and each one is drained while it holds less than the remaining qty.
-                            ' Example: free 4 and 10, qty 6 books 4 and then 2. qty is reduced
-                            ' here, so the reservation step below sees only the remainder. If the
-                            ' batches run out, the rest is not booked.
+                            ' Example: free 4 and 10, qty 6 books 4 and then 2. A separate
+                            ' remainder is counted down here, so the reservation step below still
+                            ' sees the full qty. If the batches run out, the rest is not booked.
+                            Dim restMenge As Double = qty
                             For Each dr As DataRow In SerienDT.Rows
-                                If dr.Item("dftMengeFrei") < qty Then
-                                    qty -= dr.Item("dftMengeFrei")
+                                If dr.Item("dftMengeFrei") < restMenge Then
+                                    restMenge -= dr.Item("dftMengeFrei")
                                     Chargenabbuchung(row.Item("lArtikelID"), dr.Item("szSerienNr"), dr.Item("dftMengeFrei"), LNr, AuftragsNr, Kennung, lNrNeu, 1)
                                 Else
-                                    Chargenabbuchung(row.Item("lArtikelID"), dr.Item("szSerienNr"), qty, LNr, AuftragsNr, Kennung, lNrNeu, 1)
+                                    Chargenabbuchung(row.Item("lArtikelID"), dr.Item("szSerienNr"), restMenge, LNr, AuftragsNr, Kennung, lNrNeu, 1)
                                     Exit For
                                 End If
                             Next dr
@@ -271,11 +272,11 @@ Partial Public Class Lexware
 
                     Dim QueryRow As DataRow = main.lc.GetRow("SELECT * FROM FK_Artikelreservierung WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "') AND szVorgang = 'Auftrag < AB " & EscapeSqlText(row.Item("AuftragsNr")) & " >'")
                     ' The reservation is found by a text built from the source AuftragsNr. If qty
-                    ' covers the reserved amount, the reservation is closed with delivered =
+                    ' covers the open reserved amount, the reservation is closed with delivered =
                     ' reserved. Otherwise, including when no reservation row exists, qty is added
                     ' to the delivered amount, and that UPDATE matches nothing when there is no
                     ' row.
-                    If QueryRow IsNot Nothing AndAlso QueryRow.Item("dftResMenge") <= qty Then
+                    If QueryRow IsNot Nothing AndAlso QueryRow.Item("dftResMenge") - QueryRow.Item("dftGeliefertMenge") <= qty Then
                         main.lc.ExecuteNonQuery("UPDATE FK_Artikelreservierung SET fAbgeschlossen = 1, dftGeliefertMenge = dftResMenge WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "') AND szVorgang = 'Auftrag < AB " & EscapeSqlText(row.Item("AuftragsNr")) & " >'")
                     Else
                         ' The decimal comma is replaced so the number is valid SQL under a German
