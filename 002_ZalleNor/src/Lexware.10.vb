@@ -71,6 +71,7 @@ Partial Public Class Lexware
         Try
             lc.ExecuteNonQuery(sql)
             RaiseEvent Message("Charge '" & Charge & "', Menge " & Menge & " wurde zugebucht", "", frmMain.LogIcons.Success)
+            Return True
         Catch ex As Exception
             RaiseEvent Message("Chargenbuchung Fehler " & ex.Message, "", frmMain.LogIcons.Error)
             Return False
@@ -143,7 +144,8 @@ Partial Public Class Lexware
                 Try
                     lc.ExecuteNonQuery(command)
                 Catch ex As Exception
-
+                    RaiseEvent Message("Lagerjournal - Charge Fehler " & ex.Message, "", frmMain.LogIcons.Error)
+                    er = True
                 End Try
             End If
         End If
@@ -252,7 +254,8 @@ Partial Public Class Lexware
                     Try
                         lc.ExecuteNonQuery(command)
                     Catch ex As Exception
-
+                        RaiseEvent Message("Lagerjournal - Charge Fehler " & ex.Message, "", frmMain.LogIcons.Error)
+                        er = True
                     End Try
                 End If
 
@@ -308,6 +311,7 @@ Partial Public Class Lexware
             ' Warehouse stock follows from the batch sums after the subtraction.
             ChargenmengeKorrektur(ArtikelID, lLagerId)
             RaiseEvent Message("Charge '" & Charge & "', Menge " & Menge & " wurde gebucht", "", frmMain.LogIcons.Success)
+            Return True
         Catch ex As Exception
             RaiseEvent Message("Chargenbuchung Fehler " & ex.Message, "", frmMain.LogIcons.Error)
             Return False
@@ -362,6 +366,7 @@ Partial Public Class Lexware
             ' Warehouse stock follows from the new batch sums, not from Menge directly.
             ChargenmengeKorrektur(ArtikelID, lLagerId)
             RaiseEvent Message("Charge '" & Charge & "' wurde gebucht", "", frmMain.LogIcons.Success)
+            Return True
         Catch ex As Exception
             RaiseEvent Message("Chargenbuchung Fehler " & ex.Message, "", frmMain.LogIcons.Error)
             Return False
