@@ -31,7 +31,7 @@ Partial Public Class Lexware
 						' Columns whose name starts with a lowercase "l" are inserted only when
 						' greater than zero; otherwise they are left out of the insert.
 						If row.Table.Columns(i).ColumnName.StartsWith("l") Then
-							If row(i) > 0 Then
+							If Not IsDBNull(row(i)) AndAlso row(i) > 0 Then
 								BdABuilder.AddParameter(row.Table.Columns(i).ColumnName, row(i), SADbType.VarChar)
 							End If
 						Else
@@ -40,8 +40,10 @@ Partial Public Class Lexware
 							Select Case row.Table.Columns(i).DataType.ToString.Replace("System.", "")
 								Case "DateTime"
 									BdABuilder.AddParameter(row.Table.Columns(i).ColumnName, row(i), SADbType.DateTime)
-								Case "UInt16", "Int16", "UInt32", "Int32", "UInt64", "Int64", "Single", "Double", "Decimal", "Byte"
+								Case "UInt16", "Int16", "UInt32", "Int32", "UInt64", "Int64", "Byte"
 									BdABuilder.AddParameter(row.Table.Columns(i).ColumnName, row(i), SADbType.Integer)
+								Case "Single", "Double", "Decimal"
+									BdABuilder.AddParameter(row.Table.Columns(i).ColumnName, row(i), SADbType.Double)
 								Case Else
 									BdABuilder.AddParameter(row.Table.Columns(i).ColumnName, row(i), SADbType.VarChar)
 							End Select
