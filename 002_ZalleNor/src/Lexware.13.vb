@@ -271,13 +271,13 @@ Partial Public Class Lexware
                                 Lagerortabbuchung(row("ArtikelNr"), row("lArtikelID"), Charge, dgvr.Cells("Menge ist").Value, 1)
                             End If
 
-                            If main.selectedProfile.mitCharge_im_Lagerort Then
+                            If main.selectedProfile.mitCharge_im_Lagerort And main.selectedProfile.mitCharge_in_eBay Then
                                 If main.selectedProfile.DatensammlerimportTyp = 3 Then
                                     ' The first three parts of DimensionsWerte are passed on
                                     ' separately. With only one part, 1 and two empty strings are
                                     ' used instead.
                                     If Not String.IsNullOrEmpty(Charge) AndAlso DimensionsWerte.Contains("|") Then
-                                        eBayLagerortabbuchung(row("ArtikelNr"), row("SheetNr"), Charge, dgvr.Cells("Menge ist").Value, Split(DimensionsWerte, "|")(0).Trim, Split(DimensionsWerte, "|")(1).Trim, Split(DimensionsWerte, "|")(2).Trim)
+                                        eBayLagerortabbuchung(row("ArtikelNr"), row("SheetNr"), Charge, dgvr.Cells("Menge ist").Value, Split(DimensionsWerte, "|")(0).Trim, Split(DimensionsWerte, "|")(1).Trim, If(Split(DimensionsWerte, "|").Length > 2, Split(DimensionsWerte, "|")(2).Trim, ""))
                                     Else
                                         eBayLagerortabbuchung(row("ArtikelNr"), row("SheetNr"), Charge, dgvr.Cells("Menge ist").Value, 1, "", "")
                                     End If
@@ -297,7 +297,7 @@ Partial Public Class Lexware
                         If main.selectedProfile.mitCharge_im_Lagerort And main.selectedProfile.mitCharge_in_eBay Then
                             If main.selectedProfile.DatensammlerimportTyp = 3 Then
                                 If DimensionsWerte.Contains("|") Then
-                                    eBayLagerortabbuchung(row("ArtikelNr"), row("SheetNr"), "", dgvr.Cells("Menge ist").Value, Split(DimensionsWerte, "|")(0).Trim, Split(DimensionsWerte, "|")(1).Trim, Split(DimensionsWerte, "|")(2).Trim)
+                                    eBayLagerortabbuchung(row("ArtikelNr"), row("SheetNr"), "", dgvr.Cells("Menge ist").Value, Split(DimensionsWerte, "|")(0).Trim, Split(DimensionsWerte, "|")(1).Trim, If(Split(DimensionsWerte, "|").Length > 2, Split(DimensionsWerte, "|")(2).Trim, ""))
                                 Else
                                     eBayLagerortabbuchung(row("ArtikelNr"), row("SheetNr"), "", dgvr.Cells("Menge ist").Value, 1, "", "")
                                 End If
@@ -308,13 +308,13 @@ Partial Public Class Lexware
                     End If
                 Else
                     Try
-                    ' Any error in this batch withdrawal is ignored, and the method goes on to the
-                    ' reservation step.
+                    ' An error in this batch withdrawal is logged and the method returns False.
                     If Not String.IsNullOrEmpty(dgvr.Cells("Charge").Value) AndAlso SerialNr = 1 Then
                         Chargenabbuchung(main.lc.GetValue("SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(row("ArtikelNr")) & "'"), dgvr.Cells("Charge").Value, dgvr.Cells("Menge ist").Value, lNr, AuftragsNr, Kennung, lNr_intern, lager)
                     End If
                 Catch ex As Exception
-
+                    RaiseEvent Message("Chargenbuchung Fehler " & ex.Message, "", frmMain.LogIcons.Error)
+                    Return False
                 End Try
                 End If
 
@@ -326,10 +326,10 @@ Partial Public Class Lexware
                     ' the source row's AuftragsNr, not from the target order number.
                     Dim row_res = main.lc.GetRow("SELECT * FROM FK_Artikelreservierung WHERE lArtikelID = '" & SqlText(row("lArtikelID")) & "' AND szVorgang = 'Auftrag < AB " & SqlText(row("AuftragsNr")) & " >'")
                     If row_res IsNot Nothing Then
-                        ' If this delivery covers the reserved quantity, the reservation is closed
+                        ' If this delivery covers the remaining reserved quantity, the reservation is closed
                         ' with delivered set to reserved. Otherwise the quantity is added to what
                         ' has been delivered so far.
-                        If row_res("dftResMenge") <= dgvr.Cells("Menge ist").Value Then
+                        If row_res("dftResMenge") - row_res("dftGeliefertMenge") <= dgvr.Cells("Menge ist").Value Then
                             main.lc.ExecuteNonQuery("UPDATE FK_Artikelreservierung SET fAbgeschlossen = 1, dftGeliefertMenge = dftResMenge WHERE lArtikelID = '" & SqlText(row("lArtikelID")) & "' AND szVorgang = 'Auftrag < AB " & SqlText(row("AuftragsNr")) & " >'", True)
                         Else
                             ' The decimal comma is replaced by a point so the database reads the
