@@ -28,7 +28,7 @@ Partial Public Class Lexware
         For Each Steuern As DataRow In FKposTab.Rows
 
             'Steuerkonto zum Steuersatz suchen
-            konto = main.lc.GetValue("SELECT DISTINCT(ErloesKonto) FROM  FK_AuftragPos WHERE (PosTyp=0 OR PosTyp=1 OR PosTyp=33) AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz") & "'")
+            konto = main.lc.GetValue("SELECT DISTINCT(ErloesKonto) FROM  FK_AuftragPos WHERE (PosTyp=0 OR PosTyp=1 OR PosTyp=33) AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz").ToString.Replace(",", ".") & "'")
             ' Newest first, so the tax key valid at the current time comes before older entries
             ' for the same account.
             steuerNr = main.lc.GetValue("SELECT lSteuer FROM BH_STEUERAUTOMATIK WHERE lKonto = '" & Replace(konto, "'", "''") & "' AND datGueltigAb <= '" & Now.ToString("yyyy-MM-dd HH:mm:ss.fff") & "' ORDER BY datGueltigAb DESC")
@@ -64,7 +64,7 @@ Partial Public Class Lexware
         For Each Steuern As DataRow In FKposTab.Rows
 
             'Steuerkonto zum Steuersatz suchen
-            konto = main.lc.GetValue("SELECT DISTINCT(ErloesKonto) FROM  FK_AuftragPos WHERE PosTyp=3 AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz") & "'")
+            konto = main.lc.GetValue("SELECT DISTINCT(ErloesKonto) FROM  FK_AuftragPos WHERE PosTyp=3 AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz").ToString.Replace(",", ".") & "'")
             steuerNr = main.lc.GetValue("SELECT lSteuer FROM BH_STEUERAUTOMATIK WHERE lKonto = '" & Replace(konto, "'", "''") & "' AND datGueltigAb <= '" & Now.ToString("yyyy-MM-dd HH:mm:ss.fff") & "' ORDER BY datGueltigAb DESC")
             kontenr = main.lc.GetValue("SELECT lKonto FROM BH_STEUERSCHLUESSEL WHERE lNr = " & steuerNr)
             'Eintragen der Steuern in FK_Possum
@@ -73,9 +73,9 @@ Partial Public Class Lexware
             lcbuilder.AddParameter("AuftragsKennung", appType, SADbType.Integer)
             lcbuilder.AddParameter("UstSatz", Steuern("Summen_ust_proz"), SADbType.Double)
             lcbuilder.AddParameter("UstKonto", kontenr, SADbType.Integer)
-            lcbuilder.AddParameter("UstSumme", main.lc.GetValue("SELECT SUM(Summen_ust_nach_Aufrab) FROM FK_AuftragPOS WHERE PosTyp=3 AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz") & "'"), SADbType.Double)
-            lcbuilder.AddParameter("Summe_netto", main.lc.GetValue("SELECT SUM(Summen_netto_nach_Aufrab) FROM FK_AuftragPOS WHERE PosTyp=3 AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz") & "'"), SADbType.Double)
-            lcbuilder.AddParameter("Summe_brutto", main.lc.GetValue("SELECT SUM(Summen_brutto_nach_Aufrab) FROM FK_AuftragPOS WHERE PosTyp=3 AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz") & "'"), SADbType.Double)
+            lcbuilder.AddParameter("UstSumme", main.lc.GetValue("SELECT SUM(Summen_ust_nach_Aufrab) FROM FK_AuftragPOS WHERE PosTyp=3 AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz").ToString.Replace(",", ".") & "'"), SADbType.Double)
+            lcbuilder.AddParameter("Summe_netto", main.lc.GetValue("SELECT SUM(Summen_netto_nach_Aufrab) FROM FK_AuftragPOS WHERE PosTyp=3 AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz").ToString.Replace(",", ".") & "'"), SADbType.Double)
+            lcbuilder.AddParameter("Summe_brutto", main.lc.GetValue("SELECT SUM(Summen_brutto_nach_Aufrab) FROM FK_AuftragPOS WHERE PosTyp=3 AND AuftragsNr='" & sqlAppNo & "' AND AuftragsKennung = '" & appType & "' AND Summen_ust_proz = '" & Steuern("Summen_ust_proz").ToString.Replace(",", ".") & "'"), SADbType.Double)
             lcbuilder.AddParameter("System_created_user", main.selectedProfile.user, SADbType.VarChar)
             lcbuilder.AddParameter("System_updated_user", main.selectedProfile.user, SADbType.VarChar)
             commnd = lcbuilder.InsertCommand("FK_PosSumNeben")
