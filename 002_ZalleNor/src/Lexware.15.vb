@@ -13,7 +13,8 @@ Partial Public Class Lexware
 
     ''' <summary>
     ''' Replaces every DBNull in the row in place: DateTime becomes 1970-01-01 00:00, numeric types
-    ''' become 0, and every other type gets an empty string. The same row object is returned.
+    ''' become 0, Boolean becomes False, Guid becomes Guid.Empty, and every other type gets an empty
+    ''' string. The same row object is returned.
     ''' </summary>
     Private Function FixRow(row As DataRow) As DataRow
         For k As Integer = 0 To row.ItemArray.Count - 1
@@ -23,6 +24,10 @@ Partial Public Class Lexware
                         row(k) = New Date(1970, 1, 1, 0, 0, 0)
                     Case "UInt16", "Int16", "UInt32", "Int32", "UInt64", "Int64", "Single", "Double", "Decimal", "Byte"
                         row(k) = 0
+                    Case "Boolean"
+                        row(k) = False
+                    Case "Guid"
+                        row(k) = Guid.Empty
                     Case Else
                         row(k) = ""
                 End Select
@@ -113,7 +118,7 @@ Partial Public Class Lexware
 
     Private Function GetBestellbestand(Artikelkennnung As String, Prüfspalte As String) As Double
         If main.lexV < 2018 Then
-            Return main.lc.GetValue("SELECT Menge_bestand FROM FK_Artikel WHERE " & Prüfspalte & " = '" & SqlWert(Artikelkennnung) & "'")
+            Return main.lc.GetValue("SELECT Menge_bestellt FROM FK_Artikel WHERE " & Prüfspalte & " = '" & SqlWert(Artikelkennnung) & "'")
         Else
             ' From 2018 on this always reads warehouse 1.
             Return main.lc.GetValue("SELECT l.Menge_Bestellt FROM FK_Artikel a, FK_LagerBestand l WHERE l.lLagerId = 1 AND a.SheetNr = l.lArtikelId AND a." & Prüfspalte & " = '" & SqlWert(Artikelkennnung) & "'")
