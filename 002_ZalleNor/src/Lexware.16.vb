@@ -125,7 +125,7 @@ Uniqness:
 			pcb.AddParameter("Konditionen_Skonto_Text_Rechng", zahlungsbedingung("Skonto_Text_Rechnung"), SADbType.VarChar)
 			pcb.AddParameter("Konditionen_Ziel_Tage", zahlungsbedingung("ZahlungszielTage"), SADbType.Integer)
 			pcb.AddParameter("Konditionen_Skonto_Tage", zahlungsbedingung("Skonto_Tage"), SADbType.Integer)
-			pcb.AddParameter("Konditionen_Skonto_Proz", zahlungsbedingung("Skonto_Proz"), SADbType.Integer)
+			pcb.AddParameter("Konditionen_Skonto_Proz", zahlungsbedingung("Skonto_Proz"), SADbType.Double)
 		End If
 		pcb.AddParameter("bKonditionen_ist_brutto", IIf(ConfigUseNetto = True, 0, 1), SADbType.Integer)
 		' Only delivery notes take a delivery address: first the shop's shipping address if city,
@@ -309,6 +309,7 @@ Uniqness:
 		Select Case appType
 			Case Type.GT, Type.LG, Type.WE, Type.ER, Type.BA, Type.B
 			Case Else
+				If main.er Then Return auftragsNummer
 				If order.VorgangNr > 0 Then
 					VerkäuferID = order.VorgangNr
 				Else
