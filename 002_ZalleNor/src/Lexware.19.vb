@@ -158,7 +158,7 @@ Partial Public Class Lexware
         If ConfigStaffelpreise Then
             ' Picks the highest tier whose quantity does not exceed the absolute quantity. With
             ' tiers at 0, 10 and 50, a quantity of 30 or -30 uses tier 10.
-            quant_nr = lc.GetValue("SELECT MengenNr FROM FK_Menge WHERE ArtikelNr = '" & ItemNoSql & "' AND Menge > -1 AND Menge <= " & Math.Abs(Quantity) & " ORDER BY Menge DESC") ' DONE pj9038
+            quant_nr = lc.GetValue("SELECT MengenNr FROM FK_Menge WHERE ArtikelNr = '" & ItemNoSql & "' AND Menge > -1 AND Menge <= " & Math.Abs(Quantity).ToString.Replace(",", ".") & " ORDER BY Menge DESC") ' DONE pj9038
         Else
             quant_nr = lc.GetValue("SELECT MengenNr FROM FK_Menge WHERE ArtikelNr = '" & ItemNoSql & "' AND Menge = 0") ' Preis ohne Staffel
         End If
@@ -183,7 +183,8 @@ Partial Public Class Lexware
         SQLQuery = "SELECT Vk_Preisfaktor FROM FK_Artikel WHERE ArtikelNr = '" & ItemNoSql & "'"
 
         ' Divided by the sales price factor, e.g. 12.00 with factor 10 gives 1.20.
-        Return lc.GetValue("SELECT " & column & "  FROM FK_Preis WHERE lKundenID = " & client & " AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & ItemNoSql & "')") / lc.GetValue("SELECT Vk_Preisfaktor FROM FK_Artikel WHERE ArtikelNr = '" & ItemNoSql & "'")
+        Dim fact As Double = lc.GetValue("SELECT Vk_Preisfaktor FROM FK_Artikel WHERE ArtikelNr = '" & ItemNoSql & "'")
+        Return lc.GetValue("SELECT " & column & "  FROM FK_Preis WHERE lKundenID = " & client & " AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & ItemNoSql & "')") / IIf(fact = 0, 1, fact)
 
     End Function
 
@@ -221,7 +222,7 @@ Partial Public Class Lexware
 
         Dim fact As Double = lc.GetValue("SELECT Vk_Preisfaktor FROM FK_Artikel WHERE ArtikelNr = '" & ItemNoSql & "'")
 
-        Return prc / fact
+        Return prc / IIf(fact = 0, 1, fact)
 
     End Function
 
