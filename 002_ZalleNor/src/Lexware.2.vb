@@ -70,13 +70,12 @@ Partial Public Class Lexware
                 Case 0 'select items
                     selectstr = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = '" & Replace(AuftragFrom, "'", "''") & "' ORDER BY LfdNr"
                 Case 1 'select items
-                    ' The order number is looked up through BestellNr among kinds 0 and 1. Kind 5
-                    ' below does the same only among kind 5.
-                    selectstr = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & Replace(AuftragFrom, "'", "''") & "') ORDER BY LfdNr"
+                    ' The order number is taken from the source order found above.
+                    selectstr = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = '" & Replace(oldAuftrag.Item("AuftragsNr").ToString, "'", "''") & "' ORDER BY LfdNr"
                 Case 4 'select items
                     selectstr = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = '" & Replace(AuftragFrom, "'", "''") & "' ORDER BY LfdNr"
                 Case 5 'select items
-                    selectstr = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND BestellNr = '" & Replace(AuftragFrom, "'", "''") & "') ORDER BY LfdNr"
+                    selectstr = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = '" & Replace(oldAuftrag.Item("AuftragsNr").ToString, "'", "''") & "' ORDER BY LfdNr"
             End Select
 
 
@@ -100,13 +99,14 @@ Partial Public Class Lexware
                 ' Only PosTyp 0 positions get a delivered quantity booked. All other position
                 ' types are copied without touching the source.
                 If row.Item("PosTyp") = 0 Then
-                    If Not DuplicateItemsKomplett(row, newAuftragNr, type, row.Item("Artikel_Menge"), "", row.Item("Artikel_Menge")) Then
+                    Dim mengeGeliefert = MengeVerfügbar(row.Item("ArtikelNr"), row.Item("Artikel_Menge"), newitemsqty)
+                    If Not DuplicateItemsKomplett(row, newAuftragNr, type, mengeGeliefert, "", row.Item("Artikel_Menge")) Then
                         RaiseEvent Message("Fehler beim Anlegen von Position " & row.Item("Artikel_Bezeichnung"), "", frmMain.LogIcons.Error)
                         Return newAuftragNr
                     Else
                         ' The quantity is sent as text with its decimal comma turned into a point,
                         ' for example 2,5 becomes 2.5, so SQL reads it as a number.
-                        lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET Saldo_Menge_geliefert = Saldo_Menge_geliefert + '" & Replace(MengeVerfügbar(row.Item("ArtikelNr"), row.Item("Artikel_Menge"), newitemsqty).ToString, ",", ".") & "' WHERE lNr = '" & row.Item("lNr") & "'")
+                        lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET Saldo_Menge_geliefert = Saldo_Menge_geliefert + '" & Replace(mengeGeliefert.ToString, ",", ".") & "' WHERE lNr = '" & row.Item("lNr") & "'")
 
                         ' A full transfer, or a profile set to always close, clears the backlog
                         ' mark at once. Otherwise it is cleared only within the negative
