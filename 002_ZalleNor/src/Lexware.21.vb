@@ -36,7 +36,7 @@ Partial Public Class Lexware
                 For Each r As DataRow In srownew.Rows
                     x = x & r.Item("Skonto_Text_Rechnung")
                 Next
-                If Not String.IsNullOrEmpty(x) Then
+                If Not String.IsNullOrEmpty(x) AndAlso Not z Is Nothing Then
                     ' bFixFaellig 0 counts days from the entry date and 1 uses a fixed day of the
                     ' month. Any other value gives an empty text.
                     If Not String.IsNullOrEmpty(x) And row.Item("bFixFaellig") = 0 Then
@@ -63,7 +63,7 @@ Partial Public Class Lexware
                         ' day in the lead date's month. If the lead date is already past it, the
                         ' day in the next month is due. For example, entry 20.03 plus 10 days lead
                         ' is 30.03; with day 15 that is after 15.03, so 15.04 is due.
-                        If CDate(row.Item("Datum_erfassung")).AddDays(z.Item("lTageVorlauf")) > CDate(row.Item("Datum_erfassung")).AddDays(z.Item("lTageVorlauf")).ToString(z.Item("lTagVonMonat") & ".MM.yyyy") Then
+                        If CDate(row.Item("Datum_erfassung")).AddDays(z.Item("lTageVorlauf")).Day > z.Item("lTagVonMonat") Then
                             x = Replace(x, "#Datum/Zahlungsziel", CDate(row.Item("Datum_erfassung")).AddDays(z.Item("lTageVorlauf")).AddMonths(1).ToString(z.Item("lTagVonMonat") & ".MM.yyyy"))
                         Else
                             x = Replace(x, "#Datum/Zahlungsziel", CDate(row.Item("Datum_erfassung")).AddDays(z.Item("lTageVorlauf")).ToString(z.Item("lTagVonMonat") & ".MM.yyyy"))
@@ -97,7 +97,7 @@ Partial Public Class Lexware
                 For Each r As DataRow In srownew.Rows
                     x = x & r.Item("Skonto_Text_Sonstige")
                 Next
-                If Not String.IsNullOrEmpty(x) Then
+                If Not String.IsNullOrEmpty(x) AndAlso Not z Is Nothing Then
                     If Not String.IsNullOrEmpty(x) And row.Item("bFixFaellig") = 0 Then
                         x = Replace(x, "#Datum/Zahlungsziel", CDate(row.Item("Datum_erfassung")).AddDays(z.Item("ZahlungszielTage")).ToString("dd.MM.yyyy"))
                         x = Replace(x, "#Datum/Skonto1", CDate(row.Item("Datum_erfassung")).AddDays(z.Item("Skonto_Tage")).ToString("dd.MM.yyyy"))
