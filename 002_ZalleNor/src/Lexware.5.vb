@@ -101,7 +101,7 @@ Partial Public Class Lexware
                         icbBase.AddParameter(row.Table.Columns(i).ColumnName, DuplicateAuftrag, SADbType.VarChar)
 
                     Case "AuftragsKennung"
-                        icbBase.AddParameter(row.Table.Columns(i).ColumnName, Kennung, SADbType.Bit)
+                        icbBase.AddParameter(row.Table.Columns(i).ColumnName, CInt(Kennung), SADbType.Integer)
 
                     Case "Bearbeiter"
                         If String.IsNullOrEmpty(Order.Bearbeiter) = False Then
@@ -312,9 +312,8 @@ Partial Public Class Lexware
                                     icbBase.AddParameter(row.Table.Columns(i).ColumnName, Skontotext, SADbType.VarChar)
                                 ElseIf String.IsNullOrEmpty(Skontotext) = False And row("bFixFaellig") = 1 Then
 
-                                    ' There is no 29/28 fallback here. lTagVonMonat must exist in
-                                    ' the month, otherwise CDate throws outside the Try below.
-                                    If Now.Date.AddDays(rowBed("lTageVorlauf")) > CDate(Now.Date.AddDays(rowBed("lTageVorlauf")).ToString(rowBed("lTagVonMonat") & ".MM.yyyy")) Then
+                                    ' There is no 29/28 fallback here.
+                                    If Now.Date.AddDays(rowBed("lTageVorlauf")).Day > rowBed("lTagVonMonat") Then
                                         Skontotext = Replace(Skontotext, "#Datum/Zahlungsziel", Now.Date.AddDays(rowBed("lTageVorlauf")).AddMonths(1).ToString(rowBed("lTagVonMonat") & ".MM.yyyy"))
 
                                     Else
@@ -480,9 +479,12 @@ Partial Public Class Lexware
 
 
                                 Case "UInt16", "Int16", "UInt32", "Int32", "UInt64",
-                                    "Int64", "Single", "Double", "Decimal", "Byte"
-                                    ' All numeric column types are passed as BigInt.
+                                    "Int64", "Byte"
+                                    ' Integer column types are passed as BigInt.
                                     icbBase.AddParameter(row.Table.Columns(i).ColumnName, row.Item(i), SADbType.BigInt)
+
+                                Case "Single", "Double", "Decimal"
+                                    icbBase.AddParameter(row.Table.Columns(i).ColumnName, row.Item(i), SADbType.Double)
 
                                 Case Else
 
