@@ -128,10 +128,10 @@ Partial Public Class Lexware
                         ' value divided by the source quantity, rounded to 2 places. With
                         ' Summen_netto 100, Artikel_Menge 4 and qty 3 this gives 75. Positions of
                         ' type 1 are always scaled this way.
-                        If (row("PosTyp") = 0 And row("Artikel_Menge") > 0 And qty > 0 And row(a) <> 0) Or (row("PosTyp") = 0 And Gesamtartikelmenge < 0 And qty <> 0) Or row("PosTyp") = 1 Then
+                        If row("Artikel_Menge") <> 0 And ((row("PosTyp") = 0 And row("Artikel_Menge") > 0 And qty > 0 And row(a) <> 0) Or (row("PosTyp") = 0 And Gesamtartikelmenge < 0 And qty <> 0) Or row("PosTyp") = 1) Then
                             lc.AddParameter(row.Table.Columns.Item(a).ColumnName, Math.Round(qty * (row(a) / row("Artikel_Menge")), 2), SADbType.Double)
                         Else
-                            If (row("Artikel_Menge") > 0 And row(a) <> 0) Or Gesamtartikelmenge < 0 Then
+                            If (row("Artikel_Menge") > 0 And row(a) <> 0) Or (Gesamtartikelmenge < 0 And row("Artikel_Menge") <> 0) Then
                                 ' Otherwise the per-unit value is stored. Using the same numbers,
                                 ' 100 / 4 gives 25.
                                 lc.AddParameter(row.Table.Columns.Item(a).ColumnName, Math.Round((row(a) / row("Artikel_Menge")), 2), SADbType.Double)
@@ -239,17 +239,17 @@ Partial Public Class Lexware
                             ' Only batches with free quantity are used, ordered by the last six
                             ' characters of the serial number.
                             Dim Table As DataTable = main.lc.GetTable("SELECT * FROM FK_SerienNr WHERE dftMengeFrei > 0 AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & row("ArtikelNr").ToString.Replace("'", "''") & "') ORDER BY RIGHT(szSerienNr,6)")
+                            Dim restQty As Double = qty
                             For Each rows As DataRow In Table.Rows
                                 ' Batches are used up in the query's order until qty is covered.
                                 ' With qty 10 and free quantities 4 and 8, 4 is taken from the
-                                ' first and 6 from the second. qty is reduced here, so the
-                                ' reservation update below sees only what was left after earlier
-                                ' batches.
-                                If rows("dftMengeFrei") < qty Then
-                                    qty = qty - rows("dftMengeFrei")
+                                ' first and 6 from the second. Only a local remainder is reduced
+                                ' here, so the reservation update below sees the full qty.
+                                If rows("dftMengeFrei") < restQty Then
+                                    restQty = restQty - rows("dftMengeFrei")
                                     Chargenabbuchung(row("lArtikelID"), rows("szSerienNr"), rows("dftMengeFrei"), lNr, AuftragsNr, Kennung, LagerjNr, 1)
                                 Else
-                                    Chargenabbuchung(row("lArtikelID"), rows("szSerienNr"), qty, lNr, AuftragsNr, Kennung, LagerjNr, 1)
+                                    Chargenabbuchung(row("lArtikelID"), rows("szSerienNr"), restQty, lNr, AuftragsNr, Kennung, LagerjNr, 1)
                                     Exit For
                                 End If
                             Next
@@ -262,9 +262,9 @@ Partial Public Class Lexware
                     ' document number. This runs for both delivery notes and invoices, independent
                     ' of ConfigStockItemOnBill.
                     Dim AR_row As DataRow = main.lc.GetRow("SELECT * FROM FK_Artikelreservierung WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & row("ArtikelNr").ToString.Replace("'", "''") & "') AND szVorgang = 'Auftrag < AB " & row("AuftragsNr").ToString.Replace("'", "''") & " >'")
-                    ' If the reservation is covered by qty, it is closed with delivered set to
+                    ' If the open reservation is covered by qty, it is closed with delivered set to
                     ' reserved. Otherwise qty is added to the delivered amount.
-                    If AR_row IsNot Nothing AndAlso AR_row("dftResMenge") <= qty Then
+                    If AR_row IsNot Nothing AndAlso AR_row("dftResMenge") - AR_row("dftGeliefertMenge") <= qty Then
                         main.lc.ExecuteNonQuery("UPDATE FK_Artikelreservierung SET fAbgeschlossen = 1, dftGeliefertMenge = dftResMenge WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & row("ArtikelNr").ToString.Replace("'", "''") & "') AND szVorgang = 'Auftrag < AB " & row("AuftragsNr").ToString.Replace("'", "''") & " >'", True)
                     Else
                         ' qty is written with a dot as the decimal separator so the SQL literal
