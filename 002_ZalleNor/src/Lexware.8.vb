@@ -87,7 +87,7 @@ Partial Public Class Lexware
                                             Else
                                                 lc.AddParameter(row.Table.Columns(k).ColumnName, qty - alte_mengen_summe, SADbType.Double)
                                                 qty = qty - alte_mengen_summe
-                                                qty_ret = qty - alte_mengen_summe
+                                                qty_ret = qty
                                             End If
                                         End If
                                     Else
@@ -124,7 +124,7 @@ Partial Public Class Lexware
                                 row.Item(k) = ItemDatei.LagerID
                             Else
 
-                                If String.IsNullOrEmpty(row.Item(k)) = False Then
+                                If IsDBNull(row.Item(k)) = False AndAlso String.IsNullOrEmpty(row.Item(k).ToString) = False Then
                                     If CInt(row.Item(k)) > 0 Then
                                         lc.AddParameter(row.Table.Columns(k).ColumnName, row.Item(k), SADbType.Integer)
                                         ItemDatei.LagerID = row.Item(k)
@@ -186,7 +186,7 @@ Partial Public Class Lexware
 
                             ElseIf row.Item("PosTyp") = 0 And qty = 0 Then
                                 lc.AddParameter(row.Table.Columns(k).ColumnName, 0, SADbType.Double)
-                            ElseIf (row.Item("Artikel_Menge") > 0 And row.Item(k) > 0) Or Gesamtartikelmenge < 0 Then
+                            ElseIf (row.Item("Artikel_Menge") > 0 And row.Item(k) > 0) Or (Gesamtartikelmenge < 0 And row.Item("Artikel_Menge") <> 0) Then
                                 lc.AddParameter(row.Table.Columns(k).ColumnName, Math.Round(row.Item(k) / row.Item("Artikel_Menge"), 2), SADbType.Double)
                             Else
                                 If row.Item("Artikel_Menge") = 0 Then
@@ -271,6 +271,8 @@ Partial Public Class Lexware
 
             End Try
 
+        Else
+            Return DuplicateItems
         End If
 
 
@@ -403,7 +405,7 @@ Partial Public Class Lexware
                                 If ConfigItemReservation Then
                                     Dim dr_art As DataRow = Nothing
                                     dr_art = main.lc.GetRow("SELECT * FROM FK_Artikelreservierung WHERE lArtikelID = '" & row.Item("lArtikelID") & "' AND szVorgang = 'Auftrag < AB " & row.Item("AuftragsNr").ToString.Replace("'", "''") & " >'")
-                                    If dr_art IsNot Nothing AndAlso dr_art.Item("dftResMenge") <= item.qty Then
+                                    If dr_art IsNot Nothing AndAlso dr_art.Item("dftResMenge") - dr_art.Item("dftGeliefertMenge") <= item.qty Then
                                         main.lc.ExecuteNonQuery("UPDATE FK_Artikelreservierung SET fAbgeschlossen = 1, dftGeliefertMenge = dftResMenge WHERE lArtikelID = '" & row.Item("lArtikelID") & "' AND szVorgang = 'Auftrag < AB " & row.Item("AuftragsNr").ToString.Replace("'", "''") & " >'")
                                     Else
                                         main.lc.ExecuteNonQuery("UPDATE FK_Artikelreservierung Set dftGeliefertMenge = dftGeliefertMenge + '" & item.qty.ToString.Replace(",", ".") & "' WHERE lArtikelID = '" & row.Item("lArtikelID") & "' AND szVorgang = 'Auftrag < AB " & row.Item("AuftragsNr").ToString.Replace("'", "''") & " >'")
@@ -665,7 +667,7 @@ Partial Public Class Lexware
                     If ConfigItemReservation Then
                         Dim dr_art As DataRow = Nothing
                         dr_art = main.lc.GetRow("SELECT * FROM FK_Artikelreservierung WHERE lArtikelID = '" & row.Item("lArtikelID") & "' AND szVorgang = 'Auftrag < AB " & row.Item("AuftragsNr").ToString.Replace("'", "''") & " >'")
-                        If dr_art IsNot Nothing AndAlso dr_art.Item("dftResMenge") <= qty Then
+                        If dr_art IsNot Nothing AndAlso dr_art.Item("dftResMenge") - dr_art.Item("dftGeliefertMenge") <= qty Then
                             main.lc.ExecuteNonQuery("UPDATE FK_Artikelreservierung SET fAbgeschlossen = 1, dftGeliefertMenge = dftResMenge WHERE lArtikelID = '" & row.Item("lArtikelID") & "' AND szVorgang = 'Auftrag < AB " & row.Item("AuftragsNr").ToString.Replace("'", "''") & " >'")
                         Else
                             main.lc.ExecuteNonQuery("UPDATE FK_Artikelreservierung Set dftGeliefertMenge = dftGeliefertMenge + '" & qty.ToString.Replace(",", ".") & "' WHERE lArtikelID = '" & row.Item("lArtikelID") & "' AND szVorgang = 'Auftrag < AB " & row.Item("AuftragsNr").ToString.Replace("'", "''") & " >'")
