@@ -125,7 +125,8 @@ Partial Public Class Lexware
                     main.lc.ExecuteNonQuery(sqlC)
                     main.lc.ExecuteNonQuery(ParameterCommand("UPDATE FK_Artikel SET lTextID_ebay = ? WHERE SheetNr = ?", neueID, ArtikelID))
                 Catch ex As Exception
-
+                    RaiseEvent Message("eBayfeld Anlage Fehler " & ex.Message, "", frmMain.LogIcons.Error)
+                    Return False
                 End Try
 
             End If
@@ -198,7 +199,8 @@ Partial Public Class Lexware
                     main.lc.ExecuteNonQuery(sqlC)
                     main.lc.ExecuteNonQuery(ParameterCommand("UPDATE FK_Artikel SET lTextID_ebay = ? WHERE SheetNr = ?", neueID, ArtikelID))
                 Catch ex As Exception
-
+                    RaiseEvent Message("eBayfeld Anlage Fehler " & ex.Message, "", frmMain.LogIcons.Error)
+                    Return False
                 End Try
 
             End If
@@ -271,7 +273,7 @@ Partial Public Class Lexware
 
                 Else
 
-                    tmpszText = "| " & Charge & " | " & LagerID & " | " & Lagerort & " | " & Datum & " | " & Menge
+                    tmpszText = "| " & Charge & " | " & LagerID & " | " & Lagerort & " | " & Datum & " | " & -Menge
 
                 End If
 
@@ -305,6 +307,7 @@ Partial Public Class Lexware
 
         End If
 
+        Return True
     End Function
 
     Private Function Lagerortzubuchung(ByVal ArtikelNr As String, ByVal ArtikelID As Integer, ByVal Charge As String, ByVal Menge As Double, ByVal LagerID As Integer) As Boolean
