@@ -50,9 +50,7 @@ Partial Public Class Lexware
                         lc.AddParameter(row.Table.Columns.Item(a).ColumnName, lNr, SADbType.VarChar)
                         Continue For
                     Case "Artikel_Menge"
-                        ' The quantity column keeps the source quantity. Only the sum columns
-                        ' below reflect qty.
-                        lc.AddParameter(row.Table.Columns.Item(a).ColumnName, row("Artikel_Menge"), SADbType.Double)
+                        lc.AddParameter(row.Table.Columns.Item(a).ColumnName, qty, SADbType.Double)
                         Continue For
                     Case "AuftragsNr"
                         lc.AddParameter(row.Table.Columns.Item(a).ColumnName, AuftragsNr, SADbType.VarChar)

@@ -146,13 +146,13 @@ Partial Public Class Lexware
                 Case 0 'Auftrag und Rechnung (Standard)
                     whereclause = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = '" & Replace(AuftragFrom, "'", "''") & "' ORDER BY LfdNr"
                 Case 1 'Bestellung und Warenein- bzw. ausgang (meist wird die Ausgangsrechnung direkt gebucht)
-                    ' Positions belong to the AuftragsNr, so the number is first resolved from the
-                    ' BestellNr.
-                    whereclause = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & Replace(AuftragFrom, "'", "''") & "') ORDER BY LfdNr"
+                    ' Positions belong to the AuftragsNr, so the number is taken from the source
+                    ' order found above.
+                    whereclause = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = '" & Replace(mycheck("AuftragsNr").ToString, "'", "''") & "' ORDER BY LfdNr"
                 Case 4 'Direkte Einkaufsrechnung, ohne Bestellung (keine Bestellung und kein Wareneingang)
                     whereclause = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = '" & Replace(AuftragFrom, "'", "''") & "' ORDER BY LfdNr"
                 Case 5 'Anfrage und Rechnung
-                    whereclause = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND BestellNr = '" & Replace(AuftragFrom, "'", "''") & "') ORDER BY LfdNr"
+                    whereclause = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = '" & typeFrom & "' AND AuftragsNr = '" & Replace(mycheck("AuftragsNr").ToString, "'", "''") & "' ORDER BY LfdNr"
             End Select
             resultTable = lc.GetTable(whereclause)
             Dim posRow As DataRow
@@ -174,7 +174,7 @@ Partial Public Class Lexware
                 ' Only PosTyp 0 positions change delivered quantities. Other position types are
                 ' copied as they are.
                 If posRow("PosTyp") = 0 Then
-                    If DuplicateItems1zu1LSRG(posRow, curAuftragTo, type, posRow("Artikel_Menge"), "", posRow("Artikel_Menge")) = False Then
+                    If DuplicateItems1zu1LSRG(posRow, curAuftragTo, type, MengeVerfügbar(posRow("ArtikelNr"), posRow("Artikel_Menge"), newitemsqty), "", posRow("Artikel_Menge")) = False Then
                         RaiseEvent Message("Fehler beim Anlegen von Position " & posRow("Artikel_Bezeichnung"), "", frmMain.LogIcons.Error)
                         ' Aborts mid-loop. Positions already copied stay in the target, and
                         ' neither order is closed or totalled.
