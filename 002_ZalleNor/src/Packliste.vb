@@ -364,6 +364,8 @@ Public Class Packliste
                 ' A warehouse id of 0 is treated as warehouse 1 for batches, stock and
                 ' availability.
                 If rNew.Item("lLagerId") = 0 Then rNew.Item("lLagerId") = 1
+                rArtikel = Nothing
+                tblBestandsoptionenDetail = Nothing
                 If Not String.IsNullOrEmpty(rNew.Item("ArtikelNr")) Then
                     rArtikel = FixRow(lc.GetRow("SELECT * FROM FK_Artikel a LEFT JOIN FK_Text t ON a.lTextID_ebay = t.lID WHERE a.ArtikelNr = '" & Maskiert(rNew.Item("ArtikelNr")) & "'"))
                     If rArtikel IsNot Nothing Then
@@ -539,6 +541,8 @@ Public Class Packliste
                 rNew = schleifenFilter.NewRow
                 rNew.ItemArray = FixRow(schleifenFilter.Rows(0)).ItemArray.Clone
                 If rNew.Item("lLagerId") = 0 Then rNew.Item("lLagerId") = 1
+                rArtikel = Nothing
+                tblBestandsoptionenDetail = Nothing
                 If Not String.IsNullOrEmpty(rNew.Item("ArtikelNr")) Then
                     rArtikel = FixRow(lc.GetRow("SELECT * FROM FK_Artikel a LEFT JOIN FK_Text t ON a.lTextID_ebay = t.lID WHERE a.ArtikelNr = '" & Maskiert(rNew.Item("ArtikelNr")) & "'"))
                     If rArtikel IsNot Nothing Then
