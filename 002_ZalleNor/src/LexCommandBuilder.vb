@@ -74,7 +74,7 @@ Public Class LexCommandBuilder
 		cmd = New SACommand(sql)
 		For i As Integer = 1 To _values.Count
 			fieldName = _fields(i)
-			param = New SAParameter("", CStr(_values(i)))
+			param = New SAParameter("", _values(i))
 			param.SADbType = _types(i)
 			cmd.Parameters.Add(param)
 		Next
