@@ -196,11 +196,13 @@ Public Class VersandDHL
                             result = False
                         End If
                     End If
-                    ' result is not reset for each item. After a "No", every later item asks
-                    ' again, and a "Yes" sets result back to True for the rest of the loop.
+                    ' result is not reset for each item. A "No" ends the loop with result False,
+                    ' and a "Yes" sets result back to True for the rest of the loop.
                     If result = False Then
                         If MessageBox.Show("Mindestens ein Auftrag ist nicht leitcodierbar. Das bedeutet, dass die Anschrift von DHL nicht verifiziert werden konnte. Bitte prüfen Sie, ob die Anschrift korrekt ist." & vbCrLf & "Wollen Sie dennoch übertragen?", "Bestätigung erforderlich", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                             result = True
+                        Else
+                            Exit For
                         End If
                     End If
                 Next
@@ -323,7 +325,7 @@ Public Class VersandDHL
 
             ' Validation always uses the BestellNr reference trimmed to 30 characters. The create
             ' request instead follows v_Referenzangabe with a limit of 35.
-            If Not String.IsNullOrEmpty(CStr(orders.Rows(i)("BestellNr"))) Then
+            If Not String.IsNullOrEmpty(orders.Rows(i)("BestellNr").ToString) Then
                 orderTypes(i).Shipment.ShipmentDetails.customerReference = "Best-Nr " & Versandart.Trimlength(CStr(orders.Rows(i)("BestellNr")), 30)
             End If
 
@@ -397,6 +399,7 @@ Public Class VersandDHL
             Return False
         End Try
 
+        createShipmentOrder = True
         Try
             If Not createShipmentOrderResponse.CreationState Is Nothing Then
 
@@ -499,7 +502,7 @@ Public Class VersandDHL
             Loop While frmMain.BackgroundWorker1.IsBusy
 
         End If
-        Return True
+        Return createShipmentOrder
     End Function
 
     ''' <summary>
@@ -535,7 +538,8 @@ Public Class VersandDHL
                 End If
                 ' The sequence number has the form "AuftragsNr Nr i #SheetNr", for example "A-1001
                 ' Nr 2 #57". createShipmentOrder splits it on '#' to find the order again.
-                shipmentOrder(_counter).sequenceNumber = Versandart.Trimlength(orders.Rows(zeile)("AuftragsNr") & " Nr " & i & " #" & orders.Rows(zeile)("SheetNr"), 30)
+                Dim seqSuffix As String = " Nr " & i & " #" & orders.Rows(zeile)("SheetNr").ToString
+                shipmentOrder(_counter).sequenceNumber = Left(orders.Rows(zeile)("AuftragsNr").ToString, Math.Max(0, 30 - seqSuffix.Length)) & seqSuffix
 
                 shipmentOrder(_counter).Shipment = New de.dhl.cig.ShipmentOrderTypeShipment
                 shipmentOrder(_counter).Shipment.Receiver = New de.dhl.cig.ReceiverType
@@ -603,7 +607,7 @@ Public Class VersandDHL
                             shipmentOrder(_counter).Shipment.ShipmentDetails.customerReference = Versandart.Trimlength("Beleg " & CStr(orders.Rows(zeile)("AuftragsNr")), 35)
                         End If
                     Case 2
-                        If Not String.IsNullOrEmpty(CStr(orders.Rows(zeile)("BestellNr"))) Then
+                        If Not String.IsNullOrEmpty(orders.Rows(zeile)("BestellNr").ToString) Then
                             shipmentOrder(_counter).Shipment.ShipmentDetails.customerReference = Versandart.Trimlength("Best-Nr " & CStr(orders.Rows(zeile)("BestellNr")), 35)
                         End If
                     Case 3
@@ -827,6 +831,11 @@ Public Class VersandDHL
 
             Next
             Datum = Datum.AddDays(AddDays)
+            If Datum.DayOfWeek = DayOfWeek.Saturday And is_Satruday_Workingday = False Then
+                Datum = Datum.AddDays(2)
+            ElseIf Datum.DayOfWeek = DayOfWeek.Sunday Then
+                Datum = Datum.AddDays(1)
+            End If
             Dim d As Date = Datum
             Return d.ToString("yyyy-MM-dd")
         Else
