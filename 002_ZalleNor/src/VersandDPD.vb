@@ -64,6 +64,7 @@ Public Class VersandDPD
         'Header aus DataGridView einfügen
         Dim dpd_avis As Boolean = False
         Dim rowcount As Integer = 0
+        Shipment = True
         Try
             ' The columns are taken from the first row's grid. An empty collection throws here,
             ' which is logged, and the loop below then does nothing.
@@ -127,10 +128,11 @@ Public Class VersandDPD
                 End If
             Catch ex As Exception
                 RaiseEvent AddVersandlog(ex.Message & ",DPD Verarbeitung", frmMain.LogIcons.Error)
+                Shipment = False
             End Try
         End If
 
-        Return True
+        Return Shipment
     End Function
 
     Private _login As Login
@@ -238,7 +240,7 @@ Public Class VersandDPD
             If shipmentservicedata IsNot Nothing Then
                 For Each sd In shipmentservicedata
 
-                    If getAuth.authToken.Length > 0 Then
+                    If getAuth IsNot Nothing AndAlso getAuth.authToken.Length > 0 Then
                         ' A new proxy and a separate storeOrders call are used per shipment. A
                         ' fault therefore affects only that order, and the others of the batch are
                         ' still sent.
@@ -919,7 +921,7 @@ Public Class VersandDPD
         Dim setOrderResp As ZalleNor.com.dpd.cloud.setOrderResponseType
         RaiseEvent AddVersandlog(orders.Rows.Count & " Order(s) zur Übertragung gesammelt", frmMain.LogIcons.Info)
 
-        ' Returns Nothing only when a weight dialog is cancelled.
+        ' Returns Nothing when a weight dialog is cancelled or the batch exceeds 30 labels.
         setOrderReq.OrderDataList = setCloudOrderLive(orders)
         If setOrderReq.OrderDataList Is Nothing Then
             RaiseEvent AddVersandlog("DPD Orderdatenliste ist leer", frmMain.LogIcons.Error)
@@ -1085,6 +1087,7 @@ Public Class VersandDPD
         ' Nothing, which passes the Nothing check in the caller. Shipment only calls this with at
         ' least one row.
         Dim orderdata(0) As ZalleNor.com.dpd.cloud.OrderDataType
+        Dim parcelcount As Integer = 0
         If orders.Rows.Count > 1 Or orders.Rows.Count < 1 Then
             RaiseEvent AddVersandlog(orders.Rows.Count & " Aufträge ausgewählt", frmMain.LogIcons.Info)
         Else
@@ -1092,13 +1095,14 @@ Public Class VersandDPD
         End If
         For i = 0 To orders.Rows.Count - 1
             Try
-                ' The check adds the row index to this row's parcel count, not to the parcels
-                ' collected so far. For example, the third row (i = 2) with 29 parcels gives 31
-                ' and stops. The orders built before it are still returned and sent.
-                If i + orders.Rows(i)("Paketmenge") > 30 Then
+                ' The check adds this row's parcel count to the parcels collected so far. For
+                ' example, 2 parcels collected and a row with 29 parcels gives 31 and stops. Then
+                ' nothing of the batch is returned or sent.
+                If parcelcount + CInt(orders.Rows(i)("Paketmenge")) > 30 Then
                     RaiseEvent AddVersandlog("Es dürfen nur maximal 30 Labels gleichzeitig generiert werden", frmMain.LogIcons.Error)
-                    Return orderdata
+                    Return Nothing
                 End If
+                parcelcount += CInt(orders.Rows(i)("Paketmenge"))
                 RaiseEvent AddVersandlog("Auftrag " & orders.Rows(i)("AuftragsNr") & " wird konvertiert", frmMain.LogIcons.Info)
                 For z As Integer = 1 To orders.Rows(i)("Paketmenge")
 
@@ -1269,20 +1273,16 @@ Public Class VersandDPD
         If Datum Is Nothing Then Datum = Now()
         If Datum < Now.AddDays(1) Then
             Datum = Now
-            ' Every Saturday (unless it is a working day) and every Sunday from today up to today
-            ' + AddDays adds one extra day. Days added by this skipping are not checked again. For
-            ' example, Friday with offset 3 and Saturday not worked gives Friday + 2 + 3 =
-            ' Wednesday.
+            ' Starting today, every Sunday and every Saturday (unless it is a working day) is
+            ' skipped, and each of the AddDays steps lands on the next working day. For example,
+            ' Friday with offset 3 and Saturday not worked gives Wednesday.
             For i = 0 To AddDays
+                If i > 0 Then Datum = Datum.AddDays(1)
                 ' DayOfWeek 0 is Sunday.
-                If Now.AddDays(i).DayOfWeek = 0 Then
+                Do While CDate(Datum).DayOfWeek = DayOfWeek.Sunday OrElse (CDate(Datum).DayOfWeek = DayOfWeek.Saturday AndAlso Not is_Satruday_Workingday)
                     Datum = Datum.AddDays(1)
-                End If
-                If Now.AddDays(i).DayOfWeek = DayOfWeek.Saturday And Not is_Satruday_Workingday Then
-                    Datum = Datum.AddDays(1)
-                End If
+                Loop
             Next
-            Datum = Datum.AddDays(AddDays)
             Return CDate(Datum).ToString("yyyy-MM-dd")
         Else
             Return CDate(Datum).ToString("yyyy-MM-dd")
