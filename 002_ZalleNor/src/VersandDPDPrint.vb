@@ -377,7 +377,7 @@ Public Class VersandDPDPrint
                         End Select
                     Case Spalten.MPSCREF2 '                         'Referenz 2 [String]
                         ' Skipped when BestellNr is empty, so the column is then just "".
-                        If Not String.IsNullOrEmpty(Order("BestellNr")) Then csv.Write(Versandart.Trimlength("BestNr: " & Order("BestellNr"), 35))
+                        If Not String.IsNullOrEmpty(Order("BestellNr").ToString) Then csv.Write(Versandart.Trimlength("BestNr: " & Order("BestellNr"), 35))
                     Case Spalten.MPSCREF3 '                         'Referenz 3 [String]
                         csv.Write(Versandart.Trimlength("KdNr: " & Order("KundenNr"), 35))
                     Case Spalten.MPSCREF4                           'Referenz 4 [String]
@@ -433,6 +433,8 @@ Public Class VersandDPDPrint
                             If fPaketgewicht.ShowDialog = DialogResult.OK Then
                                 csv.Write(Math.Round(fPaketgewicht.Gewicht / 1, 4), 7)
                             Else
+                                csv.Close()
+                                IO.File.Delete(selectedProfile.v_DPDDelisprintExportpath & "\" & filetowatch)
                                 Return False
                             End If
                         Else
