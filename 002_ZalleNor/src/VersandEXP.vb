@@ -104,6 +104,7 @@ Public Class VersandEXP
     Private Function createShipmentOrder(ByVal orders As DataTable) As Boolean
         Dim ex As FileClass
         Dim ext As String
+        Dim curExt As FileClass.FileExtension
         Dim ships() As EXP = ShipmentOrders(orders)
         If ships Is Nothing Then
             Return False
@@ -117,8 +118,10 @@ Public Class VersandEXP
             Select Case ext
                 Case "EXP1"
                     ex = New FileClass(selectedProfile.v_EXPExportpath, FileClass.FileExtension.csv)
+                    curExt = FileClass.FileExtension.csv
                 Case "EXP2"
                     ex = New FileClass(selectedProfile.v_EXPExportpath, FileClass.FileExtension.dat)
+                    curExt = FileClass.FileExtension.dat
                 Case Else
                     RaiseEvent AddVersandlog("Versandart unbekannt", LogIcons.Error)
             End Select
@@ -129,12 +132,22 @@ Public Class VersandEXP
                     For Each ship As EXP In ships
                         ' wenn Adressdaten korrekt (Array nicht leer)
                         If ship.ship IsNot Nothing Then
+                            If ship.Extension <> curExt Then
+                                ex.Close()
+                                curExt = ship.Extension
+                                ex = New FileClass(selectedProfile.v_EXPExportpath, curExt)
+                                If Not ex.Open Then
+                                    RaiseEvent AddVersandlog("Fehler beim Öffnen des Verzeichnisses oder Servers", LogIcons.Error)
+                                    Return False
+                                End If
+                            End If
                             ex.Filename = ship.Name
-                            createShipmentOrder = createShipmentOrder And ex.Write(ship.ship)
-                            If selectedProfile.v_EXP_PrintLabel Then
+                            Dim written As Boolean = ex.Write(ship.ship)
+                            createShipmentOrder = createShipmentOrder And written
+                            If selectedProfile.v_EXP_PrintLabel AndAlso ship.row IsNot Nothing Then
                                 PrintWithFOP(ship, "hellmann.xsl")
                             End If
-                            main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET bStatus_frankiert = 1 WHERE SheetNr = '" & ship.SheetNr & "'")
+                            If written Then main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET bStatus_frankiert = 1 WHERE SheetNr = '" & ship.SheetNr & "'")
                         End If
                     Next
                 Else
@@ -158,6 +171,7 @@ Public Class VersandEXP
         Dim fop As New Process
         Try
             Dim fopxml As String = ExportLxXMLEXP(ship)
+            If fopxml = CStr(False) Then Return False
             If Not File.Exists(Environment.CurrentDirectory & "\" & Vorlage) Or String.IsNullOrEmpty(Vorlage) Then
                 RaiseEvent AddVersandlog("eine Druckvorlage für Labeldruck ist nicht hinterlegt", LogIcons.Error)
             Else
@@ -169,7 +183,9 @@ Public Class VersandEXP
                 fop.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                 RaiseEvent AddVersandlog("Datei Label-" & AuftragsNr & ".pdf wird erstellt", LogIcons.Success)
                 fop.Start()
-                fop.WaitForExit(30000)
+                If Not fop.WaitForExit(30000) OrElse fop.ExitCode <> 0 Then
+                    Throw New Exception("java/FOP wurde nicht rechtzeitig oder nicht erfolgreich beendet")
+                End If
                 System.Threading.Thread.Sleep(500)
                 RaiseEvent AddVersandlog("Datei Label-" & AuftragsNr & ".pdf wird gedruckt", LogIcons.Success)
                 If Not String.IsNullOrEmpty(selectedProfile.v_EXP_Labelprinter) Then
@@ -188,6 +204,8 @@ Public Class VersandEXP
             Dim pdfdateiname As String = String.Empty
             RaiseEvent AddVersandlog("FOP PDF Erzeugung fehlgeschlagen, AuftragsNr: " & AuftragsNr, LogIcons.Error)
             RaiseEvent AddVersandlog(ex.Message, LogIcons.Error)
+        Finally
+            fop.Dispose()
         End Try
     End Function
     '========================================================================================================================================================
@@ -305,7 +323,7 @@ Public Class VersandEXP
 
         'Lieferadresse
         If Not lieferRow Is Nothing Then
-            If String.IsNullOrEmpty(ship.row("Anschrift_Vorname").ToString.Trim & ship.row("Anschrift_Name").ToString.Trim) = False AndAlso lfAR.Item("Anschrift_Anrede") <> "Firma" Then
+            If String.IsNullOrEmpty(ship.row("Anschrift_Vorname").ToString.Trim & ship.row("Anschrift_Name").ToString.Trim) = False AndAlso ship.row("Anschrift_Anrede") <> "Firma" Then
                 dat.Auftrag.Lieferadresse.LieferAnrede = ship.row("Anschrift_Anrede")
             Else
                 dat.Auftrag.Lieferadresse.LieferAnrede = String.Empty
@@ -397,6 +415,7 @@ Public Class VersandEXP
             Serializer.serializeProfile(dat, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\" & Application.ProductName & "\tmp\" & "Label-" & AuftragsNr & ".xml", GetType(Data), "", "Ust_Proz", "Ust-Proz")
         Catch ex As Exception
             RaiseEvent AddVersandlog(ex.Message, LogIcons.Error)
+            Return CStr(False)
         End Try
         Return Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\" & Application.ProductName & "\tmp\" & "Label-" & AuftragsNr & ".xml"
 #End Region
@@ -548,9 +567,9 @@ Public Class VersandEXP
             tmppal.Artikel.Add(tmpart)
             tmppal.Palettengewicht += Math.Round(pal8Gewicht * pal8Count, 4)
             If pal30Count <> 0 Then
-                QP = InputBox("Palette für 8 Tische mit Stühle Landhaus" & vbNewLine & vbNewLine & CStr(pal8Count) & " Tische vorhanden", "Angabe Stühle auf Restpalette", "0")
+                QP = CInt(Val(InputBox("Palette für 8 Tische mit Stühle Landhaus" & vbNewLine & vbNewLine & CStr(pal8Count) & " Tische vorhanden", "Angabe Stühle auf Restpalette", "0")))
             ElseIf pal40Count <> 0 Then
-                QP = InputBox("Palette für 8 Tische mit Stühle Bayern" & vbNewLine & vbNewLine & CStr(pal8Count) & " Tische vorhanden", "Angabe Stühle auf Restpalette", "0")
+                QP = CInt(Val(InputBox("Palette für 8 Tische mit Stühle Bayern" & vbNewLine & vbNewLine & CStr(pal8Count) & " Tische vorhanden", "Angabe Stühle auf Restpalette", "0")))
             End If
 
             ' 30 Stühle Landhaus
@@ -589,9 +608,9 @@ Public Class VersandEXP
             tmppal.Artikel.Add(tmpart)
             tmppal.Palettengewicht += Math.Round(pal10Gewicht * pal10Count, 4)
             If pal30Count <> 0 Then
-                QP = InputBox("Palette für 10 Tische mit Stühle Landhaus" & vbNewLine & vbNewLine & CStr(pal10Count) & " Tische vorhanden", "Angabe Stühle auf Restpalette", "0")
+                QP = CInt(Val(InputBox("Palette für 10 Tische mit Stühle Landhaus" & vbNewLine & vbNewLine & CStr(pal10Count) & " Tische vorhanden", "Angabe Stühle auf Restpalette", "0")))
             ElseIf pal40Count <> 0 Then
-                QP = InputBox("Palette für 10 Tische mit Stühle Bayern" & vbNewLine & vbNewLine & CStr(pal10Count) & " Tische vorhanden", "Angabe Stühle auf Restpalette", "0")
+                QP = CInt(Val(InputBox("Palette für 10 Tische mit Stühle Bayern" & vbNewLine & vbNewLine & CStr(pal10Count) & " Tische vorhanden", "Angabe Stühle auf Restpalette", "0")))
             End If
 
             ' 30 Stühle Landhaus
@@ -654,6 +673,7 @@ Public Class VersandEXP
 
 
         EXP1.SheetNr = row.Item("SheetNr")
+        EXP1.Extension = FileClass.FileExtension.csv
         EXP1.ship = "E1;" & selectedProfile.v_EXP1KDNR & ";" & CDate(row.Item("tsLieferTermin")).ToString("ddMMyyyy") & ";" & vbNewLine
 
         ' Liefearadresse ermitteln
@@ -741,33 +761,33 @@ Public Class VersandEXP
 
         For Each Pal As EXP1Pal In EXP1Pal
             If Pal.Artikel.Count = 1 Then
-                If Stehtisch.Contains(Pal.Artikel.Item(0).ArtikelNr) Then
+                If Stehtisch.Contains("," & Pal.Artikel.Item(0).ArtikelNr & ",") Then
                     Stehtischcount += 1
                     Stehtischgewicht += Pal.Palettengewicht
                 End If
-                If Tisch8.Contains(Pal.Artikel.Item(0).ArtikelNr) Then
+                If Tisch8.Contains("," & Pal.Artikel.Item(0).ArtikelNr & ",") Then
                     Tisch8Count += 1
                     Tisch8gewicht += Pal.Palettengewicht
                 End If
-                If Tisch10.Contains(Pal.Artikel.Item(0).ArtikelNr) Then
+                If Tisch10.Contains("," & Pal.Artikel.Item(0).ArtikelNr & ",") Then
                     Tisch10Count += 1
                     Tisch10gewicht += Pal.Palettengewicht
                 End If
-                If Stuhl30.Contains(Pal.Artikel.Item(0).ArtikelNr) Then
+                If Stuhl30.Contains("," & Pal.Artikel.Item(0).ArtikelNr & ",") Then
                     Stuhl30Count += 1
                     Stuhl30gewicht += Pal.Palettengewicht
                 End If
-                If Stuhl40.Contains(Pal.Artikel.Item(0).ArtikelNr) Then
+                If Stuhl40.Contains("," & Pal.Artikel.Item(0).ArtikelNr & ",") Then
                     Stuhl40Count += 1
                     Stuhl40gewicht += Pal.Palettengewicht
                 End If
             ElseIf Pal.Artikel.Count = 2 Then
                 For Each PalArt As EXP1Artikel In Pal.Artikel
-                    If Stuhl30.Contains(PalArt.ArtikelNr) Then
+                    If Stuhl30.Contains("," & PalArt.ArtikelNr & ",") Then
                         Tisch8And30Count += 1
                         Tisch8And30Gewicht += Pal.Palettengewicht
                     End If
-                    If Stuhl40.Contains(PalArt.ArtikelNr) Then
+                    If Stuhl40.Contains("," & PalArt.ArtikelNr & ",") Then
                         Tisch8And40Count += 1
                         Tisch8And40Gewicht += Pal.Palettengewicht
                     End If
@@ -816,6 +836,7 @@ Public Class VersandEXP
 
     Private Function EXP2(ByVal row As DataRow) As EXP
         EXP2.SheetNr = row.Item("SheetNr")
+        EXP2.Extension = FileClass.FileExtension.dat
         EXP2.Name = "TRSSPE" & row.Item("AuftragsNr")
         EXP2.row = row ' Enthält alle Auftragsdaten mit der SheetNr
         ' Pflichtelemente müssen gefüllt sein, sonst komplette Verarbeitung abbrechen
@@ -991,6 +1012,8 @@ Public Class VersandEXP
             Else
                 EXP2C &= RegexUtilities.FillWith((row.Item("Anschrift_Vorname") & " " & row.Item("Anschrift_Name")).ToString, 35, " "c, True)
             End If
+        Else
+            EXP2C &= RegexUtilities.FillWith("", 35, " "c, True)
         End If
         ' E Bundesland 2stellig
         EXP2C &= RegexUtilities.FillWith("", 1, " "c, True)
@@ -1154,7 +1177,7 @@ Public Class VersandEXP
                 Select Case Versandtyp
                     Case "EXP1"
                         RaiseEvent AddVersandlog("Dateiexport Emons", LogIcons.Info)
-                        If Not String.IsNullOrEmpty(orders.Rows(i).Item("BestellNr")) Then
+                        If Not String.IsNullOrEmpty(orders.Rows(i).Item("BestellNr").ToString) Then
                             ships(i) = EXP1(orders.Rows(i))
                             RaiseEvent AddVersandlog("Auftrag " & orders.Rows(i).Item("AuftragsNr") & " konvertiert", LogIcons.Success)
                         Else
