@@ -204,7 +204,7 @@ sb.ToString &
                     End Using
 
                     ' GetResponse throws WebException for non-success HTTP status. That falls into
-                    ' the generic Catch, which returns False without logging.
+                    ' the generic Catch, which logs the message and returns False.
                     Using responseStream As Stream = CType(hwr.GetResponse, HttpWebResponse).GetResponseStream
                         responseData = New StreamReader(responseStream).ReadToEnd
                     End Using
@@ -214,6 +214,7 @@ sb.ToString &
                     RaiseEvent AddVersandlog("SoapException Category:Code:Message= " & ex.Detail.LastChild.InnerText, frmMain.LogIcons.Error)
                     Return False
                 Catch ex As Exception
+                    RaiseEvent AddVersandlog("UPS Übertragung fehlerhaft, " & ex.Message, frmMain.LogIcons.Error)
                     Return False
                 End Try
                 ' The response is parsed as text, not XML, so it only works while UPS uses the
@@ -280,6 +281,7 @@ sb.ToString &
                             End If
                         Next
                     Catch ex As Exception
+                        RaiseEvent AddVersandlog(ex.Message & ", UPS Etikett speichern", frmMain.LogIcons.Error)
                         Return False
                     End Try
                 ElseIf responseData.Contains("<err:Description>") Then
@@ -342,7 +344,7 @@ sb.ToString &
                 order.Shipper.Address.City = Trimlength(main.selectedProfile.v_AbsenderOrt, 30).Trim
                 order.Shipper.Address.CountryCode = GetIsoCode(main.selectedProfile.v_AbsenderLand, isocode.ISO_3166_ALPHA_2)
                 order.Shipper.Address.PostalCode = Trimlength(main.selectedProfile.v_AbsenderPlz, 9).Trim
-                If String.IsNullOrEmpty(Trimlength(main.selectedProfile.v_AbsenderVorname & " " & main.selectedProfile.v_AbsenderNachname, 35).Trim) Then
+                If Not String.IsNullOrEmpty(Trimlength(main.selectedProfile.v_AbsenderVorname & " " & main.selectedProfile.v_AbsenderNachname, 35).Trim) Then
                     order.Shipper.AttentionName = Trimlength(main.selectedProfile.v_AbsenderVorname & " " & main.selectedProfile.v_AbsenderNachname, 35).Trim
                 Else
                     order.Shipper.AttentionName = Trimlength(main.selectedProfile.v_AbsenderFirma, 35).Trim
