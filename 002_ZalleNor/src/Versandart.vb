@@ -1742,7 +1742,7 @@ Public Class Versandart
                 name3 = Trimlength(row.Item("ABS_Ansprech"), maxlenght)
             End If
             If Not String.IsNullOrEmpty(row.Item("ABS_Zusatz").ToString.Trim) Or Not String.IsNullOrEmpty(row.Item("ABS_Ansprech").ToString.Trim) Then
-                If Not String.IsNullOrEmpty(row.Item("ABS_Zusatz")) Then
+                If Not String.IsNullOrEmpty(row.Item("ABS_Zusatz").ToString.Trim) Then
                     name2 = Trimlength(row.Item("ABS_Zusatz"), maxlenght)
                 Else
                     name2 = Trimlength(row.Item("ABS_Ansprech"), maxlenght)
@@ -1785,8 +1785,12 @@ Public Class Versandart
                 name2 = Trimlength(row.Item("Anschrift_Zusatz").ToString.Trim, maxlenght)
                 name3 = Trimlength(row.Item("Anschrift_Ansprech").ToString.Trim, maxlenght)
             End If
-            If (Not String.IsNullOrEmpty(row.Item("Anschrift_Zusatz").ToString.Trim) Or Not String.IsNullOrEmpty(row.Item("Anschrift_Ansprech").ToString.Trim)) AndAlso Not String.IsNullOrEmpty(row.Item("Anschrift_Zusatz")) Then
-                name2 = Trimlength(row.Item("Anschrift_Zusatz").ToString.Trim, maxlenght)
+            If Not String.IsNullOrEmpty(row.Item("Anschrift_Zusatz").ToString.Trim) Or Not String.IsNullOrEmpty(row.Item("Anschrift_Ansprech").ToString.Trim) Then
+                If Not String.IsNullOrEmpty(row.Item("Anschrift_Zusatz").ToString.Trim) Then
+                    name2 = Trimlength(row.Item("Anschrift_Zusatz").ToString.Trim, maxlenght)
+                Else
+                    name2 = Trimlength(row.Item("Anschrift_Ansprech").ToString.Trim, maxlenght)
+                End If
             End If
         ElseIf String.IsNullOrEmpty(name3) And Not String.IsNullOrEmpty(row.Item("Anschrift_Zusatz").ToString.Trim + row.Item("Anschrift_Ansprech").ToString.Trim) Then
             name3 = Trimlength(row.Item("Anschrift_Zusatz").ToString.Trim + " " + row.Item("Anschrift_Ansprech").ToString.Trim, maxlenght)
