@@ -4,7 +4,8 @@ Public Class Zugferd
     Function CreateInvoice(ByVal AuftragsNr As String) As String
         ' Single quotes are doubled so the order number stays inside the SQL string literal.
         Dim row As DataRow = main.lc.GetRow("SELECT * FROM FK_Auftrag WHERE AuftragsNr = '" & Replace(AuftragsNr, "'", "''") & "' AND AuftragsKennung = 3")
-        Dim InvoiceDescriptor As InvoiceDescriptor = InvoiceDescriptor.CreateInvoice(row("AuftragsNr"), New Date(row("Datum_erfassung")), CurrencyCodes.EUR, "")
+        If row Is Nothing Then Throw New ArgumentException("Auftrag nicht gefunden: " & AuftragsNr, "AuftragsNr")
+        Dim InvoiceDescriptor As InvoiceDescriptor = InvoiceDescriptor.CreateInvoice(row("AuftragsNr"), CDate(row("Datum_erfassung")), CurrencyCodes.EUR, "")
         InvoiceDescriptor.Name = "WARENRECHNUNG"
         InvoiceDescriptor.ReferenceOrderNo = "AB-312"
         InvoiceDescriptor.AddNote("Rechnung gemäß Bestellung Nr. 2013-471331 vom 01.03.2013.", SubjectCodes.Unknown, ContentCodes.Unknown)
@@ -24,18 +25,19 @@ Public Class Zugferd
         InvoiceDescriptor.AddLogisticsServiceCharge(5.8D, "Versandkosten", TaxTypes.VAT, TaxCategoryCodes.S, 7D)
 
         InvoiceDescriptor.AddTradePaymentTerms("Zahlbar innerhalb 30 Tagen netto bis 04.04.2018", New Date(2018, 4, 4))
-        InvoiceDescriptor.AddTradePaymentTerms("3% Skonto innerhalb 10 Tagen bis 15.03.2018", New Date(2018, 3, 15), PaymentTermsType.Skonto, 30, 3D)
+        InvoiceDescriptor.AddTradePaymentTerms("3% Skonto innerhalb 10 Tagen bis 15.03.2018", New Date(2018, 3, 15), PaymentTermsType.Skonto, 10, 3D)
 
         ' The path is relative to the working directory, and FileMode.Create overwrites the file
         ' on every call. The function returns Nothing, so the invoice is only available through
         ' this file.
-        Dim fs As New FileStream("a.xml", FileMode.Create, FileAccess.Write)
+        Using fs As New FileStream("a.xml", FileMode.Create, FileAccess.Write)
 
         ' Written as ZUGFeRD 2.3, Comfort profile, in CII syntax.
         InvoiceDescriptor.Save(fs, ZUGFeRDVersion.Version23, s2industries.ZUGFeRD.Profile.Comfort, ZUGFeRDFormats.CII)
 
         fs.Flush()
         fs.Close()
+        End Using
 
     End Function
 End Class
