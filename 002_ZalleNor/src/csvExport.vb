@@ -208,7 +208,7 @@ Public Class csvExport
                                     ' szBemerkung is split on single spaces, and it needs at least
                                     ' three parts. For "a b c" the carrier is "b" and the tracking
                                     ' number is "c". With fewer parts both fields stay empty.
-                                    Dim Sub0 As String() = Split(Row2("szBemerkung"), " ")
+                                    Dim Sub0 As String() = Split(Row2("szBemerkung").ToString(), " ")
                                     If Sub0.Count > 2 Then
                                         ZeilenString += Sub0(1) & ";"
 
@@ -220,7 +220,7 @@ Public Class csvExport
                                     RaiseEvent Message("Bemerkung Kontaktnotiz Fehler", frmMain.LogIcons.Error)
                                 End Try
                                 Try
-                                    Dim Sub0 As String() = Split(Row2("szBemerkung"), " ")
+                                    Dim Sub0 As String() = Split(Row2("szBemerkung").ToString(), " ")
                                     If Sub0.Count > 2 Then
                                         ZeilenString += Sub0(2) & ";"
 
@@ -257,7 +257,7 @@ Public Class csvExport
 
                         Next
                     Else
-                        RaiseEvent Message("Beleg " & orders(i).Cells("Etikett").Value & " Fehler beim Ermitteln der Paketnummer", frmMain.LogIcons.Error)
+                        RaiseEvent Message("Beleg " & orders(i).Cells("AuftragsNr").Value & " Fehler beim Ermitteln der Paketnummer", frmMain.LogIcons.Error)
                     End If
                 End If
             Next
