@@ -166,6 +166,13 @@ Public Class csvImport
                         ' places.
                         If IsNumeric(selectedProfile.Specialcodestring) Then item.Lagerort = selectedProfile.Specialcodestring & " | "
                     End If
+                    If selectedProfile.Specialcode.Contains("1029") Then
+                        If item.itemKey.Contains("|") Then
+                            ' Specialcode 1029 keeps only the trimmed part before the first
+                            ' "|".
+                            item.itemKey = (Split(item.itemKey, "|"))(0).Trim
+                        End If
+                    End If
                     If Not selectedProfile.Pos_nicht_zusammenfassen Then
                         For Each ex As IPluginLP.item In liste.Items
                             ' In Visual Basic an empty string equals Nothing, so positions with an
@@ -173,7 +180,7 @@ Public Class csvImport
                             If ex.charge = Nothing Then
                                 ' Without a charge, rows merge on article key, storage place and
                                 ' date. An empty article key never merges.
-                                If ex.itemKey = item.itemKey And Not item.itemKey = Nothing And item.Lagerort = ex.Lagerort And item.Datum = ex.Datum Then
+                                If ex.itemKey = item.itemKey And Not item.itemKey = Nothing And item.Lagerort = ex.Lagerort And item.Datum = ex.Datum And item.charge = ex.charge Then
                                     ex.qty += item.qty
                                     ' The merged position keeps the row number of the latest
                                     ' source row.
@@ -251,15 +258,6 @@ Public Class csvImport
                                 Next
                                 item.description = "SN: " & item.description
                             End If
-                        End If
-
-                        If selectedProfile.Specialcode.Contains("1029") Then
-                            If item.itemKey.Contains("|") Then
-                                ' Specialcode 1029 keeps only the trimmed part before the first
-                                ' "|", and only for positions added as new.
-                                item.itemKey = (Split(item.itemKey, "|"))(0).Trim
-                            End If
-
                         End If
 
 
@@ -423,7 +421,7 @@ Public Class csvImport
         ' additional text.
         If selectedProfile.mitCharge = False And selectedProfile.mitZusatzangaben = True And line.Count > 2 Then
 
-            If Not String.IsNullOrEmpty(line(iCharge + inc)) Then
+            If iCharge > -1 AndAlso line.Count > iCharge + inc AndAlso Not String.IsNullOrEmpty(line(iCharge + inc)) Then
                 If item.qty = 1 Then
                     item.description = selectedProfile.OrderPostextZusatzbezeichnung_2_Menge1 & line(iCharge + inc)
                 Else
