@@ -69,6 +69,11 @@ Partial Public Class frmLager
             End If
 
             Dim artdr As DataRow = lc.GetRow("SELECT Bezeichnung, fSerienChargenNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "')")
+            If artdr Is Nothing Then
+                AddLogLager("Artikel " & txtumbArtikel.Text & " nicht vorhanden", "", frmMain.LogIcons.Error)
+                txtumbArtikel.Text = String.Empty
+                Exit Sub
+            End If
 
             If artdr("fSerienChargenNr") = 1 Then
                 If rbEinbuchen.Checked Then txtumbLagerVon.Enabled = False : txtumbLagerZu.Enabled = True
@@ -128,6 +133,7 @@ Partial Public Class frmLager
                             Dim Menge As Double = lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE dftMengeFrei > 0 AND " & "(szSerienNr LIKE '" & txtumbLagerVon.Text.Replace("'", "''") & "' OR szSerienNr LIKE '" & txtumbLagerVon.Text.Replace("'", "''") & "#______') AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))")
                             If Menge < lagervonmenge Then
                                 AddLogLager("Artikelmenge im Lager " & txtumbLagerVon.Text & " (" & Menge & ") kleiner als zu entnehmende Menge (" & lagervonmenge & ")", "", frmMain.LogIcons.Error)
+                                Exit Sub
                             Else
                                 txtumbLagerZu.Tag = txtumbLagerZu.Focus()
                             End If
@@ -158,7 +164,7 @@ Partial Public Class frmLager
                     ElseIf rbUmbuchen.Checked Then
                         AddLogLager("Artikel '" + txtumbArtikel.Text.Replace(vbNewLine, "") + "' ist kein Chargenartikel, Umbuchung nicht möglich...", "", frmMain.LogIcons.Error)
                         Verwerfen()
-                    ElseIf rbnKorrektur.Enabled Then
+                    ElseIf rbnKorrektur.Checked Then
                         AddLogLager("Artikel '" + txtumbArtikel.Text.Replace(vbNewLine, "") + "' Bestand wird geprüft und ggfs. korrigiert...", "", frmMain.LogIcons.Info)
                         btnKorrektur_Click(Nothing, Nothing)
                         Exit Sub
