@@ -349,9 +349,9 @@ Partial Public Class frmLager
         btnPrintArtikeletikett.Visible = rbnArtikeletiketten.Checked
         Label10.Visible = Not rbnArtikeletiketten.Checked
         txtumbLagerZu.Visible = Not rbnArtikeletiketten.Checked
-        txtumbLagerZu.Enabled = Not rbnArtikeletiketten.Checked
+        txtumbLagerZu.Enabled = Not rbnArtikeletiketten.Checked AndAlso Not rbAusbuchen.Checked
 
-        txtumbLagerVon.Enabled = rbnArtikeletiketten.Checked
+        txtumbLagerVon.Enabled = rbnArtikeletiketten.Checked OrElse rbAusbuchen.Checked
         If rbnArtikeletiketten.Checked Then
             Label9.Text = "Charge"
             ' Checking stock-out here runs its handler, which stores Ausbuchen as the remembered
