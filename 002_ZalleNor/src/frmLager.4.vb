@@ -157,13 +157,13 @@ Partial Public Class frmLager
                             With tmpItem
                                 Select Case selectedProfile.DatensammlerimportTyp
                                     Case 3
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerVon.Text = ";"
                                         Else
-                                            If csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                                txtumbLagerVon.Text = Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(0).Trim & ";"
+                                            If csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                                txtumbLagerVon.Text = Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(0).Trim & ";"
                                             Else
-                                                txtumbLagerVon.Text = csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Trim & ";"
+                                                txtumbLagerVon.Text = csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Trim & ";"
                                             End If
                                         End If
                                         If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(3)) Then
@@ -171,10 +171,10 @@ Partial Public Class frmLager
                                         Else
                                             txtumbLagerVon.Text &= csvImport.SplitCSVString(strLine, 1)(3).Trim & ";"
                                         End If
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerVon.Text &= ";"
-                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                            txtumbLagerVon.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(1).Trim & ";"
+                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                            txtumbLagerVon.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(1).Trim & ";"
                                         Else
                                             txtumbLagerVon.Text &= ";"
                                         End If
@@ -187,6 +187,8 @@ Partial Public Class frmLager
                                 End Select
                             End With
                         Catch ex As Exception
+                            log.AddLog("Artikel " & txtumbArtikel.Text.Replace(vbNewLine, "") & ", Charge konnte nicht ermittelt werden, kann nicht umgebucht werden: " & ex.Message, "", frmLog.LogIcons.Error, frmLog.LogMode.Lagermodul)
+                            Continue For
                         End Try
 
                         Dim intAvailable As Double
@@ -218,13 +220,13 @@ Partial Public Class frmLager
 
                                 Select Case selectedProfile.DatensammlerimportTyp
                                     Case 3
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerZu.Text = ";"
                                         Else
-                                            If csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                                txtumbLagerZu.Text = Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(0).Trim & ";"
+                                            If csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                                txtumbLagerZu.Text = Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(0).Trim & ";"
                                             Else
-                                                txtumbLagerZu.Text = csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Trim & ";"
+                                                txtumbLagerZu.Text = csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Trim & ";"
                                             End If
                                         End If
                                         If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(3)) Then
@@ -232,10 +234,10 @@ Partial Public Class frmLager
                                         Else
                                             txtumbLagerZu.Text &= csvImport.SplitCSVString(strLine, 1)(3).Trim & ";"
                                         End If
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerZu.Text &= ";"
-                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                            txtumbLagerZu.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(1).Trim & ";"
+                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                            txtumbLagerZu.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(1).Trim & ";"
                                         Else
                                             txtumbLagerZu.Text &= ";"
                                         End If
@@ -243,6 +245,8 @@ Partial Public Class frmLager
                                         txtumbLagerZu.Text = tmpItem.ChargeneintragGet
                                 End Select
                             Catch ex As Exception
+                                log.AddLog("Artikel " & txtumbArtikel.Text.Replace(vbNewLine, "") & ", Zielcharge konnte nicht ermittelt werden, Menge " & tmpItem.qty & " wurde ausgebucht, aber nicht eingebucht: " & ex.Message, "", frmLog.LogIcons.Error, frmLog.LogMode.Lagermodul)
+                                Continue For
                             End Try
 
                             btnEinbuchen_Click(Nothing, Nothing)
@@ -254,13 +258,13 @@ Partial Public Class frmLager
                             With tmpItem
                                 Select Case selectedProfile.DatensammlerimportTyp
                                     Case 3
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerVon.Text = ";"
                                         Else
-                                            If csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                                txtumbLagerVon.Text = Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(0).Trim & ";"
+                                            If csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                                txtumbLagerVon.Text = Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(0).Trim & ";"
                                             Else
-                                                txtumbLagerVon.Text = csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Trim & ";"
+                                                txtumbLagerVon.Text = csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Trim & ";"
                                             End If
                                         End If
                                         If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(3)) Then
@@ -268,10 +272,10 @@ Partial Public Class frmLager
                                         Else
                                             txtumbLagerVon.Text &= csvImport.SplitCSVString(strLine, 1)(3).Trim & ";"
                                         End If
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerVon.Text &= ";"
-                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                            txtumbLagerVon.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(1).Trim & ";"
+                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                            txtumbLagerVon.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(1).Trim & ";"
                                         Else
                                             txtumbLagerVon.Text &= ";"
                                         End If
@@ -294,13 +298,13 @@ Partial Public Class frmLager
                             With tmpItem
                                 Select Case selectedProfile.DatensammlerimportTyp
                                     Case 3
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerZu.Text = ";"
                                         Else
-                                            If csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                                txtumbLagerZu.Text = Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(0).Trim & ";"
+                                            If csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                                txtumbLagerZu.Text = Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(0).Trim & ";"
                                             Else
-                                                txtumbLagerZu.Text = csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Trim & ";"
+                                                txtumbLagerZu.Text = csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Trim & ";"
                                             End If
                                         End If
                                         If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(3)) Then
@@ -308,10 +312,10 @@ Partial Public Class frmLager
                                         Else
                                             txtumbLagerZu.Text &= csvImport.SplitCSVString(strLine, 1)(3).Trim & ";"
                                         End If
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerZu.Text &= ";"
-                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                            txtumbLagerZu.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(1).Trim & ";"
+                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                            txtumbLagerZu.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(1).Trim & ";"
                                         Else
                                             txtumbLagerZu.Text &= ";"
                                         End If
@@ -334,13 +338,13 @@ Partial Public Class frmLager
                             With tmpItem
                                 Select Case selectedProfile.DatensammlerimportTyp
                                     Case 3
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerVon.Text = ";"
                                         Else
-                                            If csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                                txtumbLagerVon.Text = Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(0).Trim & ";"
+                                            If csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                                txtumbLagerVon.Text = Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(0).Trim & ";"
                                             Else
-                                                txtumbLagerVon.Text = csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Trim & ";"
+                                                txtumbLagerVon.Text = csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Trim & ";"
                                             End If
                                         End If
                                         If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(3)) Then
@@ -348,10 +352,10 @@ Partial Public Class frmLager
                                         Else
                                             txtumbLagerVon.Text &= csvImport.SplitCSVString(strLine, 1)(3).Trim & ";"
                                         End If
-                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte)) Then
+                                        If String.IsNullOrEmpty(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte)) Then
                                             txtumbLagerVon.Text &= ";"
-                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intLagerSpalte).Contains("|") Then
-                                            txtumbLagerVon.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intLagerSpalte), "|")(1).Trim & ";"
+                                        ElseIf csvImport.SplitCSVString(strLine, 1)(intChargeSpalte).Contains("|") Then
+                                            txtumbLagerVon.Text &= Split(csvImport.SplitCSVString(strLine, 1)(intChargeSpalte), "|")(1).Trim & ";"
                                         Else
                                             txtumbLagerVon.Text &= ";"
                                         End If
