@@ -87,9 +87,9 @@ Partial Public Class frmLager
                         ' booking.
                         If main.selectedProfile.DatensammlerimportTyp = 3 Then
                             ' Without both ';' and '|', the whole text is used as the batch and
-                            ' the location comes from the combo box.
+                            ' the location comes from the combo box. A missing third part is empty.
                             If Not String.IsNullOrEmpty(txtumbLagerZu.Text) AndAlso txtumbLagerZu.Text.Contains("|") AndAlso txtumbLagerZu.Text.Contains(";") Then
-                                lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), Split(txtumbLagerZu.Text, ";")(0).Trim, txtumbMenge.Text.Replace(".", ","), Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(1).Trim, Split(txtumbLagerZu.Text, ";")(2).Trim)
+                                lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), Split(txtumbLagerZu.Text, ";")(0).Trim, txtumbMenge.Text.Replace(".", ","), Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(1).Trim, If(Split(txtumbLagerZu.Text, ";").Length > 2, Split(txtumbLagerZu.Text, ";")(2).Trim, ""))
                                 ' The article's stock is set to the sum of free quantities at that
                                 ' location, not increased by the entered quantity.
                                 frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), main.lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim.Replace("'", "''") & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim)
@@ -97,7 +97,7 @@ Partial Public Class frmLager
                                 lw.Chargenzubuchungmanuell(dr("SheetNr"), Split(txtumbLagerZu.Text, ";")(0).Trim, Now.ToString("yyMMdd"), CDbl(txtumbMenge.Text.Replace(".", ",")), "", False, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim)
                             Else
                                 lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), txtumbLagerZu.Text, txtumbMenge.Text.Replace(".", ","), CStr(umlagerid), "", "")
-                                frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), main.lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & umlagerid & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", 1)
+                                frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), main.lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & umlagerid & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", umlagerid)
                                 lw.Lagerbuchung(dr("ArtikelNr"), txtumbMenge.Text.Replace(".", ","), Now, "Manueller Zugang", True, "", umlagerid)
                                 lw.Chargenzubuchungmanuell(dr("SheetNr"), txtumbLagerZu.Text, Now.ToString("yyMMdd"), CDbl(txtumbMenge.Text.Replace(".", ",")), "", False, umlagerid)
                             End If
@@ -121,7 +121,7 @@ Partial Public Class frmLager
 
                         If main.selectedProfile.DatensammlerimportTyp = 3 Then
                             If Not String.IsNullOrEmpty(txtumbLagerZu.Text) AndAlso txtumbLagerZu.Text.Contains("|") AndAlso txtumbLagerZu.Text.Contains(";") Then
-                                lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), "", txtumbMenge.Text.Replace(".", ","), Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(1).Trim, Split(txtumbLagerZu.Text, ";")(2).Trim)
+                                lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), "", txtumbMenge.Text.Replace(".", ","), Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(1).Trim, If(Split(txtumbLagerZu.Text, ";").Length > 2, Split(txtumbLagerZu.Text, ";")(2).Trim, ""))
                                 ' The booking text comes from lblArtikel.Tag when it is set.
                                 ' Otherwise it is "Manueller Zugang".
                                 lw.Lagerbuchung(dr("ArtikelNr"), txtumbMenge.Text.Replace(".", ","), Now, IIf(String.IsNullOrEmpty(lblArtikel.Tag), "Manueller Zugang", lblArtikel.Tag), True, "", Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim)
