@@ -32,7 +32,7 @@ Partial Public Class frmLager
                                 LagerLoS = Split(t(1), "|")(0).Trim
                                 LagerLoT = Split(t(1), "|")(1).Trim
                             Else
-                                AddLogLager("Artikel " & txtumbArtikel.Text & " '" & txtumbLagerVon.Text & "': Wert liegt im falschen Format vor", "", frmMain.LogIcons.Error)
+                                AddLogLager("Artikel " & txtumbArtikel.Text & " '" & Join(t, ";") & "': Wert liegt im falschen Format vor", "", frmMain.LogIcons.Error)
                                 er = True
                                 Exit Sub
                             End If
