@@ -73,7 +73,7 @@ Public Class frmLog
         Dim i_msg As String = ""
         For Each s As String In reader
 
-            If i_msg.Length + s.Length > 250 Then
+            If i_msg <> "" AndAlso i_msg.Length + s.Length > 250 Then
                 lvi = lstLog.Items.Insert(0, "")
 
                 If i_msg <> "" And icon > -1 Then
