@@ -32,7 +32,7 @@ Partial Public Class frmMain
                                     ' Domestic customers with a company name always get one. Those
                                     ' without a company name get one only if fUseElectronicInvoice
                                     ' is 1.
-                                    If String.IsNullOrEmpty(CStr(dtKunde("Anschrift_Firma"))) Then
+                                    If String.IsNullOrEmpty(dtKunde("Anschrift_Firma").ToString) Then
                                         If dtKunde("fUseElectronicInvoice") = 1 Then
                                             Return True
                                         Else
@@ -56,7 +56,7 @@ Partial Public Class frmMain
                         Case Profile.ZugferdExportversionen.Firma_gefüllt
                             Select Case dtKunde("Anschrift_Land").ToString.ToLower
                                 Case "de", "deu", "deutschland", "germany", ""
-                                    If String.IsNullOrEmpty(CStr(dtKunde("Anschrift_Firma"))) Then
+                                    If String.IsNullOrEmpty(dtKunde("Anschrift_Firma").ToString) Then
                                         Return False
                                     Else
                                         Return True
