@@ -99,7 +99,7 @@ Partial Public Class frmMain
         XmlExportData.Auftrag.Adresse.KundeStrasse = AuftragRow.Item("Anschrift_Strasse") & " " & AuftragRow.Item("Anschrift_HausNr")
         XmlExportData.Auftrag.Adresse.KundeZusatz = AuftragRow.Item("Anschrift_Zusatz")
 
-        If AuftragsKennung = IPluginLP.Ordertype.Lieferschein Then
+        If AuftragsKennung = IPluginLP.Ordertype.Lieferschein AndAlso RowWithID IsNot Nothing Then
             XmlExportData.Auftrag.Bearbeiter = RowWithID("Bearbeiter")
         Else
             XmlExportData.Auftrag.Bearbeiter = AuftragRow.Item("Bearbeiter")
@@ -113,7 +113,7 @@ Partial Public Class frmMain
         XmlExportData.Auftrag.AFF6 = AuftragRow.Item("szUserdefined6")
 
         If RowWithID IsNot Nothing Then
-            If Not String.IsNullOrEmpty(RowWithID.Item("Anschrift_Vorname").ToString.Trim & RowWithID.Item("Anschrift_Name").ToString.Trim) AndAlso AuftragRow.Item("Anschrift_Anrede") <> "Firma" Then
+            If Not String.IsNullOrEmpty(RowWithID.Item("Anschrift_Vorname").ToString.Trim & RowWithID.Item("Anschrift_Name").ToString.Trim) AndAlso RowWithID.Item("Anschrift_Anrede") <> "Firma" Then
                 XmlExportData.Auftrag.Lieferadresse.LieferAnrede = RowWithID.Item("Anschrift_Anrede")
             Else
                 XmlExportData.Auftrag.Lieferadresse.LieferAnrede = String.Empty
@@ -158,7 +158,7 @@ Partial Public Class frmMain
         XmlExportData.Auftrag.Infoblock.SteuerNr = STNR
         XmlExportData.Auftrag.Infoblock.USTIDNR = USTNR
 
-        If AuftragsKennung = IPluginLP.Ordertype.Lieferschein Then
+        If AuftragsKennung = IPluginLP.Ordertype.Lieferschein AndAlso RowWithID IsNot Nothing Then
             XmlExportData.Auftrag.Infoblock.Bearbeiter = RowWithID.Item("Bearbeiter")
         Else
             XmlExportData.Auftrag.Infoblock.Bearbeiter = AuftragRow.Item("Bearbeiter")
@@ -327,7 +327,7 @@ Partial Public Class frmMain
             Dim PositionsRow As DataRow
             'Natürlich die Nebenleistungen
             PositionsRow = FixRow(PosTableNeben.Rows(durchlauf))
-            XmlExportData.Auftrag.NBL(durchlauf).Nebenleistungen_Text = Val(PositionsRow.Item("PosText")).ToString("0.00")
+            XmlExportData.Auftrag.NBL(durchlauf).Nebenleistungen_Text = PositionsRow.Item("PosText")
             XmlExportData.Auftrag.NBL(durchlauf).Nebenleistungen_Betrag = Val(PositionsRow.Item("Summen_netto")).ToString("0.00")
         Next
 
