@@ -67,12 +67,13 @@ Partial Public Class frmMain
         ' file.
         etikettFile = selectedProfile.AuftragsExPDFDir + "\" + "Etikett" + "-" + Now.ToString("yyyyMMdd-HHmmss") + ".xml"
 
-        ' A failed serialization is only logged. The path is returned either way, so the caller
-        ' may get a file that was never written.
+        ' A failed serialization is logged, and an empty path is returned instead of the file
+        ' name.
         Try
             Serializer.SerializeProfile(lxAuftrag, etikettFile, GetType(Data))
         Catch ex As Exception
             AddLog(ex.Message, , LogIcons.Error)
+            etikettFile = String.Empty
         End Try
 
         Return etikettFile
@@ -93,9 +94,9 @@ Partial Public Class frmMain
         For i = 0 To Split(selectedProfile.UPSServicelevelzuweisungen, ";").Length - 1
             ' UPSServicelevelzuweisungen holds "code,name;code,name". The name is compared without
             ' regard to case, and the code is returned. For example, with
-            ' "11,Standard;65,Express", a value of "express" returns "65". An entry without a
-            ' comma throws at index 1.
-            If Split(Split(selectedProfile.UPSServicelevelzuweisungen, ";")(i), ",")(1).ToLower = servicelevel.ToLower And Not String.IsNullOrEmpty(servicelevel) Then
+            ' "11,Standard;65,Express", a value of "express" returns "65". Empty entries are
+            ' skipped; a non-empty entry without a comma throws at index 1 when a level is set.
+            If Not String.IsNullOrEmpty(servicelevel) AndAlso Not String.IsNullOrEmpty(Split(selectedProfile.UPSServicelevelzuweisungen, ";")(i)) AndAlso Split(Split(selectedProfile.UPSServicelevelzuweisungen, ";")(i), ",")(1).ToLower = servicelevel.ToLower Then
                 servicelevel = Split(Split(selectedProfile.UPSServicelevelzuweisungen, ";")(i), ",")(0)
                 Return servicelevel
             End If
@@ -110,16 +111,20 @@ Partial Public Class frmMain
 
     Public Function printPDFFile(BestellNr As String) As Boolean
         Dim pdf As New PdfSharp
+        Dim printed As Boolean = False
 
         For Each file In Directory.GetFiles(selectedProfile.Files2Orderpath)
             ' The match runs against the full path. It accepts the order number followed by "-" or
             ' "_", and ".pdf" anywhere in the path.
-            If ((file.Contains(order.BestellNr + "-") Or file.Contains(order.BestellNr + "_")) And file.Contains(".pdf")) Then
+            If ((file.Contains(BestellNr + "-") Or file.Contains(BestellNr + "_")) And file.Contains(".pdf")) Then
                 AddLog("drucke " + file,, LogIcons.Info)
                 pdf.PrintPDFFile(file)
+                printed = True
                 System.Threading.Thread.Sleep(2000)
             End If
         Next
+
+        Return printed
     End Function
 
     Public Function printPDFLS(AuftragsNrLS As String) As Boolean
@@ -254,9 +259,11 @@ Partial Public Class frmMain
 
             dieProcess.Start()
 
-            ' This waits at most 30 seconds. On timeout the code goes on and prints whatever file
-            ' exists.
-            dieProcess.WaitForExit(30000)
+            ' This waits at most 30 seconds. Printing goes ahead only when FOP has ended in time
+            ' with exit code 0.
+            If Not dieProcess.WaitForExit(30000) OrElse dieProcess.ExitCode <> 0 Then
+                Throw New Exception("java/FOP wurde nicht rechtzeitig oder nicht erfolgreich beendet")
+            End If
 
             System.Threading.Thread.Sleep(500)
 
@@ -283,6 +290,8 @@ Partial Public Class frmMain
             pdfFile = String.Empty
             AddLog("FOP PDF Erzeugung fehlgeschlagen, " + pdfÜberschrift + " " + AuftragsNr,, LogIcons.Error)
             AddLog(ex.Message,, LogIcons.Error)
+        Finally
+            dieProcess.Dispose()
         End Try
 
     End Function
