@@ -77,7 +77,7 @@ Partial Public Class frmMain
             Case 8 'Hauptbarcode (SheetNr) ODER ArtikelNr
                 query = Replace(query, "#key1#", "SheetNr = (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & SqlValue(itemKey) & "') OR ArtikelNr = '" & SqlValue(itemKey) & "'")
             Case Else
-                query = Replace(query, "#key1#", "ArtikelNr")
+                query = Replace(query, "#key1#", "ArtikelNr = '" & SqlValue(itemKey) & "'")
         End Select
 
         Return query
@@ -99,6 +99,7 @@ Partial Public Class frmMain
 
         x = main.lc.GetRow("SELECT a.szStrasse, a.szHausnummer, a.szPlz, a.szOrt, l.szName FROM LX_FIRMA_ADRESSE a, LX_LAND l WHERE a.lID_Land = l.lID_Land")
         If x IsNot Nothing Then
+            x = FixRow(x)
             If Not String.IsNullOrEmpty(x.Item("szStrasse")) Then
                 Absender = Absender & (", " & x.Item("szStrasse"))
             End If
@@ -275,9 +276,9 @@ Partial Public Class frmMain
             If line.ToLower.Contains(key.ToLower & "=") Then
                 Dim value As String = Split(line, "=")(1)
                 If IsNumeric(value) Then
-                    ' The point is turned into a comma before CDbl, so "2.5" is read as 2,5 under
-                    ' a culture that uses a comma as its decimal separator.
-                    Return CDbl(value.Replace(".", ","))
+                    ' A comma is turned into a point and read with Val, so "2,5" and "2.5" are
+                    ' both read as two and a half whatever the culture's decimal separator.
+                    Return Val(value.Replace(",", "."))
                 End If
             End If
         Next
@@ -428,8 +429,9 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' DBNull is replaced in place: 1970-01-01 for dates, 0 for numeric types, and "" for
-    ''' everything else. This is why the IsNullOrEmpty checks can read the fields directly.
+    ''' DBNull is replaced in place: 1970-01-01 for dates, 0 for numeric types, False for
+    ''' Boolean, Guid.Empty for Guid, and "" for everything else. This is why the IsNullOrEmpty
+    ''' checks can read the fields directly.
     ''' </summary>
     Public Shared Function FixRow(row As DataRow) As DataRow
         For i = 0 To row.ItemArray.Count - 1
@@ -437,6 +439,8 @@ Partial Public Class frmMain
                 Select Case row.Table.Columns(i).DataType.ToString.Replace("System.", "")
                     Case "DateTime" : row.Item(i) = (New DateTime(1970, 1, 1, 0, 0, 0))
                     Case "UInt16", "Int16", "UInt32", "Int32", "UInt64", "Int64", "Single", "Double", "Decimal", "Byte" : row.Item(i) = 0
+                    Case "Boolean" : row.Item(i) = False
+                    Case "Guid" : row.Item(i) = Guid.Empty
                     Case Else : row.Item(i) = ""
                 End Select
             End If
