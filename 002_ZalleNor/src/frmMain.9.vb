@@ -40,9 +40,11 @@ Partial Public Class frmMain
             Dim inv As s2industries.ZUGFeRD.InvoiceDescriptor = Nothing
 
             Try
+                Dim OrigPdfFile As String = pdfFile
                 ' The whole export and render cycle repeats until a non-empty PDF exists, or until
                 ' the user answers No to the retry prompt.
                 Do
+                    pdfFile = OrigPdfFile
                     XmlDatei = ExportLxXML(AuftragsNr, AuftragsKennung, inv, AuftragsKennung.ToString().Replace("ä", "ae"))
 
                     'PDF Datei ertellen
@@ -147,6 +149,7 @@ Partial Public Class frmMain
                     End If
                     ' A zero-byte file counts as a failed render, just like a missing file.
                     If File.Exists(pdfFile) AndAlso FileLen(pdfFile) <> 0 Then
+                        PrintWithFOP = True
                         Exit Do
                     Else
                         Try
