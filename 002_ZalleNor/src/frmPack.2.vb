@@ -20,7 +20,8 @@ Partial Public Class frmPack
         Dock = DockStyle.Fill
     End Sub
 
-    Private Sub frmPack_VisibleChanged(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub frmPack_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
+        If Not Visible Then Exit Sub
         ' The warehouse list is built only once, and later showings only reload options and files.
         If cmbPackLager.DataSource Is Nothing Then
             Dim dt As New DataTable
