@@ -49,7 +49,7 @@ Partial Public Class frmPack
                 AuftragsKennung = 16
                 ' Here the key is matched against BestellNr of an undelivered record, not against
                 ' AuftragsNr. The subquery must return at most one row.
-                sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung,  Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE PosTyp = 0 AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 16 AND bStatus_geliefert = 0 AND BestellNr = '" & sqlKey & "') ORDER BY LfdNr"
+                sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung,  Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE AuftragsKennung = 16 AND PosTyp = 0 AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 16 AND bStatus_geliefert = 0 AND BestellNr = '" & sqlKey & "') ORDER BY LfdNr"
         End Select
 
         If rw.Read("Specialcode", "", "").Contains("1000") Or selectedProfile.Specialcode.Contains("1000") Then
@@ -121,13 +121,15 @@ Partial Public Class frmPack
         End If
 
         Dim dt As DataTable = dtOffen.Clone
+        Dim posKey As String = sqlKey
+        If AuftragsKennung = 16 Then posKey = SqlString(lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 16 AND bStatus_geliefert = 0 AND BestellNr = '" & sqlKey & "'"))
         For Each r As DataRow In dtOffen.Rows
-            Dim ch As Object = lc.GetValue("SELECT fSerienChargenNr FROM FK_Auftragpos WHERE AuftragsNr = '" & sqlKey & "' AND ArtikelNr = '" & SqlString(r("Artikel")) & "' AND AuftragsKennung = '" & AuftragsKennung & "'")
+            Dim ch As Object = lc.GetValue("SELECT fSerienChargenNr FROM FK_Auftragpos WHERE AuftragsNr = '" & posKey & "' AND ArtikelNr = '" & SqlString(r("Artikel")) & "' AND AuftragsKennung = '" & AuftragsKennung & "'")
             ' Only values 0 and 1 of fSerienChargenNr add a row.
             If ch = 0 Then
                 dt.ImportRow(r)
             ElseIf ch = 1 Then
-                Dim dtChargeSerial As DataRow = lc.GetRow("SELECT fChargenNr, dftMengeFrei FROM FK_SerienNr WHERE lArtikelID = (SELECT lArtikelID FROM FK_AuftragPos WHERE AuftragsNr = '" & sqlKey & "' AND ArtikelNr = '" & SqlString(r("Artikel")) & "' AND AuftragsKennung = '" & AuftragsKennung & "')")
+                Dim dtChargeSerial As DataRow = lc.GetRow("SELECT fChargenNr, dftMengeFrei FROM FK_SerienNr WHERE lArtikelID = (SELECT MAX(lArtikelID) FROM FK_AuftragPos WHERE AuftragsNr = '" & posKey & "' AND ArtikelNr = '" & SqlString(r("Artikel")) & "' AND AuftragsKennung = '" & AuftragsKennung & "')")
                 If dtChargeSerial IsNot Nothing Then
                     Select Case dtChargeSerial("fChargenNr")
                         Case Is = 0
@@ -169,7 +171,7 @@ Partial Public Class frmPack
         End If
 
         If (selectedProfile.Specialcode.Contains("1002")) Then
-            dgv.Rows(0).Cells("Artikel").Style.BackColor = Color.Yellow
+            If dgv.Rows.Count > 0 Then dgv.Rows(0).Cells("Artikel").Style.BackColor = Color.Yellow
             ' Sorting is turned off so that the row order built above stays fixed, with the serial
             ' rows grouped by ArtikelNr.
             For Each c As DataGridViewColumn In dgv.Columns
