@@ -18,6 +18,7 @@ Partial Public Class frmPack
         Dim query As String = ""
         AuftragsNr = key
         Dim sqlKey As String = Replace(key, "'", "''")
+        Dim posNr As String = "'" + sqlKey + "'"
         Select Case selectedProfile.Auftragstyp
             Case 0, 1, 2, 3
                 If selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.RG_Prüfen Then
@@ -73,12 +74,13 @@ Partial Public Class frmPack
 
             Case 5, 7
                 AuftragsKennung = 16
+                posNr = "(SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 16 AND bStatus_geliefert = 0 AND BestellNr = '" + sqlKey + "')"
                 ' Matched on BestellNr through an undelivered kind-16 head rather than on
                 ' AuftragsNr directly.
                 query = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung,  Artikel_Einheit AS Einheit, " +
                     "ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist` " +
                     "FROM FK_AuftragPos " +
-                    "WHERE PosTyp = 0 AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 16 AND bStatus_geliefert = 0 AND BestellNr = '" + sqlKey + "') " +
+                    "WHERE AuftragsKennung = 16 AND PosTyp = 0 AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 16 AND bStatus_geliefert = 0 AND BestellNr = '" + sqlKey + "') " +
                     "ORDER BY LfdNr"
         End Select
 
@@ -150,7 +152,7 @@ Partial Public Class frmPack
         Dim AuftragNew As DataTable = Auftrag.Clone
         For Each pos As DataRow In Auftrag.Rows
             Dim charge = lc.GetValue("SELECT fSerienChargenNr FROM FK_Auftragpos " +
-                                     "WHERE AuftragsNr = '" + sqlKey + "' AND ArtikelNr = '" & SqlLiteral(pos("Artikel")) &
+                                     "WHERE AuftragsNr = " + posNr + " AND ArtikelNr = '" & SqlLiteral(pos("Artikel")) &
                                      "' AND AuftragsKennung = '" & AuftragsKennung & "'")
 
             ' Rows whose flag is neither 0 nor 1 are not copied.
@@ -159,7 +161,7 @@ Partial Public Class frmPack
             ElseIf charge = 1 Then 'S
                 Dim row = lc.GetRow("SELECT fChargenNr, dftMengeFrei FROM FK_SerienNr " +
                                     "WHERE lArtikelID = (SELECT lArtikelID FROM FK_AuftragPos " +
-                                    "WHERE AuftragsNr = '" + sqlKey + "' AND ArtikelNr = '" & SqlLiteral(pos("Artikel")) &
+                                    "WHERE AuftragsNr = " + posNr + " AND ArtikelNr = '" & SqlLiteral(pos("Artikel")) &
                                     "' AND AuftragsKennung = '" & AuftragsKennung & "')")
                 If row IsNot Nothing Then
                     Select Case row("fChargenNr")
@@ -191,8 +193,10 @@ Partial Public Class frmPack
         End If
 
         If selectedProfile.Specialcode.Contains("1002") Then
-            ' Needs at least one row; with none, Rows(0) throws.
-            dgv.Rows(0).Cells("Artikel").Style.BackColor = Color.Yellow
+            ' Only highlighted when at least one row exists.
+            If dgv.Rows.Count > 0 Then
+                dgv.Rows(0).Cells("Artikel").Style.BackColor = Color.Yellow
+            End If
             For Each col As DataGridViewColumn In dgv.Columns
                 ' Disabling sorting keeps the rows in article order, so the highlighted row stays
                 ' first.
