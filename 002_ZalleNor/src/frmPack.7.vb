@@ -27,70 +27,70 @@ Partial Public Class frmPack
                 If selectedProfile.mitCharge = True Then
                     Select Case selectedProfile.Auftragstyp
                         Case 0, 2 ' ls, eigene eingabe
-                            ordermain.BestellNr = lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 2 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                            ordermain.BestellNr = lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 2 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                             tn = lc.GetTable("SELECT * FROM FK_AuftragPos p, FK_Artikel a WHERE p.Artikel_Menge > p.Saldo_Menge_geliefert AND a.bStatus_lager = 0 AND " &
-                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 2 AND p.AuftragsNr = '" & ordermain.AuftragsKey &
+                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 2 AND p.AuftragsNr = '" & SqlString(ordermain.AuftragsKey) &
                                              "' ORDER BY p.LfdNr")
                             ordertyp = IPluginLP.Ordertype.Lieferschein
-                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 2 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 2 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                         Case 4, 6 'BE, eigene Eingabe
-                            ordermain.BestellNr = lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                            ordermain.BestellNr = lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                             tn = lc.GetTable("SELECT * FROM FK_AuftragPos p, FK_Artikel a WHERE p.Artikel_Menge > p.Saldo_Menge_geliefert AND a.bStatus_lager = 0 AND " &
-                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 5 AND p.AuftragsNr = '" & ordermain.AuftragsKey &
+                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 5 AND p.AuftragsNr = '" & SqlString(ordermain.AuftragsKey) &
                                              "' ORDER BY p.LfdNr")
                             ordertyp = IPluginLP.Ordertype.Bestellung
-                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 5 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 5 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                         Case 1, 3 'ls, Bestellnummer
                             ordermain.BestellNr = ordermain.AuftragsKey
-                            ordermain.AuftragsKey = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 2 AND BestellNr = '" & ordermain.AuftragsKey & "'")
+                            ordermain.AuftragsKey = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 2 AND BestellNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                             tn = lc.GetTable("SELECT * FROM FK_AuftragPos p, FK_Artikel a WHERE p.Artikel_Menge > p.Saldo_Menge_geliefert AND a.bStatus_lager = 0 AND " &
-                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 2 AND p.AuftragsNr = '" & ordermain.AuftragsKey &
+                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 2 AND p.AuftragsNr = '" & SqlString(ordermain.AuftragsKey) &
                                              "' ORDER BY p.LfdNr")
                             ordertyp = IPluginLP.Ordertype.Lieferschein
-                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 2 AND BestellNr = '" & ordermain.AuftragsKey & "'")
+                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 2 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                         Case 5, 7 'be, Bestellnummer
                             ordermain.BestellNr = ordermain.AuftragsKey
-                            ordermain.AuftragsKey = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND BestellNr = '" & ordermain.AuftragsKey & "'")
+                            ordermain.AuftragsKey = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND BestellNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                             tn = lc.GetTable("SELECT * FROM FK_AuftragPos p, FK_Artikel a WHERE p.Artikel_Menge > p.Saldo_Menge_geliefert AND a.bStatus_lager = 0 AND " &
-                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 5 AND p.AuftragsNr = '" & ordermain.AuftragsKey &
+                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 5 AND p.AuftragsNr = '" & SqlString(ordermain.AuftragsKey) &
                                              "' ORDER BY p.LfdNr")
                             ordertyp = IPluginLP.Ordertype.Bestellung
-                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 5 AND BestellNr = '" & ordermain.AuftragsKey & "'")
+                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 5 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                     End Select
                 Else
 
 
                     Select Case selectedProfile.Auftragstyp
                         Case 0, 2 'ls
-                            ordermain.BestellNr = lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 1 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                            ordermain.BestellNr = lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 1 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                             tn = lc.GetTable("SELECT * FROM FK_AuftragPos p, FK_Artikel a WHERE p.Artikel_Menge > p.Saldo_Menge_geliefert AND a.bStatus_lager = 0 AND " &
-                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 1 AND p.AuftragsNr = '" & ordermain.AuftragsKey &
+                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 1 AND p.AuftragsNr = '" & SqlString(ordermain.AuftragsKey) &
                                              "' ORDER BY p.LfdNr")
                             ordertyp = IPluginLP.Ordertype.Auftragsbestätigung
-                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 2 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 1 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                         Case 4, 6 'be
-                            ordermain.BestellNr = lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                            ordermain.BestellNr = lc.GetValue("SELECT BestellNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                             tn = lc.GetTable("SELECT * FROM FK_AuftragPos p, FK_Artikel a WHERE p.Artikel_Menge > p.Saldo_Menge_geliefert AND a.bStatus_lager = 0 AND " &
-                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 5 AND p.AuftragsNr = '" & ordermain.AuftragsKey &
+                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 5 AND p.AuftragsNr = '" & SqlString(ordermain.AuftragsKey) &
                                              "' ORDER BY p.LfdNr")
                             ordertyp = IPluginLP.Ordertype.Bestellung
-                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 5 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 5 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                         Case 1, 3 'ls, Bestellnummer
                             ordermain.BestellNr = ordermain.AuftragsKey
-                            ordermain.AuftragsKey = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 1 AND BestellNr = '" & ordermain.AuftragsKey & "'")
+                            ordermain.AuftragsKey = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 1 AND BestellNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                             tn = lc.GetTable("SELECT * FROM FK_AuftragPos p, FK_Artikel a WHERE p.Artikel_Menge > p.Saldo_Menge_geliefert AND a.bStatus_lager = 0 AND " &
-                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 1 AND p.AuftragsNr = '" & ordermain.AuftragsKey &
+                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 1 AND p.AuftragsNr = '" & SqlString(ordermain.AuftragsKey) &
                                              "' ORDER BY p.LfdNr")
                             ordertyp = IPluginLP.Ordertype.Auftragsbestätigung
-                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 1 AND BestellNr = '" & ordermain.AuftragsKey & "'")
+                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 1 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                         Case 5, 7 'be, Bestellnummer
                             ordermain.BestellNr = ordermain.AuftragsKey
-                            ordermain.AuftragsKey = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND BestellNr = '" & ordermain.AuftragsKey & "'")
+                            ordermain.AuftragsKey = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND BestellNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                             tn = lc.GetTable("SELECT * FROM FK_AuftragPos p, FK_Artikel a WHERE p.Artikel_Menge > p.Saldo_Menge_geliefert AND a.bStatus_lager = 0 AND " &
-                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 5 AND p.AuftragsNr = '" & ordermain.AuftragsKey &
+                                             "a.ArtikelNr = p.ArtikelNr AND p.AuftragsKennung = 5 AND p.AuftragsNr = '" & SqlString(ordermain.AuftragsKey) &
                                              "' ORDER BY p.LfdNr")
                             ordertyp = IPluginLP.Ordertype.Bestellung
-                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 5 AND BestellNr = '" & ordermain.AuftragsKey & "'")
+                            If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 5 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                     End Select
                 End If
 
@@ -144,8 +144,10 @@ Partial Public Class frmPack
                                         x.description = ""
                                     End If
                                 ElseIf x.itemKey = row.Cells("Artikel").Value Then
-                                    AddLog("Auftrag  " & ordermain.AuftragsKey & ", Artikel " & x.itemKey & " Menge " & row.Cells("Menge ist").Value & " zu " & x.qty & " addiert", "", frmLog.LogIcons.Info)
-                                    x.qty += row.Cells("Menge ist").Value
+                                    If addnew = True Then
+                                        AddLog("Auftrag  " & ordermain.AuftragsKey & ", Artikel " & x.itemKey & " Menge " & row.Cells("Menge ist").Value & " zu " & x.qty & " addiert", "", frmLog.LogIcons.Info)
+                                        x.qty += row.Cells("Menge ist").Value
+                                    End If
                                     If selectedProfile.Specialcode.Contains("1006") Then
                                         If Not String.IsNullOrEmpty(row.Cells("Charge/Lager").Value) Then
                                             If Not String.IsNullOrEmpty(x.description) Then x.description &= ControlChars.NewLine
@@ -211,12 +213,12 @@ Partial Public Class frmPack
                                     End If
                                 End If
                             End If
-                            If ordertyp = IPluginLP.Ordertype.Bestellung And Not String.IsNullOrEmpty(row.Cells("Charge/Lager").Value) AndAlso lc.GetValue("SELECT fSerienChargenNr FROM FK_Artikel WHERE bStatus_lager = 1 AND ArtikelNr = '" & row.Cells("Artikel").Value & "'") = 0 Then
+                            If ordertyp = IPluginLP.Ordertype.Bestellung And Not String.IsNullOrEmpty(row.Cells("Charge/Lager").Value) AndAlso lc.GetValue("SELECT fSerienChargenNr FROM FK_Artikel WHERE bStatus_lager = 1 AND ArtikelNr = '" & SqlString(row.Cells("Artikel").Value) & "'") = 0 Then
                                 If MessageBox.Show("Artikel " & row.Cells("Artikel").Value & " wird zu einem Chargenartikel konvertiert, vorhandene Restmenge " & frmMain.GetLagerbestand(row.Cells("Artikel").Value, "ArtikelNr", "", 1) & " wird zurückgesetzt. Bitte prüfen Sie ggfs. das Chargenfeld für diesen Artikel" & ControlChars.NewLine & ControlChars.NewLine &
                                       "Möchten Sie den Artikel konvertieren?", "Kovertierung zu Charge", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
-                                    lc.ExecuteNonQuery("UPDATE FK_SerienNr SET dftMengeFrei = dftMengeGesamt WHERE szSerienNr = '" & row.Cells("Artikel").Value & "'")
+                                    lc.ExecuteNonQuery("UPDATE FK_SerienNr SET dftMengeFrei = dftMengeGesamt WHERE szSerienNr = '" & SqlString(row.Cells("Artikel").Value) & "'")
                                     lw.Lagerbuchung(row.Cells("Artikel").Value, 0, Now, "Chargennummer aktiviert, Lager zurückgesetzt, alte Menge " & frmMain.GetLagerbestand(row.Cells("Artikel").Value, "ArtikelNr", "", 1), False, "", 1)
-                                    lc.ExecuteNonQuery("UPDATE FK_Artikel SET fSerienChargenNr = 1 WHERE ArtikelNr = '" & row.Cells("Artikel").Value & "'")
+                                    lc.ExecuteNonQuery("UPDATE FK_Artikel SET fSerienChargenNr = 1 WHERE ArtikelNr = '" & SqlString(row.Cells("Artikel").Value) & "'")
                                     frmMain.SetLagerbestand(row.Cells("Artikel").Value, 0, "ArtikelNr", "", 1)
                                 Else
                                     btnWeiterf.Enabled = True
@@ -225,7 +227,7 @@ Partial Public Class frmPack
                                     Exit Sub
                                 End If
                             End If
-                            If ordertyp = IPluginLP.Ordertype.Bestellung And String.IsNullOrEmpty(row.Cells("Charge/Lager").Value) AndAlso lc.GetValue("SELECT fSerienChargenNr FROM FK_Artikel WHERE bStatus_lager = 1 AND ArtikelNr = '" & row.Cells("Artikel").Value & "'") = 1 Then
+                            If ordertyp = IPluginLP.Ordertype.Bestellung And String.IsNullOrEmpty(row.Cells("Charge/Lager").Value) AndAlso lc.GetValue("SELECT fSerienChargenNr FROM FK_Artikel WHERE bStatus_lager = 1 AND ArtikelNr = '" & SqlString(row.Cells("Artikel").Value) & "'") = 1 Then
                                 AddLog("Artikel " & a.itemKey & " ist Chargenartikel, es wurde aber keine Charge angegeben", "", frmLog.LogIcons.Error)
                                 btnWeiterf.Enabled = True
                                 btnEinlesen.Enabled = True
@@ -277,8 +279,8 @@ Partial Public Class frmPack
                         Dim cncol = New Collection
                         For Each x As IPluginLP.item In ordermain.Items
                             If x.itemKey = r.Item("ArtikelNr") Then
-                                x.qty += r.Item("Artikel_Menge")
-                                AddLog("Auftrag  " & ordermain.AuftragsKey & ", Artikel ohne Lagerstatus " & x.itemKey & " Menge " & r.Item("Artikel_Menge") & " zu " & x.qty & " addiert", "", frmLog.LogIcons.Info)
+                                x.qty += r.Item("Artikel_Menge") - r.Item("Saldo_Menge_geliefert")
+                                AddLog("Auftrag  " & ordermain.AuftragsKey & ", Artikel ohne Lagerstatus " & x.itemKey & " Menge " & (r.Item("Artikel_Menge") - r.Item("Saldo_Menge_geliefert")) & " zu " & x.qty & " addiert", "", frmLog.LogIcons.Info)
                                 addnew = False
                             End If
                             cncol.Add(x)
@@ -287,7 +289,7 @@ Partial Public Class frmPack
                         If r.Item("Artikel_Menge") <> 0 And addnew = True Then
                             Dim b As New IPluginLP.item
                             b.itemKey = r.Item("ArtikelNr")
-                            b.qty = r.Item("Artikel_Menge")
+                            b.qty = r.Item("Artikel_Menge") - r.Item("Saldo_Menge_geliefert")
                             AddLog("Auftrag  " & ordermain.AuftragsKey & ", Artikel ohne Lagerstatus " & b.itemKey & " Menge " & b.qty & " wird weitergeführt", "", frmLog.LogIcons.Info)
                             ordermain.Items.Add(b)
                         End If
@@ -298,8 +300,8 @@ Partial Public Class frmPack
                     Case 0, 1, 2, 3 'lI, Ls
                         For Each x As IPluginLP.item In ordermain.Items
                             'prüfen auf lot badge vorhandensein, '1056'
-                            If lc.CheckExistance("SELECT * FROM FK_Artikel WHERE fSerienChargenNr = 1 AND (ArtikelNr = '" & x.itemKey & "' OR szHauptbarcode = '" & x.itemKey & "')") Then
-                                If x.ChargeneintragCheck = False OrElse lc.CheckExistance("SELECT * FROM FK_Artikel a, FK_SerienNr s WHERE (a.ArtikelNr = '" & x.itemKey & "' OR a.szHauptbarcode = '" & x.itemKey & "') AND s.szSerienNr = '" & x.ChargeneintragGet & "' AND a.fSerienChargenNr = 1 AND a.SheetNr = s.lArtikelID") = False Then
+                            If lc.CheckExistance("SELECT * FROM FK_Artikel WHERE fSerienChargenNr = 1 AND (ArtikelNr = '" & SqlString(x.itemKey) & "' OR szHauptbarcode = '" & SqlString(x.itemKey) & "')") Then
+                                If x.ChargeneintragCheck = False OrElse lc.CheckExistance("SELECT * FROM FK_Artikel a, FK_SerienNr s WHERE (a.ArtikelNr = '" & SqlString(x.itemKey) & "' OR a.szHauptbarcode = '" & SqlString(x.itemKey) & "') AND s.szSerienNr = '" & SqlString(x.ChargeneintragGet) & "' AND a.fSerienChargenNr = 1 AND a.SheetNr = s.lArtikelID") = False Then
                                     If selectedProfile.DatensammlerimportTyp = 3 Then
                                         AddLog("Artikel " & x.itemKey & " ist Chargenartikel, es wurde aber keine/eine falsche Charge angegeben, Menge 0 wird verwendet", "", frmLog.LogIcons.Error)
                                     ElseIf selectedProfile.Specialcode.Contains("1038") And x.qty = 0 Then
@@ -320,7 +322,7 @@ Partial Public Class frmPack
                     Case 4, 5, 6, 7 'be
                         For Each x As IPluginLP.item In ordermain.Items
                             'prüfen auf lot badge vorhandensein, '1056'
-                            If lc.CheckExistance("SELECT * FROM FK_Artikel WHERE fSerienChargenNr = 1 AND (ArtikelNr = '" & x.itemKey & "' OR szHauptbarcode = '" & x.itemKey & "')") Then
+                            If lc.CheckExistance("SELECT * FROM FK_Artikel WHERE fSerienChargenNr = 1 AND (ArtikelNr = '" & SqlString(x.itemKey) & "' OR szHauptbarcode = '" & SqlString(x.itemKey) & "')") Then
                                 If x.ChargeneintragCheck = False Then
                                     AddLog("Artikel " & x.itemKey & " ist Chargenartikel, es wurde aber keine Charge angegeben", "", frmLog.LogIcons.Error)
                                     er = True
@@ -342,7 +344,7 @@ Partial Public Class frmPack
                     AuftragsKennung = 3
                     lc.ExecuteNonQuery("UPDATE FK_Auftrag Set szuserdefined" & selectedProfile.Pruefstand_AAFreifeld + 1 & " = '" &
                                        selectedProfile.Pruefung_vollst & " " & Now.ToString("yyyy-MM-dd HH:mm") & "' WHERE AuftragsNr = '" &
-                                       ordermain.AuftragsKey & "' AND AuftragsKennung = 3")
+                                       SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 3")
                     AddLog("Rechnung Auftrag " & ordermain.AuftragsKey & " vollständig abgeschlossen", "", frmLog.LogIcons.Success)
                     txtInput.Text = ""
                 ElseIf selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Prüfen Then
@@ -350,16 +352,16 @@ Partial Public Class frmPack
                     AuftragsKennung = 2
                     lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szuserdefined" & selectedProfile.Pruefstand_AAFreifeld + 1 & " = '" &
                                        selectedProfile.Pruefung_vollst & " " & Now.ToString("yyyy-MM-dd HH:mm") & "' WHERE AuftragsNr = '" &
-                                       ordermain.AuftragsKey & "' AND AuftragsKennung = 2")
+                                       SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2")
                     If selectedProfile.Specialcode.Contains("1011") Then
                         For ic = 0 To dgv.Rows.Count - 1
                             If dgv.Rows(ic).Cells("Status").Tag = 0 And Not dgv.Rows(ic).Cells("Status").Tag Is Nothing Then
-                                lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET PosText = PosText + ' retour: " & Now.ToString("yyyy-MM-dd") & "' WHERE ArtikelNr = '" & dgv.Rows(ic).Cells("Artikel").Value & "' AND AuftragsNr = '" & ordermain.AuftragsKey & "' AND AuftragsKennung = 2")
+                                lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET PosText = PosText + ' retour: " & Now.ToString("yyyy-MM-dd") & "' WHERE ArtikelNr = '" & SqlString(dgv.Rows(ic).Cells("Artikel").Value) & "' AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2")
                             End If
                         Next
                     End If
                     If selectedProfile.VDA_drucken = True Then
-                        If lc.CheckExistance("SELECT * FROM FK_Auftrag WHERE AuftragsNr = '" & ordermain.AuftragsKey & "' AND AuftragsKennung = 2 AND Konditionen_Lieferart LIKE '%Spedition%' AND KundenNr IN (" & selectedProfile.Specialcodestring & ")") Then
+                        If lc.CheckExistance("SELECT * FROM FK_Auftrag WHERE AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2 AND Konditionen_Lieferart LIKE '%Spedition%' AND KundenNr IN (" & selectedProfile.Specialcodestring & ")") Then
                             frmMain.PrintArtikeletiketten(IPluginLP.Ordertype.Lieferschein)
                         End If
                     End If
@@ -371,7 +373,7 @@ Partial Public Class frmPack
                     AuftragsKennung = 2
                     For iz = 0 To dgv.Rows.Count - 1
                         If dgv.Rows(iz).Cells("Status").Tag = 0 And Not dgv.Rows(iz).Cells("Status").Tag Is Nothing Then
-                            lc.ExecuteNonQuery("UPDATE FK_AuftragPos Set Artikel_Menge = Artikel_Menge - '" & dgv.Rows(iz).Cells("Menge ist").Value.ToString.Replace(",", ".") & "', PosText = PosText + '" & ControlChars.NewLine & "retour: " & Now.ToString("dd.MM.yyyy HH:mm") & "' WHERE ArtikelNr = '" & dgv.Rows(iz).Cells("Artikel").Value & "' AND AuftragsNr = '" & ordermain.AuftragsKey & "' AND AuftragsKennung = 2")
+                            lc.ExecuteNonQuery("UPDATE FK_AuftragPos Set Artikel_Menge = Artikel_Menge - '" & dgv.Rows(iz).Cells("Menge ist").Value.ToString.Replace(",", ".") & "', PosText = PosText + '" & ControlChars.NewLine & "retour: " & Now.ToString("dd.MM.yyyy HH:mm") & "' WHERE ArtikelNr = '" & SqlString(dgv.Rows(iz).Cells("Artikel").Value) & "' AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2")
                             lw.Lagerzubuchung(dgv.Rows(iz).Cells("Artikel").Value, Val(dgv.Rows(iz).Cells("Menge ist").Value))
                         End If
                     Next
@@ -394,7 +396,7 @@ Partial Public Class frmPack
                     Exit Sub
                 End If
                 If selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.RG_Prüfen Then
-                    lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szuserdefined" & selectedProfile.Pruefstand_AAFreifeld + 1 & " = '" & selectedProfile.Pruefung_unvollst & " " & Now.ToString("yyyy-MM-dd HH:mm") & "' WHERE AuftragsNr = '" & ordermain.AuftragsKey & "' AND AuftragsKennung = 3")
+                    lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szuserdefined" & selectedProfile.Pruefstand_AAFreifeld + 1 & " = '" & selectedProfile.Pruefung_unvollst & " " & Now.ToString("yyyy-MM-dd HH:mm") & "' WHERE AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 3")
                     AddLog("Rechnung Auftrag " & ordermain.AuftragsKey & " abgeschlossen, als unvollständig erkannt", "", frmLog.LogIcons.Info)
                     txtInput.Text = ""
                 ElseIf selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Prüfen Then
@@ -408,12 +410,12 @@ Partial Public Class frmPack
                     Else
                         lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szuserdefined" & selectedProfile.Pruefstand_AAFreifeld + 1 & " = '" &
                                        selectedProfile.Pruefung_unvollst & " " & Now.ToString("yyyy-MM-dd HH:mm") & "' WHERE AuftragsNr = '" &
-                                       ordermain.AuftragsKey & "' AND AuftragsKennung = 2")
+                                       SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2")
                         If selectedProfile.Specialcode.Contains("1011") Then
                             AddLog("Rücklieferungen zu Lieferschein " & ordermain.AuftragsKey & " sind noch unvollständig", "", frmLog.LogIcons.Info)
                             For id = 0 To dgv.Rows.Count - 1
                                 If dgv.Rows(id).Cells("Status").Tag = 0 And Not dgv.Rows(id).Cells("Status").Tag Is Nothing Then
-                                    lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET PosText = PosText + ' retour: " & Now.ToString("yyyy-MM-dd") & "' WHERE ArtikelNr = '" & dgv.Rows(id).Cells("Artikel").Value & "' AND AuftragsNr = '" & ordermain.AuftragsKey & "' AND AuftragsKennung = 2")
+                                    lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET PosText = PosText + ' retour: " & Now.ToString("yyyy-MM-dd") & "' WHERE ArtikelNr = '" & SqlString(dgv.Rows(id).Cells("Artikel").Value) & "' AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2")
                                 End If
                             Next
                         Else
@@ -425,12 +427,12 @@ Partial Public Class frmPack
                     AuftragWeiterf = ordermain.AuftragsKey
                     For iz = 0 To dgv.Rows.Count - 1
                         If dgv.Rows(iz).Cells("Status").Tag = 0 And Not dgv.Rows(iz).Cells("Status").Tag Is Nothing Then
-                            lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET Artikel_Menge = Artikel_Menge - '" & dgv.Rows(iz).Cells("Menge ist").Value.ToString.Replace(",", ".") & "', PosText = PosText + '" & ControlChars.NewLine & "retour: " & Now.ToString("dd.MM.yyyy HH:mm") & "' WHERE ArtikelNr = '" & dgv.Rows(iz).Cells("Artikel").Value & "' AND AuftragsNr = '" & ordermain.AuftragsKey & "' AND AuftragsKennung = 2")
+                            lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET Artikel_Menge = Artikel_Menge - '" & dgv.Rows(iz).Cells("Menge ist").Value.ToString.Replace(",", ".") & "', PosText = PosText + '" & ControlChars.NewLine & "retour: " & Now.ToString("dd.MM.yyyy HH:mm") & "' WHERE ArtikelNr = '" & SqlString(dgv.Rows(iz).Cells("Artikel").Value) & "' AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2")
                             lw.Lagerzubuchung(dgv.Rows(iz).Cells("Artikel").Value, Val(dgv.Rows(iz).Cells("Menge ist").Value))
                         End If
                     Next
                 ElseIf selectedProfile.MitNeuemBestandWeiterfuehren = True Or selectedProfile.Teilweiterführung = True And ChkdgvItemIsRed() <> StatusWeiterfuehren.red Then
-                    If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 1 AND AuftragsNr = '" & ordermain.AuftragsKey & "'")
+                    If cmbPackLager.SelectedIndex > 0 Then lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lLagerId = " & cmbPackLager.SelectedItem("lID") & " WHERE AuftragsKennung = 1 AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "'")
                     AuftragWeiterf = lw.Weiterfuehren(ordermain, selectedProfile.Auftragskennung_pruef_weiterf, Not (selectedProfile.Teilweiterführung And really("Diesen Auftrag als teilweitergeführt markieren?")), dgv, 1, 5)
                     If Not String.IsNullOrEmpty(AuftragWeiterf) Then
                         AddLog("Weiterführen von Auftrag " & ordermain.AuftragsKey & " zu Auftrag " & AuftragWeiterf & " erfolgreich abgeschlossen", "", frmLog.LogIcons.Success)
@@ -452,33 +454,36 @@ Partial Public Class frmPack
                 Else
                     AddLog("Weiterführen von Auftrag " & ordermain.AuftragsKey & " nicht möglich, Bestellmengen oder Positionen weichen ab", "", frmLog.LogIcons.Error)
                     If selectedProfile.DirektimportAuftragstabelle = True Then
+                        btnWeiterf.Enabled = True
+                        btnEinlesen.Enabled = True
+                        btnverwerfen.Enabled = True
                         Exit Sub
                     End If
                 End If
             End If
             If selectedProfile.v_PaketanzahlZuweisung_FreifeldChk = True Then
-                Dim pakanz As String = lc.GetValue("SELECT szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld & " FROM FK_Auftrag WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragWeiterf & "'").Replace(".", ",")
+                Dim pakanz As String = lc.GetValue("SELECT szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld & " FROM FK_Auftrag WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & SqlString(AuftragWeiterf) & "'").Replace(".", ",")
                 If IsNumeric(pakanz) AndAlso (pakanz Mod 1 = 0 And CInt(pakanz) > 0 And CInt(pakanz) < 30) Then
                     Dim packanz As String
                     Do
                         packanz = InputBox("Paketanzahl für diesen Auftrag:", "Eingabe", pakanz).Replace(".", ",")
                     Loop Until IsNumeric(packanz) AndAlso (packanz Mod 1 = 0 And CInt(packanz) > 0 And CInt(packanz) < 30)
-                    lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld & " = " & packanz & " WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragWeiterf & "'")
+                    lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld & " = " & packanz & " WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & SqlString(AuftragWeiterf) & "'")
                 Else
                     Dim packanz As String
                     Do
                         packanz = InputBox("Paketanzahl für diesen Auftrag:", "").Replace(".", ",")
                     Loop Until IsNumeric(packanz) AndAlso (packanz Mod 1 = 0 And CInt(packanz) > 0 And CInt(packanz) < 30)
-                    lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld & " = " & packanz & " WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragWeiterf & "'")
+                    lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld & " = " & packanz & " WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & SqlString(AuftragWeiterf) & "'")
                 End If
             End If
             If selectedProfile.Specialcode.Contains("1003") = True And selectedProfile.DHLEasyLogExport = True And
                     (selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Einbuchen Or selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS Or selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Prüfen) _
                     AndAlso Not String.IsNullOrEmpty(AuftragWeiterf) Then
-                If selectedProfile.DHLEasylogLieferart.Contains("," & lc.GetValue("SELECT Konditionen_Lieferart FROM FK_Auftrag WHERE AuftragsNr = '" & AuftragWeiterf & "' AND AuftragsKennung = 2") & ",") = True Then
+                If selectedProfile.DHLEasylogLieferart.Contains("," & lc.GetValue("SELECT Konditionen_Lieferart FROM FK_Auftrag WHERE AuftragsNr = '" & SqlString(AuftragWeiterf) & "' AND AuftragsKennung = 2") & ",") = True Then
                     Dim filename As String = "Polling_" & AuftragWeiterf & "-" & Now.ToString("yyyy-MM-dd HH.mm.ss") & ".csv"
                     If dhl.Openfile(selectedProfile.DHLEasyLogExportVz, filename) = True Then
-                        dhl.WriteOrder(lc.GetRow("SELECT * FROM FK_Auftrag WHERE AuftragsNr = '" & AuftragWeiterf & "' AND AuftragsKennung = 2"))
+                        dhl.WriteOrder(lc.GetRow("SELECT * FROM FK_Auftrag WHERE AuftragsNr = '" & SqlString(AuftragWeiterf) & "' AND AuftragsKennung = 2"))
                     End If
                 End If
             End If
@@ -499,7 +504,7 @@ Partial Public Class frmPack
                         If selectedProfile.Specialcode.Contains("1000") Then
                             frmMain.printPDFLS(AuftragWeiterf)
                         Else
-                            frmMain.PrintWithFOP(AuftragWeiterf, IPluginLP.Ordertype.Lieferschein, selectedProfile.GetDruckXSL(lc.GetValue("SELECT " & selectedProfile.GetDruckXSLZuweisungOrt & " FROM FK_Auftrag WHERE AuftragsNr = '" & AuftragWeiterf & "' AND AuftragsKennung = 2"), IPluginLP.Ordertype.Lieferschein), "", "")
+                            frmMain.PrintWithFOP(AuftragWeiterf, IPluginLP.Ordertype.Lieferschein, selectedProfile.GetDruckXSL(lc.GetValue("SELECT " & selectedProfile.GetDruckXSLZuweisungOrt & " FROM FK_Auftrag WHERE AuftragsNr = '" & SqlString(AuftragWeiterf) & "' AND AuftragsKennung = 2"), IPluginLP.Ordertype.Lieferschein), "", "")
                         End If
                     Catch ex As Exception
                         AddLog(ex.Message, "", frmLog.LogIcons.Error)
@@ -512,7 +517,7 @@ Partial Public Class frmPack
                 frmMain.printPDFFile(ordermain.BestellNr)
             End If
             If selectedProfile.Specialcode.Contains("1001") = True And selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS And selectedProfile.UPSWorldshipXMLCreate = True And
-                selectedProfile.UPSWorldshipXMLLieferart.Contains("," & lc.GetValue("SELECT Konditionen_Lieferart FROM FK_Auftrag WHERE AuftragsKennung = 2 AND AuftragsNr = '" & AuftragWeiterf & "'") & ",") = True Then
+                selectedProfile.UPSWorldshipXMLLieferart.Contains("," & lc.GetValue("SELECT Konditionen_Lieferart FROM FK_Auftrag WHERE AuftragsKennung = 2 AND AuftragsNr = '" & SqlString(AuftragWeiterf) & "'") & ",") = True Then
                 AddLog("Worldship XML " & AuftragWeiterf & " wird erstellt", "", frmLog.LogIcons.Info)
                 Dim pakanz As Integer
                 If Not String.IsNullOrEmpty(AuftragWeiterf) Then
@@ -520,11 +525,17 @@ Partial Public Class frmPack
                         Dim anzsql As String
                         Select Case selectedProfile.Auftragstyp
                             Case 0
-                                anzsql = "SELECT szUserdefined" & selectedProfile.UPSPaketAnzahlAFF & " FROM FK_Auftrag WHERE AuftragsKennung = 2 AND AuftragsNr = '" & AuftragWeiterf & "'"
+                                anzsql = "SELECT szUserdefined" & selectedProfile.UPSPaketAnzahlAFF & " FROM FK_Auftrag WHERE AuftragsKennung = 2 AND AuftragsNr = '" & SqlString(AuftragWeiterf) & "'"
                             Case 1
-                                anzsql = "SELECT szUserdefined" & selectedProfile.UPSPaketAnzahlAFF & " FROM FK_Auftrag WHERE AuftragsKennung = 2 AND BestellNr = '" & AuftragWeiterf & "'"
+                                anzsql = "SELECT szUserdefined" & selectedProfile.UPSPaketAnzahlAFF & " FROM FK_Auftrag WHERE AuftragsKennung = 2 AND BestellNr = '" & SqlString(AuftragWeiterf) & "'"
                             Case Else
                                 AddLog("diese Exportoption wird nicht unterstützt, nur Warenausgänge", "", frmLog.LogIcons.Error)
+                                MoveFile()
+                                ClearDGV(True)
+                                ordermain = Nothing
+                                btnWeiterf.Enabled = True
+                                btnEinlesen.Enabled = True
+                                btnverwerfen.Enabled = True
                                 Exit Sub
                         End Select
                         If Val(lc.GetValue(anzsql)) > 0 Then
