@@ -28,13 +28,12 @@ Partial Public Class frmPack
             statusWeiter = StatusWeiterfuehren.yellow
         End If
         For row = 0 To dgv.Rows.Count - 1
-            ' With these numbers, "< red" holds only while the result is still green, and "<
-            ' yellow" holds while it is green or red. Once yellow is set, later rows cannot change
-            ' it.
+            ' With these numbers, "< red" holds only while the result is still green. A red row
+            ' sets red whatever was set before.
             If dgv.Rows(row).Cells("Status").Tag = 1 AndAlso statusWeiter < StatusWeiterfuehren.red Then
                 statusWeiter = StatusWeiterfuehren.yellow
             End If
-            If dgv.Rows(row).Cells("Status").Tag = 2 AndAlso statusWeiter < StatusWeiterfuehren.yellow Then
+            If dgv.Rows(row).Cells("Status").Tag = 2 Then
                 statusWeiter = StatusWeiterfuehren.red
             End If
             If dgv.Rows(row).Cells("Status").Tag Is Nothing AndAlso statusWeiter < StatusWeiterfuehren.red Then
@@ -86,8 +85,8 @@ Partial Public Class frmPack
                 Catch ex As Exception
                     AddLog("Scannerdatei " & OpenFileDialog.FileName & " verschieben  in Ablage fehlgeschlagen", "", frmLog.LogIcons.Error)
                 End Try
-                If Not Directory.Exists(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName) Then
-                    Directory.CreateDirectory(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName)
+                If Not Directory.Exists(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName) Then
+                    Directory.CreateDirectory(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName)
                 End If
                 main.log.SaveLog(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & ".log", frmLog.LogMode.Packmodul)
                 ' The pointer is logged before the second SaveLog, so the copy in the
@@ -97,8 +96,8 @@ Partial Public Class frmPack
                     main.log.SaveLog(main.selectedProfile.Logverzeichnis & "\Auftragsdaten" & additionFileName & "\Auftragsdaten.log", frmLog.LogMode.Packmodul)
                 End If
             Else
-                If Not Directory.Exists(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName) Then
-                    Directory.CreateDirectory(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName)
+                If Not Directory.Exists(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName) Then
+                    Directory.CreateDirectory(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName)
                 End If
                 If main.selectedProfile.PDF2BestellNr Then
                     ' Matching is a case-sensitive substring test on the full path. The number
@@ -108,7 +107,7 @@ Partial Public Class frmPack
                             ' Each move has its own Try, so one failed PDF is logged and the
                             ' remaining files are still moved.
                             Try
-                                File.Move(singleFile, main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName & "\" & Path.GetFileName(singleFile))
+                                File.Move(singleFile, main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName & "\" & Path.GetFileName(singleFile))
                                 AddLog("PDF " & singleFile & " in Ablage verschoben", "", frmLog.LogIcons.Success)
                             Catch ex As Exception
                                 AddLog("PDF " & singleFile & " verschieben  in Ablage fehlgeschlagen", "", frmLog.LogIcons.Error)
@@ -121,7 +120,7 @@ Partial Public Class frmPack
                 If Not main.selectedProfile.DirektimportAuftragstabelle Then
                     Try
                         If File.Exists(OpenFileDialog.FileName) Then
-                            File.Move(OpenFileDialog.FileName, main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName & "\" & OpenFileDialog.SafeFileName)
+                            File.Move(OpenFileDialog.FileName, main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName & "\" & OpenFileDialog.SafeFileName)
                             AddLog("Scannerdatei " & OpenFileDialog.FileName & " in Ablage verschoben", "", frmLog.LogIcons.Success)
                         Else
                             AddLog("Scannerdatei " & OpenFileDialog.FileName & " wurde nicht gefunden", "", frmLog.LogIcons.Exclamation)
@@ -136,14 +135,14 @@ Partial Public Class frmPack
             End If
         Else
             ' No order collection: handled the same way as a single order.
-            If Not Directory.Exists(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName) Then
-                Directory.CreateDirectory(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName)
+            If Not Directory.Exists(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName) Then
+                Directory.CreateDirectory(main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName)
             End If
             If main.selectedProfile.PDF2BestellNr Then
                 For Each singleFile As String In Directory.GetFiles(main.selectedProfile.Files2Orderpath)
                     If (singleFile.Contains(ordermain.BestellNr & "-") Or singleFile.Contains(ordermain.BestellNr & "_")) And singleFile.Contains(".pdf") Then
                         Try
-                            File.Move(singleFile, main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName & "\" & Path.GetFileName(singleFile))
+                            File.Move(singleFile, main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName & "\" & Path.GetFileName(singleFile))
                             AddLog("PDF " & singleFile & " in Ablage verschoben", "", frmLog.LogIcons.Success)
                         Catch ex As Exception
                             AddLog("PDF " & singleFile & " verschieben  in Ablage fehlgeschlagen", "", frmLog.LogIcons.Error)
@@ -154,7 +153,7 @@ Partial Public Class frmPack
             If Not main.selectedProfile.DirektimportAuftragstabelle Then
                 Try
                     If File.Exists(OpenFileDialog.FileName) Then
-                        File.Move(OpenFileDialog.FileName, main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ordermain.AuftragsKey & additionFileName & "\" & OpenFileDialog.SafeFileName)
+                        File.Move(OpenFileDialog.FileName, main.selectedProfile.Logverzeichnis & "\Belegnummer_" & ReplaceInvalidFileNameChars(ordermain.AuftragsKey) & additionFileName & "\" & OpenFileDialog.SafeFileName)
                         AddLog("Scannerdatei " & OpenFileDialog.FileName & " in Ablage verschoben", "", frmLog.LogIcons.Success)
                     Else
                         AddLog("Scannerdatei " & OpenFileDialog.FileName & " wurde nicht gefunden", "", frmLog.LogIcons.Exclamation)
