@@ -294,20 +294,24 @@ Partial Public Class frmSelect
             txtDescriptionOfGoods.Text = selectedProfile.UPSDescriptionOfGoods
             lbUPSLieferart.DataSource = Table
             lbUPSLieferart.DisplayMember = "Text"
-            For i = 0 To Table.Rows.Count - 1
-                If selectedProfile.UPSWorldshipXMLLieferart.Contains("," & Table.Rows(i).Item("Text") & ",") Then
-                    lbUPSLieferart.SelectedIndex = i
-                End If
-            Next
+            If Table IsNot Nothing Then
+                For i = 0 To Table.Rows.Count - 1
+                    If selectedProfile.UPSWorldshipXMLLieferart.Contains("," & Table.Rows(i).Item("Text") & ",") Then
+                        lbUPSLieferart.SelectedIndex = i
+                    End If
+                Next
+            End If
             ' Rebinding the DHL list resets its selection, so the DHL delivery types are selected
             ' again here.
             lbDHLLieferart.DataSource = Table
             lbDHLLieferart.DisplayMember = "Text"
-            For i = 0 To Table.Rows.Count - 1
-                If selectedProfile.DHLEasylogLieferart.Contains("," & Table.Rows(i).Item("Text") & ",") Then
-                    lbDHLLieferart.SelectedIndex = i
-                End If
-            Next
+            If Table IsNot Nothing Then
+                For i = 0 To Table.Rows.Count - 1
+                    If selectedProfile.DHLEasylogLieferart.Contains("," & Table.Rows(i).Item("Text") & ",") Then
+                        lbDHLLieferart.SelectedIndex = i
+                    End If
+                Next
+            End If
 
             chkUPSPaketAnzahlChk.Checked = selectedProfile.UPSPaketAnzahlChk
             cmbUPSPaketAnzahlAFF.SelectedIndex = selectedProfile.UPSPaketAnzahlAFF - 1
