@@ -2,8 +2,9 @@ Partial Public Class frmSelectVersand
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' The checked methods are read when the list's selection moves, not on ItemCheck. Whatever is
-    ''' checked at that moment replaces the slot's whole method list.
+    ''' The checked methods are read when the list's selection moves, and again after each ItemCheck
+    ''' once the new check state is applied. Whatever is checked at that moment replaces the slot's
+    ''' whole method list.
     ''' </summary>
     Private Sub clbVersandartDPDDelisprint_SelectedIndexChanged(sender As Object, e As EventArgs) Handles clbVersandartDPDDelisprint.SelectedIndexChanged
         Dim id = cmbDPDPrintVersandarten.SelectedItem("id")
@@ -55,6 +56,13 @@ Partial Public Class frmSelectVersand
         ElseIf id = "DPDDelisprint14" Then
             main.selectedProfile.v_DPDDelisprint14Versandart = GetVersandarray(clbVersandartDPDDelisprint.CheckedItems)
             Me.txt_DPDPrint_Kennung.Text = main.selectedProfile.v_DPDDelisprint14ProduktKennung
+        End If
+    End Sub
+
+    Private Sub clbVersandartDPDDelisprint_ItemCheck(sender As Object, e As System.Windows.Forms.ItemCheckEventArgs) Handles clbVersandartDPDDelisprint.ItemCheck
+        ' ItemCheck is raised before the state changes, so the list is read once it has been applied.
+        If Me.IsHandleCreated Then
+            Me.BeginInvoke(New System.Action(Sub() clbVersandartDPDDelisprint_SelectedIndexChanged(sender, EventArgs.Empty)))
         End If
     End Sub
 
