@@ -1,4 +1,5 @@
 Imports Newtonsoft.Json
+Imports System.Windows.Forms
 
 Partial Public Class frmSelectVersand
     Inherits System.Windows.Forms.Form
@@ -84,11 +85,21 @@ Partial Public Class frmSelectVersand
         End Select
 
     End Sub
+
     ''' <summary>
-    ''' Fires only when the highlighted method changes. It then stores the whole checked set for the
+    ''' Toggling the check of the highlighted item does not raise SelectedIndexChanged. The new
+    ''' state is applied after ItemCheck returns, so the store is queued to run afterwards.
+    ''' </summary>
+    Private Sub clbVersandartDPD_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartDPD.ItemCheck
+        If e.Index = clbVersandartDPD.SelectedIndex AndAlso Me.IsHandleCreated Then
+            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartDPD_SelectedIndexChanged), sender, EventArgs.Empty)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fires when the highlighted method changes. It then stores the whole checked set for the
     ''' current slot, not just the highlighted item. Toggling the check of the item that is already
-    ''' selected does not raise this event, so the stored list catches up on the next selection
-    ''' change.
+    ''' selected does not raise this event, so the ItemCheck handler queues a call to it.
     ''' </summary>
     Private Sub clbVersandartDPD_SelectedIndexChanged(sender As Object, e As EventArgs) Handles clbVersandartDPD.SelectedIndexChanged
 
