@@ -57,6 +57,14 @@ Partial Public Class frmSelectVersand
 
     End Sub
 
+    Private Sub clbVersandartUPS_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartUPS.ItemCheck
+        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
+        ' run once the new state is applied.
+        If e.Index = clbVersandartUPS.SelectedIndex AndAlso Me.IsHandleCreated Then
+            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartUPS_SelectedIndexChanged), sender, EventArgs.Empty)
+        End If
+    End Sub
+
     Private Sub chkUPSProdaktiv_CheckedChanged(sender As Object, e As EventArgs) Handles chkUPSProdaktiv.CheckedChanged
         ' Writes to whichever UPS slot the combo shows now. If Checked is changed while the combo
         ' switches products, the value goes to the newly selected product, not the previous one.
@@ -202,6 +210,14 @@ Partial Public Class frmSelectVersand
 
     End Sub
 
+    Private Sub clbVersandartEXP_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartEXP.ItemCheck
+        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
+        ' run once the new state is applied.
+        If e.Index = clbVersandartEXP.SelectedIndex AndAlso Me.IsHandleCreated Then
+            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartEXP_SelectedIndexChanged), sender, EventArgs.Empty)
+        End If
+    End Sub
+
     Private Sub cmbEXPVersandarten_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbEXPVersandarten.SelectedIndexChanged
         ' The combo already points at the new product here. So the CheckedChanged and TextChanged
         ' handlers raised by these assignments write the loaded values back into the same slot,
@@ -210,9 +226,9 @@ Partial Public Class frmSelectVersand
             Case "EXP1"
                 chkEXPProdaktiv.Checked = selectedProfile.v_EXP1Chk
 
-                ' SetItemChecked raises ItemCheck, not SelectedIndexChanged, so
-                ' clbVersandartEXP_SelectedIndexChanged does not store anything while the list is
-                ' being loaded.
+                ' SetItemChecked raises ItemCheck, not SelectedIndexChanged, so while the list is
+                ' being loaded clbVersandartEXP_ItemCheck at most queues a store of the loaded
+                ' values into this same slot.
                 SetVersandarray(selectedProfile.v_EXP1Versandart, clbVersandartEXP)
                 txt_EXP_Kennung.Text = selectedProfile.v_EXP1ProduktKennung
             Case "EXP2"
@@ -267,6 +283,14 @@ Partial Public Class frmSelectVersand
         txt_ohne_Kennung.Text = selectedProfile.v_Ohne1ProduktKennung
     End Sub
 
+    Private Sub clbVersandartOhne_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartOhne.ItemCheck
+        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
+        ' run once the new state is applied.
+        If e.Index = clbVersandartOhne.SelectedIndex AndAlso Me.IsHandleCreated Then
+            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartOhne_SelectedIndexChanged), sender, EventArgs.Empty)
+        End If
+    End Sub
+
     Private Sub cmbOhneVersandarten_SelectedIndexChanged(sender As Object, e As EventArgs)
         SetVersandarray(selectedProfile.v_Ohne1Versandart, clbVersandartOhne)
         txt_ohne_Kennung.Text = selectedProfile.v_Ohne1ProduktKennung
@@ -293,13 +317,12 @@ Partial Public Class frmSelectVersand
 
     End Function
     ''' <summary>
-    ''' A Nothing list leaves the current check states unchanged, so checks from the previously
-    ''' shown product stay visible. Entries that match no list item are ignored. Matching uses
-    ''' ArrayList.Contains on the "Text" field.
+    ''' A Nothing list is treated as an empty list, so every item is unchecked. Entries that
+    ''' match no list item are ignored. Matching uses ArrayList.Contains on the "Text" field.
     ''' </summary>
     Private Sub SetVersandarray(ByVal Items As ArrayList, ByVal clb As CheckedListBox)
 
-        If Items Is Nothing Then Return
+        If Items Is Nothing Then Items = New ArrayList
         For i = 0 To clb.Items.Count - 1
             If Items.Contains(clb.Items(i)("Text")) Then
                 clb.SetItemChecked(i, True)
