@@ -375,7 +375,7 @@ Partial Public Class frmVersand
                     ' exists it is reused and never regenerated.
                     Dim pdfPath As String = main.selectedProfile.AuftragsExPDFDir & "\" & CType(cmbAuftragsart.SelectedIndex, Ordertype).ToString & "-" & Me.dgvVersand.Rows(i).Cells("AuftragsNr").Value & ".pdf"
 
-                    Dim path_LS_RG_PDF As String
+                    Dim path_LS_RG_PDF As String = String.Empty
                     ' Inside this block one of the two mail flags is already set, so only
                     ' Auftrag_drucken decides whether a PDF is built.
                     If main.selectedProfile.Auftrag_drucken And
@@ -504,7 +504,7 @@ Partial Public Class frmVersand
 
         Dim RGpath As String = String.Empty
         Dim RGNr As String = String.Empty
-        ' Starts from the profile setting and is cleared only after a successful invoice e-mail.
+        ' Starts from the profile setting for each row and is cleared only after a successful invoice e-mail.
         ' While still True, a paper copy is logged and printed.
         Dim RGdruckNotwendig As Boolean = main.selectedProfile.RGdruckenWennKeineMail
 
@@ -514,6 +514,7 @@ Partial Public Class frmVersand
             If Me.cmbAuftragsart.SelectedIndex < 3 Then
                 'Hier nicht wie vorher auf Seite 1 der Master-Rechnungsdaten prüfen, sondern nach der Adresse/Kundennummer des Lieferscheines. Dabei etwas den Code bereinigen.
                 For i As Integer = 0 To Me.dgvVersand.Rows.Count - 1
+                    RGdruckNotwendig = main.selectedProfile.RGdruckenWennKeineMail
                     ' Creates an unstarted task per row. It is started only when an invoice e-mail
                     ' address turns out invalid, so the reminder runs on a pool thread while the
                     ' row is processed.
@@ -711,6 +712,7 @@ Partial Public Class frmVersand
             ' nothing is converted and RGEmpfCheck is not applied.
             If Me.cmbAuftragsart.SelectedIndex = 3 Then
                 For i As Integer = 0 To Me.dgvVersand.Rows.Count - 1
+                    RGdruckNotwendig = main.selectedProfile.RGdruckenWennKeineMail
                     Dim MessageBoxtask As New Task(Sub(s) MessageShow(s),
                                             "Gedruckte Rechnung beilegen")
 
@@ -771,6 +773,8 @@ Partial Public Class frmVersand
                                                         Else
                                                             AddVersandLog("Rechnung " & RGNr & " nicht verschickt", frmMain.LogIcons.Error)
                                                         End If
+                                                        PdfVorschau.Close()
+                                                        PdfVorschau.Dispose()
                                                     Else
                                                         If String.IsNullOrEmpty(arow("Anschrift_Email")) Then
                                                             MessageBox.Show("Rechnung " & RGNr & " kann aufgrund fehlender Mailadresse nicht versendet werden", "keine Mailadresse hinterlegt", MessageBoxButtons.OK, MessageBoxIcon.Warning)
