@@ -38,14 +38,14 @@ Partial Public Class frmVersand
                 Mailhtm = selectedProfile.v_DHLAPIMailLShtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DHLAPIMailLText) Then
                     Emailtext = selectedProfile.v_DHLAPIMailLText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_DHLAPIMailLBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DHLAPIMailLBetreff) Then
                     Emailtext = selectedProfile.v_DHLAPIMailLBetreff
                 End If
             Else
                 Mailhtm = selectedProfile.v_DHLAPIMailRGhtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DHLAPIMailRText) Then
                     Emailtext = selectedProfile.v_DHLAPIMailRText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_DHLAPIMailRBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DHLAPIMailRBetreff) Then
                     Emailtext = selectedProfile.v_DHLAPIMailRBetreff
                 End If
             End If
@@ -54,14 +54,14 @@ Partial Public Class frmVersand
                 Mailhtm = selectedProfile.v_DPDDelisprintMailLShtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DPDDelisprintMailLText) Then
                     Emailtext = selectedProfile.v_DPDDelisprintMailLText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_DPDDelisprintMailLBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DPDDelisprintMailLBetreff) Then
                     Emailtext = selectedProfile.v_DPDDelisprintMailLBetreff
                 End If
             Else
                 Mailhtm = selectedProfile.v_DPDDelisprintMailRGhtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DPDDelisprintMailRText) Then
                     Emailtext = selectedProfile.v_DPDDelisprintMailRText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_DPDDelisprintMailRBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DPDDelisprintMailRBetreff) Then
                     Emailtext = selectedProfile.v_DPDDelisprintMailRBetreff
                 End If
             End If
@@ -70,14 +70,14 @@ Partial Public Class frmVersand
                 Mailhtm = selectedProfile.v_GLSMailLShtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_GLSMailLText) Then
                     Emailtext = selectedProfile.v_GLSMailLText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_GLSMailLBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_GLSMailLBetreff) Then
                     Emailtext = selectedProfile.v_GLSMailLBetreff
                 End If
             Else
                 Mailhtm = selectedProfile.v_GLSMailRGhtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_GLSMailRText) Then
                     Emailtext = selectedProfile.v_GLSMailRText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_GLSMailRBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_GLSMailRBetreff) Then
                     Emailtext = selectedProfile.v_GLSMailRBetreff
                 End If
             End If
@@ -86,14 +86,14 @@ Partial Public Class frmVersand
                 Mailhtm = selectedProfile.v_DPDMailLShtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DPDMailLText) Then
                     Emailtext = selectedProfile.v_DPDMailLText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_DPDMailLBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DPDMailLBetreff) Then
                     Emailtext = selectedProfile.v_DPDMailLBetreff
                 End If
             Else
                 Mailhtm = selectedProfile.v_DPDMailRGhtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DPDMailRText) Then
                     Emailtext = selectedProfile.v_DPDMailRText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_DPDMailRBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_DPDMailRBetreff) Then
                     Emailtext = selectedProfile.v_DPDMailRBetreff
                 End If
             End If
@@ -102,14 +102,14 @@ Partial Public Class frmVersand
                 Mailhtm = selectedProfile.v_UPSMailLShtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_UPSMailLText) Then
                     Emailtext = selectedProfile.v_UPSMailLText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_UPSMailLBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_UPSMailLBetreff) Then
                     Emailtext = selectedProfile.v_UPSMailLBetreff
                 End If
             Else
                 Mailhtm = selectedProfile.v_UPSMailRGhtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_UPSMailRText) Then
                     Emailtext = selectedProfile.v_UPSMailRText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_UPSMailRBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_UPSMailRBetreff) Then
                     Emailtext = selectedProfile.v_UPSMailRBetreff
                 End If
             End If
@@ -118,14 +118,14 @@ Partial Public Class frmVersand
                 Mailhtm = selectedProfile.v_EXPMailLShtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_EXPMailLText) Then
                     Emailtext = selectedProfile.v_EXPMailLText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_EXPMailLBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_EXPMailLBetreff) Then
                     Emailtext = selectedProfile.v_EXPMailLBetreff
                 End If
             Else
                 Mailhtm = selectedProfile.v_EXPMailRGhtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_EXPMailRText) Then
                     Emailtext = selectedProfile.v_EXPMailRText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_EXPMailRBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_EXPMailRBetreff) Then
                     Emailtext = selectedProfile.v_EXPMailRBetreff
                 End If
             End If
@@ -134,14 +134,14 @@ Partial Public Class frmVersand
                 Mailhtm = selectedProfile.v_OhneMailLShtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_OhneMailLText) Then
                     Emailtext = selectedProfile.v_OhneMailLText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_OhneMailLBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_OhneMailLBetreff) Then
                     Emailtext = selectedProfile.v_OhneMailLBetreff
                 End If
             Else
                 Mailhtm = selectedProfile.v_OhneMailRGhtm
                 If IsBody And Not String.IsNullOrEmpty(selectedProfile.v_OhneMailRText) Then
                     Emailtext = selectedProfile.v_OhneMailRText
-                ElseIf Not String.IsNullOrEmpty(selectedProfile.v_OhneMailRBetreff) Then
+                ElseIf Not IsBody And Not String.IsNullOrEmpty(selectedProfile.v_OhneMailRBetreff) Then
                     Emailtext = selectedProfile.v_OhneMailRBetreff
                 End If
             End If
@@ -191,6 +191,7 @@ Partial Public Class frmVersand
             ' Only the "Versand-ID " prefix is removed, so the carrier name stays in front of each
             ' number.
             Trackingid = Trackingid & Replace(row("szBemerkung"), "Versand-ID ", "")
+            tmp = String.Empty
 
             If row("szBemerkung").ToString.Contains("Versand-ID DHL ") Then tmp = Replace(row("szBemerkung"), "Versand-ID DHL ", "https://nolp.dhl.de/nextt-online-public/set_identcodes.do?lang=de&idc=")
             If row("szBemerkung").ToString.Contains("Versand-ID DPD ") Then tmp = Replace(row("szBemerkung"), "Versand-ID DPD ", "https://my.dpd.de/myparcels/dataprotection.aspx?parcelno=")
