@@ -48,9 +48,11 @@ Partial Public Class frmVersand
 
                     AddVersandLog("Datei " & selectedProfile.AuftragsExPDFDir & "\Versandabschluss" & cmbAbschluss.SelectedItem & "-" & timestamp.Replace(":", "").Replace(" ", "") & ".pdf wird erstellt", frmMain.LogIcons.Info)
                     oPDFProcess.Start()
-                    ' Waits at most 30 seconds. The exit code is not read, and logging and
-                    ' printing go ahead either way.
-                    oPDFProcess.WaitForExit(30000)
+                    ' Waits at most 30 seconds. Logging and printing go ahead only when the
+                    ' process has ended in time with exit code 0.
+                    If Not oPDFProcess.WaitForExit(30000) OrElse oPDFProcess.ExitCode <> 0 Then
+                        Throw New Exception("java/FOP wurde nicht rechtzeitig oder nicht erfolgreich beendet")
+                    End If
                     AddVersandLog("Datei " & selectedProfile.AuftragsExPDFDir & "\Versandabschluss" & cmbAbschluss.SelectedItem & "-" & timestamp.Replace(":", "").Replace(" ", "") & ".pdf erstellt", frmMain.LogIcons.Success)
 
                     frmMain.SendToPrinter(selectedProfile.AuftragsExPDFDir & "\Versandabschluss" & cmbAbschluss.SelectedItem & "-" & timestamp.Replace(":", "").Replace(" ", "") & ".pdf", selectedProfile.v_Versandabschluss_Printer, selectedProfile.v_Versandabschluss_Print, 1)
@@ -75,6 +77,9 @@ Partial Public Class frmVersand
             Catch ex As Exception
                 AddVersandLog("FOP PDF Erzeugung fehlgeschlagen, Versandabschluss" & cmbAbschluss.SelectedItem & "-" & timestamp.Replace(":", "").Replace(" ", ""), frmMain.LogIcons.Error)
                 AddVersandLog(ex.Message, frmMain.LogIcons.Error)
+
+            Finally
+                oPDFProcess.Dispose()
 
             End Try
 
