@@ -36,6 +36,7 @@ Partial Public Class frmVersand
                     rgNr = lw.Weiterfuehren1zu1LSRG(dgvVersand.Rows(i).Cells("AuftragsNr").Value, cmbAuftragsart.SelectedIndex, Lexware.Type.RG, False, pack.dgv) 'Auftrag verändern -> verändert den Xml String
 
                     If (Not String.IsNullOrEmpty(rgNr) AndAlso CDbl(rgNr) > 0) Then
+                        BeilageMahnNeeded = selectedProfile.RGdruckenWennKeineMail
                         AddVersandLog("Auftrag " & dgvVersand.Rows(i).Cells("AuftragsNr").Value & " wurde zu Rechnung " & rgNr & " weitergeführt", frmMain.LogIcons.Success)
 
                         If selectedProfile.mail_RG_send AndAlso Not IsValidEmail(lc.GetValue("SELECT Anschrift_Email FROM FK_Auftrag WHERE AuftragsKennung = " & CInt(Lexware.Type.RG) & " AND AuftragsNr = '" & rgNr & "'")) Then  'schaut, ob Mail überhaupt verschickt wird
@@ -72,7 +73,7 @@ Partial Public Class frmVersand
                                         If AuftragsDaten IsNot Nothing Then
 
                                             If Not String.IsNullOrEmpty(AuftragsDaten.Item("Anschrift_Email")) AndAlso IsValidEmail(AuftragsDaten.Item("Anschrift_Email")) Then
-                                                Dim previewDialog As New frmVorschau(outputpath) 'vorschau
+                                                Using previewDialog As New frmVorschau(outputpath) 'vorschau
 
                                                 If selectedProfile.maillPDFOpenChk = False OrElse previewDialog.ShowDialog = DialogResult.Yes Then
                                                     If sendmail.Sendmail(selectedProfile.mail_RG_Mailfrom, AuftragsDaten.Item("Anschrift_Email"), outputpath, Emailtextformatierung(selectedProfile.mail_RG_MailBetreff, AuftragsDaten, dgvVersand.Rows(i).Cells("AuftragsNr").Value, False, dgvVersand.Rows(i).Cells("Versandtyp").Value), Emailtextformatierung(selectedProfile.mail_RG_MailBody, AuftragsDaten, dgvVersand.Rows(i).Cells("AuftragsNr").Value, True, dgvVersand.Rows(i).Cells("Versandtyp").Value)) = True Then
@@ -86,6 +87,7 @@ Partial Public Class frmVersand
                                                 Else
                                                     AddVersandLog("Rechnung " & rgNr & " nicht verschickt", frmMain.LogIcons.Error)
                                                 End If
+                                                End Using
 
                                             ElseIf String.IsNullOrEmpty(AuftragsDaten.Item("Anschrift_Email")) Then
 
@@ -179,6 +181,7 @@ Partial Public Class frmVersand
 
                     If Not String.IsNullOrEmpty(rgNr) Then
                         Dim rgNrSql As String = rgNr.Replace("'", "''")
+                        BeilageMahnNeeded = selectedProfile.RGdruckenWennKeineMail
                         AddVersandLog("Rechnung " & rgNr & " wird erstellt...", frmMain.LogIcons.Info)
 
                         If selectedProfile.v_chkVersandcreateRG Then
@@ -216,7 +219,7 @@ Partial Public Class frmVersand
 
                                         If AuftragsDaten IsNot Nothing Then
                                             If Not String.IsNullOrEmpty(AuftragsDaten.Item("Anschrift_Email")) AndAlso IsValidEmail(AuftragsDaten.Item("Anschrift_Email")) Then
-                                                Dim previewDialog As New frmVorschau(outputpath) 'vorschau
+                                                Using previewDialog As New frmVorschau(outputpath) 'vorschau
 
                                                 If selectedProfile.maillPDFOpenChk = False OrElse previewDialog.ShowDialog = DialogResult.Yes Then
                                                     If sendmail.Sendmail(selectedProfile.mail_RG_Mailfrom, AuftragsDaten.Item("Anschrift_Email"), outputpath, Emailtextformatierung(selectedProfile.mail_RG_MailBetreff, AuftragsDaten, dgvVersand.Rows(i).Cells("AuftragsNr").Value, False, dgvVersand.Rows(i).Cells("Versandtyp").Value), Emailtextformatierung(selectedProfile.mail_RG_MailBody, AuftragsDaten, dgvVersand.Rows(i).Cells("AuftragsNr").Value, True, dgvVersand.Rows(i).Cells("Versandtyp").Value)) = True Then
@@ -229,6 +232,7 @@ Partial Public Class frmVersand
                                                 Else
                                                     AddVersandLog("Rechnung " & rgNr & " nicht verschickt", frmMain.LogIcons.Error)
                                                 End If
+                                                End Using
 
                                             ElseIf String.IsNullOrEmpty(AuftragsDaten.Item("Anschrift_Email")) Then
                                                 MessageBox.Show("Rechnung " & rgNr & " kann aufgrund fehlender Mailadresse nicht versendet werden", "keine Mailadresse hinterlegt", MessageBoxButtons.OK, MessageBoxIcon.Warning)
