@@ -26,8 +26,8 @@ Partial Public Class Lexware
                     For r = 0 To arr.Count - 1
                         If arr(r).Contains("Lieferadresse") Then start = r + 1
                     Next
-                    ' The check counts all footer lines, not only those after the marker.
-                    If arr.Count >= 3 Then
+                    ' The check counts only the footer lines after the marker.
+                    If arr.Count - start >= 3 Then
                         Select Case colkey
                             Case "Firma"
                                 Return arr(start)
@@ -39,10 +39,10 @@ Partial Public Class Lexware
                                 ' Plz is the text before the first space, and Ort is everything
                                 ' after it, so "12345 Bad Ems" gives "12345" and "Bad Ems". A line
                                 ' without a space gives "" for both.
-                                If Not arr(start + 3).Contains(" ") Then Return ""
+                                If arr.Count <= start + 3 OrElse Not arr(start + 3).Contains(" ") Then Return ""
                                 Return Split(arr(start + 3), " ")(0)
                             Case "Ort"
-                                If Not arr(start + 3).Contains(" ") Then Return ""
+                                If arr.Count <= start + 3 OrElse Not arr(start + 3).Contains(" ") Then Return ""
                                 Return Split(arr(start + 3), " ", 2)(1)
                             Case "Land"
                                 ' Land, Tel1 and Email are optional trailing lines; a missing line
@@ -86,7 +86,7 @@ Partial Public Class Lexware
                             End If
                         Case < 7
                             ' An empty user-defined field falls back exactly like mode 0.
-                            If String.IsNullOrEmpty(row("szuserdefined" & IIf(main.selectedProfile.Lieferadressenkennung = 0, 1, main.selectedProfile.Lieferadressenkennung))) Then
+                            If String.IsNullOrEmpty(row("szuserdefined" & IIf(main.selectedProfile.Lieferadressenkennung = 0, 1, main.selectedProfile.Lieferadressenkennung)).ToString) Then
                                 If String.IsNullOrEmpty(main.lc.GetValue("SELECT ISNULL(Liefer_Firma + Liefer_Ort + Liefer_Name + Liefer_Vorname + Liefer_Plz,'',Liefer_Firma + Liefer_Ort + Liefer_Name + Liefer_Vorname + Liefer_Plz) FROM FK_Kunde WHERE KundenNr = '" & KundenNr & "'")) Then
                                     Return src
                                 Else
@@ -172,7 +172,7 @@ Partial Public Class Lexware
                 Else
                     ' Mode 0 and an empty user-defined field need no check, because the lookup
                     ' then falls back to the customer record or src.
-                    If main.selectedProfile.Lieferadressenkennung = 0 Or (main.selectedProfile.Lieferadressenkennung > 0 And String.IsNullOrEmpty(row("szuserdefined" & IIf(main.selectedProfile.Lieferadressenkennung = 0, 1, main.selectedProfile.Lieferadressenkennung)))) Then
+                    If main.selectedProfile.Lieferadressenkennung = 0 OrElse (main.selectedProfile.Lieferadressenkennung > 0 AndAlso String.IsNullOrEmpty(row("szuserdefined" & IIf(main.selectedProfile.Lieferadressenkennung = 0, 1, main.selectedProfile.Lieferadressenkennung)).ToString)) Then
                         Return True
                     Else
                         Select Case main.selectedProfile.Kennung_in_Kundenadressen
