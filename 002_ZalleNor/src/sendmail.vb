@@ -15,12 +15,12 @@ Public Class sendmail
     ''' </summary>
     Public Shared Function SendErrormail(file1 As String, file2 As String, Optional body As String = "Fehler bei Dateiimport, genaue Details befinden sich in der Log- und Importdatei im Anhang") As Boolean
         Try
-            Dim mail As New Mail.MailMessage
+            Using mail As New Mail.MailMessage
             Dim SMTPUserInfo As New NetworkCredential
             SMTPUserInfo.UserName = selectedProfile.mail_smtpuser
             SMTPUserInfo.Password = selectedProfile.mail_smtppass
             mail.IsBodyHtml = False
-            Dim SmtpMail As New Mail.SmtpClient
+            Using SmtpMail As New Mail.SmtpClient
 
 
             SmtpMail.EnableSsl = selectedProfile.mail_chkSSL
@@ -48,6 +48,8 @@ Public Class sendmail
                 mail.Attachments.Add(attachment)
             End If
             SmtpMail.Send(mail)
+            End Using
+            End Using
 
         Catch ex As Exception
             MessageBox.Show("es ist ein Fehler beim Versenden der Email aufgetreten:" & Chr(13) & Chr(10) & ex.Message, "Fehler Emailversand", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -74,7 +76,7 @@ Public Class sendmail
                 Net.ServicePointManager.SecurityProtocol = smtpprotokoll
 
 
-                Dim mail As New Mail.MailMessage
+                Using mail As New Mail.MailMessage
                 Dim SMTPUserInfo As New System.Net.NetworkCredential
                 SMTPUserInfo.UserName = selectedProfile.mail_smtpuser
                 SMTPUserInfo.Password = selectedProfile.mail_smtppass
@@ -93,7 +95,7 @@ Public Class sendmail
                 Else
                     mail.IsBodyHtml = False
                 End If
-                Dim SmtpMail As New System.Net.Mail.SmtpClient
+                Using SmtpMail As New System.Net.Mail.SmtpClient
                 SmtpMail.EnableSsl = selectedProfile.mail_chkSSL
                 SmtpMail.Host = selectedProfile.mail_smtpserver
                 SmtpMail.Port = selectedProfile.mail_smtpport
@@ -143,6 +145,8 @@ Public Class sendmail
                     Next
                 End If
                 SmtpMail.Send(mail)
+                End Using
+                End Using
                 Exit Do
             Catch ex As Exception
 
