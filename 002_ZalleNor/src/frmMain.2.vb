@@ -492,7 +492,7 @@ Partial Public Class frmMain
             ' A chunk is closed before a word that would push it past 175 characters, so each log
             ' row holds at most about 175 characters. A single longer word still gets a row of its
             ' own.
-            If value.Length + part.Length > 175 Then
+            If value <> "" AndAlso value.Length + part.Length > 175 Then
                 AddLog(value, "", icon)
                 value = part & " "
             Else
