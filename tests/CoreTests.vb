@@ -120,4 +120,21 @@ Public Class CoreTests
         Assert.True(lw.enoughStockqty("A1", 99, ""))
         Assert.False(lw.enoughStockqty("C1", 3, "L1"))
     End Sub
+
+    <Fact>
+    Public Sub DhlEasyLogWritesTheOrderLine()
+        main.lc = CompanyDb.Connect()
+        _dataDir = CompanyDb.DataDir
+        ' No order number (NULL) and the country as a lower-case code: a domestic line with an empty first column.
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, BestellNr, Anschrift_Firma, Anschrift_Land, Anschrift_Email) " &
+                                "VALUES (1, 2, 'LS-1', NULL, 'Kunde 1', 'de', 'k1@example.org'), (2, 2, 'LS-2', 'B-2', 'Kunde 2', 'Südafrika', 'k2@example.org')")
+        Dim dhl As New DHLEasyLogcsv
+        Dim fields = Function(nr As String)
+                         Assert.True(dhl.Openfile(_dataDir, nr & ".csv"))
+                         dhl.WriteOrder(main.lc.GetRow("SELECT * FROM FK_Auftrag WHERE AuftragsNr = '" & nr & "' AND AuftragsKennung = 2"))
+                         Return File.ReadAllLines(Path.Combine(_dataDir, nr & ".csv"), Text.Encoding.Default).Last.Split(";"c)
+                     End Function
+        Assert.Equal({"", "1", "1", "101", "DE"}, fields("LS-1").Where(Function(f, i) {0, 1, 3, 5, 19}.Contains(i)))
+        Assert.Equal({"B-2", "1", "53", "5301", "ZA"}, fields("LS-2").Where(Function(f, i) {0, 1, 3, 5, 19}.Contains(i)))
+    End Sub
 End Class
