@@ -43,10 +43,10 @@ Public Class CarrierTests
 
     ''' <summary>
     ''' A profile shipping the delivery type "Paket" with the slot (e.g. DHLAPI1) and the settings given as name=value,
-    ''' tracking numbers with prefix into szUserdefined3; two delivery notes of today, the second with the street given.
-    ''' Then the Versandmodul item, "Tabelle aktualisieren" and the label run.
+    ''' tracking numbers with prefix into szUserdefined3; two delivery notes of today (order numbers prefix 1 and 2), the
+    ''' second with the street given. Then the Versandmodul item, "Tabelle aktualisieren" and the label run.
     ''' </summary>
-    Private Function Ship(slot As String, street As String, settings As String()) As Windows.Forms.ListView
+    Private Function Ship(slot As String, street As String, settings As String(), Optional prefix As String = "LS-") As Windows.Forms.ListView
         Dim p As New Profile With {.v_AbsenderFirma = "Lager GmbH", .v_AbsenderStrasse = "Hafenweg", .v_AbsenderHausNr = "4", .v_AbsenderPlz = "20457",
                                    .v_AbsenderOrt = "Hamburg", .v_AbsenderLand = "Deutschland", .v_Paketmarkenverzeichnis = _dir, .v_FestgewichtChk = True,
                                    .v_Festgewicht = "2.5", .v_TrackingnummerFreifeldChk = True, .v_TrackingnummerFreifeld = 2, .v_TrackingNrmitPräfiximFF = True,
@@ -57,7 +57,7 @@ Public Class CarrierTests
             CallByName(p, s.Split("="c)(0), CallType.Let, s.Split("="c)(1))
         Next
         main.selectedProfile = p
-        For Each o In {Tuple.Create(1, "LS-1", "Hauptstraße"), Tuple.Create(2, "LS-2", street)}
+        For Each o In {Tuple.Create(1, prefix & "1", "Hauptstraße"), Tuple.Create(2, prefix & "2", street)}
             Insert("FK_Auftrag", "SheetNr", o.Item1, "AuftragsKennung", 2, "AuftragsNr", o.Item2, "Anschrift_Vorname", "Erika", "Anschrift_Name", "Muster",
                    "Anschrift_Strasse", o.Item3, "Anschrift_HausNr", "7", "Anschrift_Plz", "53113", "Anschrift_Ort", "Bonn", "Anschrift_Land", "Deutschland",
                    "Konditionen_Lieferart", "Paket", "Datum_erfassung", Now)
@@ -104,5 +104,15 @@ Public Class CarrierTests
         answer.Stop()
         Assert.Contains(log.Items.Cast(Of ListViewItem), Function(i) i.SubItems(3).Text.Trim = "Auftrag LS-2: Bitte geben Sie eine Straße an.")
         Assert.Equal(0, CInt(main.lc.GetValue("SELECT COUNT(*) FROM FK_Auftrag WHERE bStatus_frankiert = 1")))
+    End Sub
+
+    <Fact>
+    Public Sub DhlFranksOrdersWithALongOrderNumber()
+        ' "LS-2026-0000000000000001 Nr 1 #1" is longer than the 30 characters of DHL's sequence number.
+        Ship("DHLAPI1", "Ringstraße", {"v_DHL_Sandbox=True", "v_DHL_User=2222222222_01", "v_DHL_Pass=pass"}, "LS-2026-000000000000000")
+        For sheet As Integer = 1 To 2
+            Assert.Equal(1, CInt(main.lc.GetValue("SELECT bStatus_frankiert FROM FK_Auftrag WHERE SheetNr = " & sheet)))
+            Assert.Matches("^DHL \w+ $", CStr(main.lc.GetValue("SELECT szUserdefined3 FROM FK_Auftrag WHERE SheetNr = " & sheet)))
+        Next
     End Sub
 End Class

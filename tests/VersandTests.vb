@@ -159,6 +159,8 @@ Public Class VersandTests
         Assert.Equal({"Sicherheitsfrage: Yes No"}, _boxes)
         Dim files = Directory.GetFiles(_p.v_EXPExportpath).Select(Function(f) File.ReadAllText(f)).OrderBy(Function(t) t).ToList
         Assert.Equal(2, files.Count)
+        ' Each forwarder's file type: Emons (EXP1) csv, Hellmann (EXP2) dat.
+        Assert.Equal({".csv", ".dat"}, Directory.GetFiles(_p.v_EXPExportpath).Select(Function(f) Path.GetExtension(f)).OrderBy(Function(e) e))
         Assert.StartsWith("A", files(0))
         Assert.Contains("LS-2", files(0))
         Assert.StartsWith("E1;4711;", files(1))
