@@ -163,7 +163,7 @@ Partial Public Class frmMain
             'Lieferadresse
 
             'hier wird die Anrede und die Kundenanschrift gefüllt. Wenn Vor- und Nachname zweifelsfrei bekannt sind, wird also die 1. Name zu Null
-            If Not String.IsNullOrEmpty(rowAuftrageLRV("Anschrift_Vorname").ToString.Trim & rowAuftrageLRV("Anschrift_Name").ToString.Trim) AndAlso rowAuftrag("Anschrift_Anrede") <> "Firma" Then
+            If Not String.IsNullOrEmpty(rowAuftrageLRV("Anschrift_Vorname").ToString.Trim & rowAuftrageLRV("Anschrift_Name").ToString.Trim) AndAlso rowAuftrageLRV("Anschrift_Anrede") <> "Firma" Then
                 dva.Auftrag.Lieferadresse.LieferAnrede = rowAuftrageLRV("Anschrift_Anrede")
             Else
                 dva.Auftrag.Lieferadresse.LieferAnrede = String.Empty
