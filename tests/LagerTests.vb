@@ -79,6 +79,16 @@ Public Class LagerTests
     End Sub
 
     <Fact>
+    Public Sub EinbuchungOfDataCollectorType3IntoWarehouse2LeavesWarehouse1()
+        main.selectedProfile.DatensammlerimportTyp = 3
+        Seed("(2, 1, 3)", "(1, 2, 1, 'CH0', 3, 3, 1)")
+        Ctl(Of ComboBox)(main.lager, "cmbLagerLxLager").SelectedIndex = 1
+        Book("rbEinbuchen", "btnEinbuchen", "B1", "4", zu:="CH1")
+        Assert.Equal({"2|1|3", "2|2|4"}, Stock())
+        Assert.Equal({"2|1|CH0|3", "2|2|CH1|4"}, Batches())
+    End Sub
+
+    <Fact>
     Public Sub AusbuchungBooksOutBatchByBatchAndRefusesTooMuch()
         Seed("(1, 1, 5), (2, 1, 11)", "(1, 2, 1, 'CH1', 3, 3, 1), (2, 2, 1, 'CH2', 4, 4, 1), (3, 2, 1, 'L5#251201', 4, 4, 1)")
         ' A batch named as the Pack module names it, scanned without its date: the scanner's Enter books out.
