@@ -102,6 +102,16 @@ Public Class EInvoiceTests
     End Sub
 
     <Fact>
+    Public Sub CustomerWithoutCompanyNameGetsTheEInvoiceByItsFlag()
+        main.lc.ExecuteNonQuery("UPDATE FK_Kunde SET Anschrift_Firma = NULL, fUseElectronicInvoice = 1")
+        Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, pdfFile)
+
+        Assert.Equal(Path.Combine(_dir, "ZF_Rechnung-RE-4711.pdf"), pdfFile.Replace("\", "/"))
+        Assert.True(Attachments(pdfFile).ContainsKey("factur-x.xml"))
+    End Sub
+
+    <Fact>
     Public Sub ProfileWithoutEInvoicesWritesNone()
         main.selectedProfile.Zugferd = False
         Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")
