@@ -110,6 +110,17 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub PartlyDeliveredReservationIsClosedByTheRemainingQuantity()
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Config (szName, lState) VALUES ('fArtikelReservierung', 1)")
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lArtikelID = LfdNr")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Artikelreservierung (lID, lArtikelID, szVorgang, dftResMenge, dftGeliefertMenge) VALUES (1, 1, 'Auftrag < AB 1001 >', 5, 3)")
+        ShowPack()
+        Scan("1001" & vbCrLf & "A1,2" & vbCrLf & "A2,3")
+        Ctl(Of Button)(main.pack, "btnWeiterf").PerformClick()
+        Assert.Equal("1|5", String.Join("|", main.lc.GetRow("SELECT fAbgeschlossen, dftGeliefertMenge FROM FK_Artikelreservierung").ItemArray.Select(Function(v) CDbl(v))))
+    End Sub
+
+    <Fact>
     Public Sub DeliveryNoteIsPrintedToPdfAfterWeiterfuehren()
         main.selectedProfile.Auftrag_drucken = True
         ShowPack()
