@@ -137,4 +137,17 @@ Public Class CoreTests
         Assert.Equal({"", "1", "1", "101", "DE"}, fields("LS-1").Where(Function(f, i) {0, 1, 3, 5, 19}.Contains(i)))
         Assert.Equal({"B-2", "1", "53", "5301", "ZA"}, fields("LS-2").Where(Function(f, i) {0, 1, 3, 5, 19}.Contains(i)))
     End Sub
+
+    <Fact>
+    Public Sub InvoiceFromDeliveryNoteKeepsTheCentsOfItsTerms()
+        main.lc = CompanyDb.Connect()
+        _dataDir = CompanyDb.DataDir
+        main.lexV = main.lc.LexwareVersion
+        main.selectedProfile.Auftragstyp = 0
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, Konditionen_Skonto_Proz, Konditionen_Rabatt_Proz) VALUES (1, 2, 'LS-1', 2.5, 1.75)")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_AuftragPos (LNr, LfdNr, AuftragsKennung, AuftragsNr, PosTyp, Artikel_Bezeichnung, Artikel_Menge) VALUES (1, 1, 2, 'LS-1', 1, 'Text', 1)")
+        Dim nr As String = New Lexware().Weiterfuehren1zu1LSRG("LS-1", Lexware.Type.LS, Lexware.Type.RG, True, Nothing)
+        Dim rg As DataRow = main.lc.GetRow("SELECT * FROM FK_Auftrag WHERE AuftragsKennung = 3 AND AuftragsNr = '" & nr & "'")
+        Assert.Equal({2.5, 1.75}, {CDbl(rg("Konditionen_Skonto_Proz")), CDbl(rg("Konditionen_Rabatt_Proz"))})
+    End Sub
 End Class

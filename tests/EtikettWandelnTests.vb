@@ -131,6 +131,14 @@ Public Class EtikettWandelnTests
     End Sub
 
     <Fact>
+    Public Sub ArticleWithoutSalesPriceFactorKeepsItsPrice()
+        Sql("UPDATE FK_Artikel SET Vk_Preisfaktor = 0 WHERE ArtikelNr = 'A2'")
+        Auftrag(5, "B-1", "A1|3", "A2|5")
+        Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
+        Assert.Equal({"A1|3|2,5", "A2|5|4"}, Zielpositionen())
+    End Sub
+
+    <Fact>
     Public Sub BillOfMaterialsArticleBecomesItsParts()
         main.selectedProfile.chkWandelnUnterartikelverwenden = True
         Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, bStatus_stueckliste) VALUES (3, 'A3', 'Set', 1)",
