@@ -67,15 +67,15 @@ Partial Public Class Lexware
                         query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(order.AuftragsKey) & "' ORDER BY LfdNr"
                     Case 1, 3
                         If WAAuftragsKennung > 1 Then
-                            query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "') ORDER BY LfdNr"
+                            query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(orderRow("AuftragsNr")) & "' ORDER BY LfdNr"
                         Else
-                            query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung IN (0,1) AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "') ORDER BY LfdNr"
+                            query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung IN (0,1) AND AuftragsNr = '" & EscapeSqlText(orderRow("AuftragsNr")) & "' ORDER BY LfdNr"
                         End If
 
                     Case Is = 4
                         query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WEAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(order.AuftragsKey) & "' ORDER BY LfdNr"
                     Case Is = 5
-                        query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WEAuftragsKennung & " AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND BestellNr = '" & EscapeSqlText(order.AuftragsKey) & "') ORDER BY LfdNr"
+                        query = "SELECT * FROM FK_AuftragPos WHERE AuftragsKennung = " & WEAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(orderRow("AuftragsNr")) & "' ORDER BY LfdNr"
                 End Select
                 ' LfdNr order matters because each position consumes scanned items before the next
                 ' one reads them.
@@ -90,15 +90,15 @@ Partial Public Class Lexware
                             query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(order.AuftragsKey) & "'"
                         Case 1, 3
                             If WAAuftragsKennung > 1 Then
-                                query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "')"
+                                query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WAAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(orderRow("AuftragsNr")) & "'"
                             Else
-                                query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung IN (0,1) AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung IN (0,1) AND BestellNr = '" & EscapeSqlText(order.BestellNr) & "')"
+                                query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung IN (0,1) AND AuftragsNr = '" & EscapeSqlText(orderRow("AuftragsNr")) & "'"
                             End If
 
                         Case Is = 4
                             query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WEAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(order.AuftragsKey) & "'"
                         Case 5
-                            query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WEAuftragsKennung & " AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 5 AND BestellNr = '" & EscapeSqlText(order.AuftragsKey) & "')"
+                            query = "SELECT SUM(Artikel_Menge) FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(row.Item("ArtikelNr")) & "' AND AuftragsKennung = " & WEAuftragsKennung & " AND AuftragsNr = '" & EscapeSqlText(orderRow("AuftragsNr")) & "'"
                     End Select
 
                     ' Positions without an ArtikelNr would match each other in the sum above, so
