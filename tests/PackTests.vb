@@ -162,6 +162,31 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub PackingListPositionWithoutArticleTakesNothingOfThePreviousArticle()
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET Datum_erfassung = '2024-03-01 00:00:00.000'")
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET LNr = LfdNr")
+        main.lc.ExecuteNonQuery("UPDATE FK_Artikel SET Matchcode = 'Schraube' WHERE ArtikelNr = 'A2'")
+        ' A second order with only a freight position, which has no article number.
+        Insert("FK_Auftrag", "AuftragsKennung", 1, "AuftragsNr", "1002", "KundenNr", "10001", "Anschrift_Firma", "Kunde AG", "Datum_erfassung", New Date(2024, 3, 1))
+        Insert("FK_AuftragPos", "AuftragsKennung", 1, "AuftragsNr", "1002", "LNr", 3, "LfdNr", 1, "Artikel_Bezeichnung", "Fracht", "Artikel_Menge", 1.0, "lLagerId", 1)
+        main.selectedProfile.PacklisteXMLOnly = True
+        main.selectedProfile.PacklistePDFAblage = _dir
+        main.selectedProfile.FOPKommissionierscheinAllInOne = True
+        Watch(Function(f)
+                  If f.Name <> "frmPackliste" Then Return False
+                  Ctl(Of TextBox)(f, "TextBox1").Text = "100"
+                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
+                  f.Close()
+                  Return True
+              End Function)
+        ShowPack()
+        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        Dim xml = XDocument.Load(Directory.GetFiles(_dir, "Packliste*.xml").Single)
+        Assert.Equal({"1001|A1|", "1001|A2|Schraube", "1002||"},
+                     xml.Descendants("PosNr").Select(Function(p) p.Element("PositionNr").Value & "|" & CStr(p.Element("Artikel_NR")) & "|" & CStr(p.Element("Artikel_Matchcode"))))
+    End Sub
+
+    <Fact>
     Public Sub VdaSheetIsFilledWithTheDeliveryNotesValues()
         main.selectedProfile.VDA_drucken = True
         Dim vorlagen As String = Path.Combine(_dir, "TormeLio/ZalleNor/Vorlagen")
