@@ -121,6 +121,17 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub Specialcode1002OrderWithNoOpenPositionsShowsAnEmptyGrid()
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET Saldo_Menge_geliefert = Artikel_Menge")
+        main.selectedProfile.Specialcode = "1002"
+        main.selectedProfile.Pruefung_vollst = "geprüft"
+        ShowPack()
+        Scan("1001")
+        Assert.Equal("1001", Ctl(Of Label)(main.pack, "txtAuftrag1").Text)
+        Assert.Equal(0, Ctl(Of DataGridView)(main.pack, "dgv").Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub DeliveryNoteIsPrintedToPdfAfterWeiterfuehren()
         main.selectedProfile.Auftrag_drucken = True
         ShowPack()
