@@ -301,7 +301,7 @@ Partial Public Class frmSelectVersand
 
     ''' <summary>
     ''' The slot's shipment types are rebuilt from all currently checked items each time the
-    ''' selection changes, not each time a single check changes.
+    ''' selection changes, and after a check change of the highlighted item (queued by ItemCheck).
     ''' </summary>
     Private Sub clbVersandartDHL_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles clbVersandartDHL.SelectedIndexChanged
         Select Case cmbDHLVersandarten.SelectedItem("id")
@@ -341,6 +341,14 @@ Partial Public Class frmSelectVersand
         ' NumericUpDown.Value throws if the stored fee lies outside the control's Minimum and
         ' Maximum.
         NumDHLNachnahmegeb.Value = selectedProfile.GetDHLNachnahmegebühr(clbVersandartDHL.SelectedItem("Text"))
+    End Sub
+
+    Private Sub clbVersandartDHL_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartDHL.ItemCheck
+        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
+        ' run once the new state is applied.
+        If e.Index = clbVersandartDHL.SelectedIndex AndAlso Me.IsHandleCreated Then
+            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartDHL_SelectedIndexChanged), sender, EventArgs.Empty)
+        End If
     End Sub
 
     Private Sub cmbPrinter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDHLPrinter.SelectedIndexChanged
