@@ -268,6 +268,14 @@ Partial Public Class frmSelectVersand
 
     End Sub
 
+    Private Sub clbVersandartGLS_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartGLS.ItemCheck
+        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
+        ' run once the new state is applied.
+        If e.Index = clbVersandartGLS.SelectedIndex AndAlso Me.IsHandleCreated Then
+            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartGLS_SelectedIndexChanged), sender, EventArgs.Empty)
+        End If
+    End Sub
+
     ''' <summary>
     ''' Stores the chosen incoterm for the highlighted method. Both lists must have a selection, so
     ''' clearing either combo never overwrites a stored value.
