@@ -204,6 +204,23 @@ Public Class VersandTests
     End Sub
 
     <Fact>
+    Public Sub DeliveryNoteMailCarriesOnlyItsOwnOrderConfirmation()
+        MailServer()
+        _p.v_Ohne1Versandart = New ArrayList From {"Abholung"}
+        _p.AuftragsExPDFDir = _dir : _p.Auftrag_drucken = True : _p.mail_AB_mit_LS_send = True : _p.FOPAuftragsbestätigungVorlage = ""
+        _p.mail_LS_send = True : _p.mail_LS_Mailfrom = "versand@example.org" : _p.mail_LS_MailBetreff = "Ihre Lieferung" : _p.mail_LS_MailBody = "Anbei"
+        ' LS-1 has the confirmation AB-1 (its PDF is there); LS-2 has none and was printed before, so its PDF is not made again (No).
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET VorgangNr = SheetNr, bStatus_gedruckt = SheetNr - 1")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, KundenNr, VorgangNr) VALUES (3, 1, 'AB-1', '10001', 1)")
+        File.WriteAllText(Path.Combine(_dir, "Auftragsbestaetigung-AB-1.pdf"), "%PDF-1.4")
+        Ship()
+        Dim m = Mails.OrderBy(Function(x) x.Contains("To: kunde2@example.org")).ToArray
+        Assert.Equal(2, m.Length)
+        Assert.Contains("Auftragsbestaetigung-AB-1.pdf", m(0))
+        Assert.DoesNotContain("Auftragsbestaetigung-AB-1.pdf", m(1))
+    End Sub
+
+    <Fact>
     Public Sub DayEndListOfTwoDpdParcelsRendersToPdf()
         _p.v_Versandabschluss = True : _p.AuftragsExPDFDir = _dir
         For i = 1 To 2
