@@ -221,6 +221,21 @@ Public Class VersandTests
     End Sub
 
     <Fact>
+    Public Sub InvoiceWithoutMailAddressAfterAMailedOneIsMarkedForPrint()
+        MailServer()
+        _p.v_Ohne1Versandart = New ArrayList From {"Abholung"}
+        _p.AuftragsExPDFDirRG = _dir : _p.RGdruckenWennKeineMail = True
+        _p.v_chkVersandWeiterfRG = True : _p.v_chkVersandcreateRG = True
+        _p.mail_RG_send = True : _p.mail_RG_Mailfrom = "rechnung@example.org" : _p.mail_RG_MailBetreff = "Ihre Rechnung" : _p.mail_RG_MailBody = "Anbei"
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET Anschrift_Email = '' WHERE SheetNr = 2")
+        main.lc.ExecuteNonQuery("UPDATE FK_Kunde SET Anschrift_Email = '' WHERE KundenNr = '10002'")
+        Ship()
+        Assert.Single(Mails)
+        Dim log = Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(3).Text)
+        Assert.Single(log, Function(t) t.StartsWith("Gedruckte Rechnung 2 beilegen"))
+    End Sub
+
+    <Fact>
     Public Sub DayEndListOfTwoDpdParcelsRendersToPdf()
         _p.v_Versandabschluss = True : _p.AuftragsExPDFDir = _dir
         For i = 1 To 2
