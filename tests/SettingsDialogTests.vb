@@ -77,6 +77,27 @@ Public Class SettingsDialogTests
     End Sub
 
     <Fact>
+    Public Sub VersandSettingsKeepACheckedMethodWhenTheProductChanges()
+        Connect()
+        Use(New Profile)
+        Dim method As String = Nothing
+        Watch(Function(f)
+                  If f.Name <> "frmSelectVersand" Then Return False
+                  Dim list = Ctl(Of CheckedListBox)(f, "clbVersandartDPD")
+                  list.SelectedIndex = 0
+                  method = list.Items(0)("Text")
+                  list.SetItemChecked(0, True)
+                  Application.DoEvents()
+                  Ctl(Of ComboBox)(f, "cmbDPDVersandarten").SelectedIndex = 1
+                  Application.DoEvents()
+                  Ctl(Of Button)(f, "btnOK").PerformClick()
+                  Return True
+              End Function)
+        Call New frmSelectVersand().ShowDialog()
+        Assert.Equal({method}, Serializer.DeSerializeProfile(_file).v_DPD1Versandart.ToArray)
+    End Sub
+
+    <Fact>
     Public Sub EtikettSettingsShowTheProfileAndSaveChanges()
         Use(New Profile With {.Etikett_autoCharge = True, .Etikett_autoChargeFormat = "yyMMdd"})
         Dim shown As Object() = Nothing
