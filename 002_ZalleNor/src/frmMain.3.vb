@@ -160,9 +160,11 @@ Partial Public Class frmMain
                     proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                     proc.Start()
                     AddLog("Datei Etikett-txtInputAuftragsNr.Text-" & i & ".pdf wird erstellt",, frmMain.LogIcons.Success)
-                    ' Waits at most 30 seconds, then continues to printing whether or not the PDF
-                    ' was finished.
-                    proc.WaitForExit(30000)
+                    ' Waits at most 30 seconds. Printing goes ahead only when FOP has ended in time
+                    ' with exit code 0.
+                    If Not proc.WaitForExit(30000) OrElse proc.ExitCode <> 0 Then
+                        Throw New Exception("java/FOP wurde nicht rechtzeitig oder nicht erfolgreich beendet")
+                    End If
                     Thread.Sleep(500)
                     If Not String.IsNullOrEmpty(main.selectedProfile.Printer2) Then SendToPrinter(main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-txtInputAuftragsNr.Text-" & i & ".pdf", main.selectedProfile.Printer2, main.selectedProfile.PrintAuto, 1)
                     Thread.Sleep(500)
@@ -181,6 +183,7 @@ Partial Public Class frmMain
                 End Try
             End If
         Next
+        proc.Dispose()
 
     End Sub
 
