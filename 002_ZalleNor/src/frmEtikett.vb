@@ -676,9 +676,11 @@ Public Class frmEtikett
                 myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                 myProcess.Start()
                 AddLogEtikett("Datei " & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf wird erstellt", , frmLog.LogIcons.Success)
-                ' Waits at most 30 seconds and does not check the exit code; a render that takes
-                ' longer goes on while the PDF is used below.
-                myProcess.WaitForExit(30000)
+                ' Waits at most 30 seconds. The PDF is used below only when FOP has ended in time
+                ' with exit code 0.
+                If Not myProcess.WaitForExit(30000) OrElse myProcess.ExitCode <> 0 Then
+                    Throw New Exception("java/FOP wurde nicht rechtzeitig oder nicht erfolgreich beendet")
+                End If
                 Threading.Thread.Sleep(1000)
                 frmMain.FileInUse(selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf")
                 Threading.Thread.Sleep(250)
@@ -702,6 +704,8 @@ Public Class frmEtikett
                 AddLogEtikett("Etiketterstellung fehlgeschlagen", , frmLog.LogIcons.Error)
                 AddLogEtikett(ex.Message, , frmLog.LogIcons.Error)
                 Return ""
+            Finally
+                myProcess.Dispose()
             End Try
             Return selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf"
         Else
@@ -750,7 +754,9 @@ Public Class frmEtikett
                         myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                         myProcess.Start()
                         AddLogEtikett("Datei " & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf wird erstellt", , frmLog.LogIcons.Success)
-                        myProcess.WaitForExit(30000)
+                        If Not myProcess.WaitForExit(30000) OrElse myProcess.ExitCode <> 0 Then
+                            Throw New Exception("java/FOP wurde nicht rechtzeitig oder nicht erfolgreich beendet")
+                        End If
                         Threading.Thread.Sleep(1000)
                         frmMain.FileInUse(selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf")
                         Threading.Thread.Sleep(250)
@@ -773,6 +779,8 @@ Public Class frmEtikett
                         AddLogEtikett("Etiketterstellung fehlgeschlagen", , frmLog.LogIcons.Error)
                         AddLogEtikett(ex.Message, , frmLog.LogIcons.Error)
                         Return ""
+                    Finally
+                        myProcess.Dispose()
                     End Try
                     Return selectedProfile.AuftragsExPDFDir & "\" & IO.Path.GetFileNameWithoutExtension(xmlfile) & ".pdf"
                 Else
