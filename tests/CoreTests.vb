@@ -120,4 +120,34 @@ Public Class CoreTests
         Assert.True(lw.enoughStockqty("A1", 99, ""))
         Assert.False(lw.enoughStockqty("C1", 3, "L1"))
     End Sub
+
+    <Fact>
+    Public Sub DhlEasyLogWritesTheOrderLine()
+        main.lc = CompanyDb.Connect()
+        _dataDir = CompanyDb.DataDir
+        ' No order number (NULL) and the country as a lower-case code: a domestic line with an empty first column.
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, BestellNr, Anschrift_Firma, Anschrift_Land, Anschrift_Email) " &
+                                "VALUES (1, 2, 'LS-1', NULL, 'Kunde 1', 'de', 'k1@example.org'), (2, 2, 'LS-2', 'B-2', 'Kunde 2', 'Südafrika', 'k2@example.org')")
+        Dim dhl As New DHLEasyLogcsv
+        Dim fields = Function(nr As String)
+                         Assert.True(dhl.Openfile(_dataDir, nr & ".csv"))
+                         dhl.WriteOrder(main.lc.GetRow("SELECT * FROM FK_Auftrag WHERE AuftragsNr = '" & nr & "' AND AuftragsKennung = 2"))
+                         Return File.ReadAllLines(Path.Combine(_dataDir, nr & ".csv"), Text.Encoding.Default).Last.Split(";"c)
+                     End Function
+        Assert.Equal({"", "1", "1", "101", "DE"}, fields("LS-1").Where(Function(f, i) {0, 1, 3, 5, 19}.Contains(i)))
+        Assert.Equal({"B-2", "1", "53", "5301", "ZA"}, fields("LS-2").Where(Function(f, i) {0, 1, 3, 5, 19}.Contains(i)))
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceFromDeliveryNoteKeepsTheCentsOfItsTerms()
+        main.lc = CompanyDb.Connect()
+        _dataDir = CompanyDb.DataDir
+        main.lexV = main.lc.LexwareVersion
+        main.selectedProfile.Auftragstyp = 0
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, Konditionen_Skonto_Proz, Konditionen_Rabatt_Proz) VALUES (1, 2, 'LS-1', 2.5, 1.75)")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_AuftragPos (LNr, LfdNr, AuftragsKennung, AuftragsNr, PosTyp, Artikel_Bezeichnung, Artikel_Menge) VALUES (1, 1, 2, 'LS-1', 1, 'Text', 1)")
+        Dim nr As String = New Lexware().Weiterfuehren1zu1LSRG("LS-1", Lexware.Type.LS, Lexware.Type.RG, True, Nothing)
+        Dim rg As DataRow = main.lc.GetRow("SELECT * FROM FK_Auftrag WHERE AuftragsKennung = 3 AND AuftragsNr = '" & nr & "'")
+        Assert.Equal({2.5, 1.75}, {CDbl(rg("Konditionen_Skonto_Proz")), CDbl(rg("Konditionen_Rabatt_Proz"))})
+    End Sub
 End Class

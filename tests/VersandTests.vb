@@ -159,6 +159,8 @@ Public Class VersandTests
         Assert.Equal({"Sicherheitsfrage: Yes No"}, _boxes)
         Dim files = Directory.GetFiles(_p.v_EXPExportpath).Select(Function(f) File.ReadAllText(f)).OrderBy(Function(t) t).ToList
         Assert.Equal(2, files.Count)
+        ' Each forwarder's file type: Emons (EXP1) csv, Hellmann (EXP2) dat.
+        Assert.Equal({".csv", ".dat"}, Directory.GetFiles(_p.v_EXPExportpath).Select(Function(f) Path.GetExtension(f)).OrderBy(Function(e) e))
         Assert.StartsWith("A", files(0))
         Assert.Contains("LS-2", files(0))
         Assert.StartsWith("E1;4711;", files(1))
@@ -199,6 +201,38 @@ Public Class VersandTests
         Assert.Contains("JVBERi0", m(0))
         Assert.Contains("Rechnung-", m(1))
         Assert.Contains("JVBERi0", m(1))
+    End Sub
+
+    <Fact>
+    Public Sub DeliveryNoteMailCarriesOnlyItsOwnOrderConfirmation()
+        MailServer()
+        _p.v_Ohne1Versandart = New ArrayList From {"Abholung"}
+        _p.AuftragsExPDFDir = _dir : _p.Auftrag_drucken = True : _p.mail_AB_mit_LS_send = True : _p.FOPAuftragsbestätigungVorlage = ""
+        _p.mail_LS_send = True : _p.mail_LS_Mailfrom = "versand@example.org" : _p.mail_LS_MailBetreff = "Ihre Lieferung" : _p.mail_LS_MailBody = "Anbei"
+        ' LS-1 has the confirmation AB-1 (its PDF is there); LS-2 has none and was printed before, so its PDF is not made again (No).
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET VorgangNr = SheetNr, bStatus_gedruckt = SheetNr - 1")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr, KundenNr, VorgangNr) VALUES (3, 1, 'AB-1', '10001', 1)")
+        File.WriteAllText(Path.Combine(_dir, "Auftragsbestaetigung-AB-1.pdf"), "%PDF-1.4")
+        Ship()
+        Dim m = Mails.OrderBy(Function(x) x.Contains("To: kunde2@example.org")).ToArray
+        Assert.Equal(2, m.Length)
+        Assert.Contains("Auftragsbestaetigung-AB-1.pdf", m(0))
+        Assert.DoesNotContain("Auftragsbestaetigung-AB-1.pdf", m(1))
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceWithoutMailAddressAfterAMailedOneIsMarkedForPrint()
+        MailServer()
+        _p.v_Ohne1Versandart = New ArrayList From {"Abholung"}
+        _p.AuftragsExPDFDirRG = _dir : _p.RGdruckenWennKeineMail = True
+        _p.v_chkVersandWeiterfRG = True : _p.v_chkVersandcreateRG = True
+        _p.mail_RG_send = True : _p.mail_RG_Mailfrom = "rechnung@example.org" : _p.mail_RG_MailBetreff = "Ihre Rechnung" : _p.mail_RG_MailBody = "Anbei"
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET Anschrift_Email = '' WHERE SheetNr = 2")
+        main.lc.ExecuteNonQuery("UPDATE FK_Kunde SET Anschrift_Email = '' WHERE KundenNr = '10002'")
+        Ship()
+        Assert.Single(Mails)
+        Dim log = Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(3).Text)
+        Assert.Single(log, Function(t) t.StartsWith("Gedruckte Rechnung 2 beilegen"))
     End Sub
 
     <Fact>
