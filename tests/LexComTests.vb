@@ -87,18 +87,18 @@ Public Class LexComTests
     Public Sub SqlAnywhereQueriesOfTheCodeGiveTheirRows()
         lc.ExecuteNonQuery("INSERT INTO BH_STEUERAUTOMATIK (lKonto, lSteuer, datGueltigAb) VALUES (8400, 1, '2007-01-01 00:00:00.000'), (8400, 2, '2021-01-01 00:00:00.000'), (8400, 3, '2099-01-01 00:00:00.000')")
         lc.ExecuteNonQuery("INSERT INTO BH_STEUERSCHLUESSEL (lNr, dftProzent) VALUES (1, 16), (2, 19), (3, 7)")
-        ' Lexware.13: the newest tax key already valid.
+        ' Lexware.AddItem: the newest tax key already valid.
         Assert.Equal(19.0, CDbl(lc.GetValue("SELECT dftProzent FROM BH_STEUERSCHLUESSEL WHERE lNr = (SELECT FIRST lSteuer FROM BH_STEUERAUTOMATIK WHERE lKonto = '8400' AND datGueltigAb <= '" & Now.ToString("yyyy-MM-dd HH:mm:ss.fff") & "' ORDER BY datGueltigAb DESC)")))
 
         lc.ExecuteNonQuery("INSERT INTO FK_AuftragPos (AuftragsNr, AuftragsKennung, szPosNr) VALUES ('1', 1, '9'), ('1', 1, '10'), ('1', 1, '2')")
         Assert.Equal("10", lc.GetValue("SELECT FIRST(szPosNr) FROM FK_AuftragPos WHERE AuftragsNr = '1' AND AuftragsKennung = '1' Order BY szPosNr * 1 DESC"))
 
-        ' frmLager.3 and lexware.4: + joins text, also of text columns alone.
+        ' frmLager.Lagerartikelliste and Lexware.Adressen: + joins text, also of text columns alone.
         Assert.Equal("Hauptlager (1)", lc.GetRow("SELECT lId, Name + ' (' + LTRIM(STR(lId)) + ')' AS Name FROM FK_Lager")("Name"))
         lc.ExecuteNonQuery("INSERT INTO FK_Kunde (KundenNr, Liefer_Firma, Liefer_Ort, Liefer_Name, Liefer_Vorname, Liefer_Plz) VALUES ('10000', 'Kraft', 'Bonn', 'Eck', 'Ina', '53111')")
         Assert.Equal("KraftBonnEckIna53111", lc.GetValue("SELECT ISNULL(Liefer_Firma + Liefer_Ort + Liefer_Name + Liefer_Vorname + Liefer_Plz,'',Liefer_Firma + Liefer_Ort + Liefer_Name + Liefer_Vorname + Liefer_Plz) FROM FK_Kunde WHERE KundenNr = '10000'"))
 
-        ' Packliste: IFNULL with three arguments and STRING(); Lexware.21: CHARINDEX and ISNUMERIC.
+        ' Packliste: IFNULL with three arguments and STRING(); Lexware.Zahlungsbedingung: CHARINDEX and ISNUMERIC.
         lc.ExecuteNonQuery("INSERT INTO FK_SerienNr (lID, szSerienNr, dftMengeFrei) VALUES (1, 'C-7', 2.5), (2, NULL, 1)")
         Dim packliste As DataTable = lc.GetTable("SELECT ifnull(s.szSerienNr,'',string(s.szSerienNr,' = ',s.dftMengeFrei)) AS Packliste FROM FK_SerienNr s ORDER BY s.lID")
         Assert.Equal({"C-7 = 2.5", ""}, packliste.Rows.Cast(Of DataRow).Select(Function(r) r("Packliste")))
@@ -108,7 +108,7 @@ Public Class LexComTests
         lc.ExecuteNonQuery("INSERT INTO FK_Zahlungsbed (Name) VALUES ('14 Tage|2')")
         Assert.True(lc.CheckExistance(zahlungsbed))
 
-        ' frmEtikett: the owner-qualified table; LEXWARE.7: backslashes doubled in the literal.
+        ' frmEtikett: the owner-qualified table; Lexware.DuplicateItemsKomplett: backslashes doubled in the literal.
         lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsNr, AuftragsKennung, BestellNr) VALUES (3, '1', 2, 'C:\\Auftrag\\1')")
         Assert.Equal("C:\Auftrag\1", lc.GetValue("SELECT a.BestellNr FROM F1.FK_Auftrag a WHERE a.AuftragsKennung = '2'"))
     End Sub
@@ -118,7 +118,7 @@ Public Class LexComTests
         lc.ExecuteNonQuery("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Menge_bestellt) VALUES (1, 'A1', 3), (2, 'A2', 8)")
         lc.ExecuteNonQuery("INSERT INTO FK_LagerBestand (lArtikelId, lLagerId, Bestand, Menge_Bestellt) VALUES (1, 1, 10, 3), (1, 2, 10, 3), (2, 1, 10, 8)")
 
-        ' Lexware.15: ordered stock goes down, not below 0.
+        ' Lexware.Lagerbestand: ordered stock goes down, not below 0.
         For Each nr As String In {"A1", "A2"}
             lc.ExecuteNonQuery("UPDATE FK_Artikel SET Menge_bestellt = ( IF Menge_bestellt - " & 5 & " < 0 THEN 0 ELSE Menge_bestellt - " & 5 & " ENDIF ) WHERE ArtikelNr = '" & nr & "'")
             lc.ExecuteNonQuery("UPDATE FK_Artikel a, FK_LagerBestand l SET l.Menge_Bestellt =( IF l.Menge_Bestellt - " & 5 & " < 0 THEN 0 ELSE l.Menge_Bestellt - " & 5 & " ENDIF ) WHERE l.lLagerId = '1' AND a.SheetNr = l.lArtikelId AND a.ArtikelNr = '" & nr & "'")
@@ -126,7 +126,7 @@ Public Class LexComTests
         Assert.Equal({0.0, 3.0}, lc.GetTable("SELECT Menge_bestellt FROM FK_Artikel ORDER BY SheetNr").Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
         Assert.Equal({0.0, 3.0, 3.0}, lc.GetTable("SELECT Menge_Bestellt FROM FK_LagerBestand ORDER BY lArtikelId, lLagerId").Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
 
-        ' frmMain.8: a quoted quantity is added as a number; csvExport: + before a text column joins text.
+        ' frmMain.Helpers: a quoted quantity is added as a number; csvExport: + before a text column joins text.
         lc.ExecuteNonQuery("UPDATE FK_Artikel a, FK_LagerBestand l SET l.Bestand = l.Bestand + '2.5' WHERE a.SheetNr = l.lArtikelId AND l.lLagerId = '2' AND a.ArtikelNr = 'A1'")
         Assert.Equal({10.0, 12.5, 10.0}, lc.GetTable("SELECT Bestand FROM FK_LagerBestand ORDER BY lArtikelId, lLagerId").Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
         lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsNr, AuftragsKennung, szUserdefined4) VALUES (1, '5', 2, 'DHL')")

@@ -1,5 +1,5 @@
 ' Stand-in for the library s2industries.ZUGFeRD (NuGet ZUGFeRD-csharp), which the package feed does not serve.
-' It has only what ZalleNor calls (Zugferd.vb, frmMain.4, frmMain.7, frmMain.9): InvoiceDescriptor collects
+' It has only what ZalleNor calls (Zugferd.vb, frmMain.ExportLxXML, frmMain.ProfilesAndPdf, frmMain.Printing): InvoiceDescriptor collects
 ' an invoice, and Save writes it as Factur-X / ZUGFeRD cross-industry invoice XML (CII) for the version and
 ' profile asked. The enum members are the code values that go into the XML.
 Imports System.Globalization
@@ -84,7 +84,7 @@ Public Class GlobalID
     End Sub
 End Class
 
-''' <summary>A legal organisation. frmMain.4 creates one without handing it on, so it carries nothing.</summary>
+''' <summary>A legal organisation. frmMain.ExportLxXML creates one without handing it on, so it carries nothing.</summary>
 Public Class LegalOrganization
 End Class
 
@@ -205,7 +205,7 @@ Public Class InvoiceDescriptor
     End Sub
 
     ''' <summary>Payment terms; a Skonto term also states its days and percent. (Days and percent are not nullable,
-    ''' because frmMain.4 passes them as Object, which would not convert to a nullable type.)</summary>
+    ''' because frmMain.ExportLxXML passes them as Object, which would not convert to a nullable type.)</summary>
     Public Sub AddTradePaymentTerms(description As String, Optional dueDate As Date? = Nothing, Optional kind As PaymentTermsType? = Nothing,
                                     Optional dueDays As Integer = 0, Optional percentage As Decimal = 0)
         _terms.Add((description, dueDate, kind, dueDays, percentage))
