@@ -225,7 +225,7 @@ Partial Public Class Lexware
                         lagerData.AddParameter("tsAktion", Now, SADbType.DateTime)
                         lagerData.AddParameter("lType", 1, SADbType.VarChar)
                         lagerData.AddParameter("lPos", 0, SADbType.VarChar)
-                        '#1155
+                        ' The warehouse column is only written for version 2018 and later.
                         If main.lexV >= 2018 Then
                             lagerData.AddParameter("lLagerId", 1, SADbType.VarChar)
                         End If

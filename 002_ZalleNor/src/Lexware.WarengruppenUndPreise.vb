@@ -5,7 +5,7 @@ Partial Public Class Lexware
 
 
 
-    ' DONE pj8212: Warengruppen automatisch anlegen
+    ' Warengruppen automatisch anlegen
     Private Function CreateClassOfGoods(ByVal descr As String, ByVal shortdesc As String, ByVal tax As Double, ByVal parentID As Integer, Optional ByVal id As Integer = 0) As Integer
         Dim command As New LexCommandBuilder
         Dim sqlcmd As SACommand
@@ -151,14 +151,14 @@ Partial Public Class Lexware
 
         Dim ItemNoSql As String = Replace(ItemNo, "'", "''")
 
-        ' DONE: ermitteln des Preises entsprechend der Konfigurationsoption "staffelpreise" falls zutreffend
+        ' Ermitteln des Preises entsprechend der Konfigurationsoption "staffelpreise" falls zutreffend
 
         Dim quant_nr As Integer
 
         If ConfigStaffelpreise Then
             ' Picks the highest tier whose quantity does not exceed the absolute quantity. With
             ' tiers at 0, 10 and 50, a quantity of 30 or -30 uses tier 10.
-            quant_nr = lc.GetValue("SELECT MengenNr FROM FK_Menge WHERE ArtikelNr = '" & ItemNoSql & "' AND Menge > -1 AND Menge <= " & Math.Abs(Quantity).ToString.Replace(",", ".") & " ORDER BY Menge DESC") ' DONE pj9038
+            quant_nr = lc.GetValue("SELECT MengenNr FROM FK_Menge WHERE ArtikelNr = '" & ItemNoSql & "' AND Menge > -1 AND Menge <= " & Math.Abs(Quantity).ToString.Replace(",", ".") & " ORDER BY Menge DESC")
         Else
             quant_nr = lc.GetValue("SELECT MengenNr FROM FK_Menge WHERE ArtikelNr = '" & ItemNoSql & "' AND Menge = 0") ' Preis ohne Staffel
         End If
@@ -195,7 +195,7 @@ Partial Public Class Lexware
     Private Function GetFK_PreisMatrix(ByVal ItemNo As String, ByVal Quantity As Double, ByVal client As Integer, Optional ByVal Preisgruppe As Integer = 0) As Double
 
 
-        ' DONE: ermitteln des Preises entsprechend der Konfigurationsoption "staffelpreise" falls zutreffend
+        ' Ermitteln des Preises entsprechend der Konfigurationsoption "staffelpreise" falls zutreffend
 
         Dim quant_nr As Integer
 

@@ -321,7 +321,7 @@ Namespace de.dhl.cig
      System.ComponentModel.DesignerCategoryAttribute("code"), _
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://dhl.de/webservices/businesscustomershipping/3.0"), _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(ShipmentDetailsTypeType))> _
-    Public Class ShipmentDetailsType  ' Es gibt neuerdings Retouren-Leitweg #188990 
+    Public Class ShipmentDetailsType  ' Es gibt neuerdings Retouren-Leitweg
 
         ''' <summary>
         ''' Elements are written in the order the properties are declared, so moving a property
