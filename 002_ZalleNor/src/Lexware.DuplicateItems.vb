@@ -6,7 +6,6 @@ Imports PdfSharp.Drawing
 Imports Renci.SshNet.Messages
 Imports s2industries.ZUGFeRD
 Imports Sap.Data.SQLAnywhere
-Imports SQLAnyWhere_Dv5
 Imports PdfiumViewer
 Imports System.Data.Odbc
 Imports System.Web.Services.Protocols

@@ -9,7 +9,6 @@ Imports RestSharp
 Imports s2industries.ZUGFeRD
 Imports Sap.Data.SQLAnywhere
 Imports LexCom.cSQLcommand
-Imports Sap.Data.SQLAnywhere.v4
 Imports System.Drawing
 Imports System.Drawing.Printing
 Imports PdfSharp
