@@ -246,12 +246,12 @@ Public Class VersandDPDPrint
                 Threading.Thread.Sleep(2000)
                 ' Encoding.Default is the system ANSI code page, the same encoding Shipment uses
                 ' to write the export file.
-                Dim srcade As IO.StreamReader = New IO.StreamReader(e.FullPath, System.Text.Encoding.Default)
-                srcade.ReadLine() 'spaltenköpfe ausblenden
+                Dim reader As IO.StreamReader = New IO.StreamReader(e.FullPath, System.Text.Encoding.Default)
+                reader.ReadLine() 'spaltenköpfe ausblenden
                 ' Splitting on CRLF leaves an empty last element when the file ends with a line
                 ' break. The ";" check below skips it.
-                Dim file As String() = Split(srcade.ReadToEnd, vbCrLf)
-                srcade.Close()
+                Dim file As String() = Split(reader.ReadToEnd, vbCrLf)
+                reader.Close()
 
 
                 For Each line As String In file

@@ -45,20 +45,20 @@ Partial Public Class frmLager
                         Next
 
                         Dim dr1 As DataRow = main.lc.GetRow($"SELECT dftMengeFrei,fChargenNr FROM FK_SerienNr WHERE szSerienNr = '{txtumbLagerZu.Text.Replace("'", "''")}' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{dr("ArtikelNr")}')")
-                        Dim drc As DataRow = main.lc.GetRow($"SELECT fChargenNr FROM FK_SerienNr WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{dr("ArtikelNr")}')")
+                        Dim serienNrRow As DataRow = main.lc.GetRow($"SELECT fChargenNr FROM FK_SerienNr WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '{dr("ArtikelNr")}')")
                         ' An existing entry with fChargenNr 0 is a serial number, and a serial
                         ' number cannot be booked a second time.
                         If dr1 IsNot Nothing AndAlso dr1("fChargenNr") = 0 Then
                             AddLogLager($"Artikel {dr("ArtikelNr")}, Seriennummer existiert schon", "", frmMain.LogIcons.Error)
                             Exit Sub
                         End If
-                        ' If the article has no FK_SerienNr row yet, drc is Nothing, the access
+                        ' If the article has no FK_SerienNr row yet, serienNrRow is Nothing, the access
                         ' throws, and the empty Catch lets the booking continue without the
                         ' quantity check.
                         Try
                             ' Serial numbers allow a quantity of exactly 1. The decimal point is
                             ' turned into a comma before the comparison.
-                            If drc("fChargenNr") = 0 Then
+                            If serienNrRow("fChargenNr") = 0 Then
                                 If txtumbMenge.Text.Replace(".", ",") <> 1 Then
                                     AddLogLager($"Artikel {dr("ArtikelNr")}, Seriennummer Menge darf nur 1 sein", "", frmMain.LogIcons.Error)
                                     Exit Sub

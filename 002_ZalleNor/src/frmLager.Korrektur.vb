@@ -10,7 +10,7 @@ Partial Public Class frmLager
 
         Dim LagerLoS = ""
         Dim LagerLoT = ""
-        Dim Lagerofc = ""
+        Dim Lagerort = ""
         Dim LagerBestellnummer = ""
         If Not CBool(rw.Read("chkLagerInventurCharge0", False, "")) Then
             Select Case selectedProfile.DatensammlerimportTyp
@@ -21,10 +21,10 @@ Partial Public Class frmLager
                     If txtumbLagerVon.Text.Contains(";") Then
                         Dim t As String() = Split(txtumbLagerVon.Text, ";")
                         'store the location, EPOS: Location
-                        Lagerofc = t(0).Trim
+                        Lagerort = t(0).Trim
                         ' The textbox keeps only the location part, because every later query and
                         ' booking uses txtumbLagerVon.Text as the batch number.
-                        txtumbLagerVon.Text = Lagerofc
+                        txtumbLagerVon.Text = Lagerort
                         If t.Count > 1 Then
                             ' A second part without "|" aborts the click with er set. Exit Sub
                             ' also skips the log save, the log reset and Verwerfen at the end.

@@ -111,7 +111,7 @@ Partial Public Class frmLager
                             src(i) &= csvTrennzeichen() & selectedProfile.ChargengererierungStandardLagerort
                         End If
                         'Wert ermitteln
-                        Dim test As String = SplitCSVString(src(i), 1)(MaxFelder)
+                        Dim letztesFeld As String = SplitCSVString(src(i), 1)(MaxFelder)
                     Catch ex As Exception
                         'Ausgabe in log
                         AddLogLager(src(i) & " -- Zeile " & i + 1 & " Fehler in Spaltenanzahl", i + 1, frmMain.LogIcons.Error)
@@ -129,7 +129,7 @@ Partial Public Class frmLager
                     Try
                         Dim MaxFelder As Integer = Math.Max(Math.Max(Math.Max(Math.Max(Menge, ArtikelNr), Datum), Lager), Charge)
                         If selectedProfile.DatensammlerimportTyp = 0 Then MaxFelder = 2
-                        Dim Test As String = SplitCSVString(src(i), 1)(MaxFelder)
+                        Dim letztesFeld As String = SplitCSVString(src(i), 1)(MaxFelder)
                     Catch ex As Exception
                         ' Rows that are too short are skipped here. They were already logged in
                         ' the check pass above.
@@ -160,7 +160,7 @@ Partial Public Class frmLager
                     Try
                         Dim MaxFelder As Integer = Math.Max(Math.Max(Math.Max(Math.Max(Menge, ArtikelNr), Datum), Lager), Charge)
                         If selectedProfile.DatensammlerimportTyp = 0 Then MaxFelder = 2
-                        Dim Test As String = SplitCSVString(src(i), 1)(MaxFelder)
+                        Dim letztesFeld As String = SplitCSVString(src(i), 1)(MaxFelder)
                     Catch ex As Exception
                         Continue For
                     End Try

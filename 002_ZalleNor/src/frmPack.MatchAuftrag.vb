@@ -17,9 +17,9 @@ Partial Public Class frmPack
         Dim anzahlvergleich As Boolean
         Dim gefunden As Boolean = False
         Dim isCollo As Boolean = False
-        ' igl is not reset for each item. An item that sets no storage id reuses the value left by
+        ' lagerId is not reset for each item. An item that sets no storage id reuses the value left by
         ' the previous item.
-        Dim igl As Integer = selectedProfile.StandardLager
+        Dim lagerId As Integer = selectedProfile.StandardLager
         Dim collectionabladung As New Microsoft.VisualBasic.Collection
         Dim collectionaufladung As New Microsoft.VisualBasic.Collection
         Dim collectionnewords As New Microsoft.VisualBasic.Collection
@@ -158,22 +158,22 @@ Partial Public Class frmPack
                                 ' that does not parse gives 1.
                                 dgv.Rows(idx).Cells("Charge").Value = it.charge & " | " & it.Lagerort & " | " & it.Datum
                                 Try
-                                    igl = CInt(Split(it.Lagerort, "|")(0).Trim)
+                                    lagerId = CInt(Split(it.Lagerort, "|")(0).Trim)
                                 Catch ex As Exception
-                                    igl = 1
+                                    lagerId = 1
                                 End Try
                             Case 8
                                 dgv.Rows(idx).Cells("Charge").Value = it.charge
                                 dgv.Rows(idx).Cells("Lagerort").Value = it.Lagerort
                                 If it.LagerID > 0 Then
                                     dgv.Rows(idx).Cells("lLagerID").Value = it.LagerID
-                                    igl = it.LagerID
+                                    lagerId = it.LagerID
                                 End If
                             Case Else
                                 Try
-                                    igl = CInt(dgv.Rows(idx).Cells("lLagerID").Value)
+                                    lagerId = CInt(dgv.Rows(idx).Cells("lLagerID").Value)
                                 Catch ex As Exception
-                                    igl = 1
+                                    lagerId = 1
                                 End Try
                                 dgv.Rows(idx).Cells("Charge").Value = CheckSondercode(it)
 
@@ -187,18 +187,18 @@ Partial Public Class frmPack
                                     dgv.Rows(idx).Cells("Charge").Style.BackColor = Color.Orange
                                 End If
 
-                                it.LagerID = igl
+                                it.LagerID = lagerId
                         End Select
 
 
                         ' For Auftragstyp below 4, other than RG_Prüfen, LS_Prüfen and
-                        ' LS_Einbuchen, the free quantity of the charge in storage igl must cover
+                        ' LS_Einbuchen, the free quantity of the charge in storage lagerId must cover
                         ' it.qty. Otherwise the row gets Tag 2, no quantity is written and
                         ' matching stops for this item.
                         If selectedProfile.Auftragstyp < 4 And selectedProfile.Auftragskennung_pruef_weiterf <> Lexware.Type.RG_Prüfen And selectedProfile.Auftragskennung_pruef_weiterf <> Lexware.Type.LS_Prüfen And selectedProfile.Auftragskennung_pruef_weiterf <> Lexware.Type.LS_Einbuchen Then
 
 
-                            If CDbl(lc.GetValue("SELECT dftMengeFrei FROM FK_SerienNr WHERE lLagerId = '" & igl & "' AND szSerienNr = '" & SqlText(it.ChargeneintragGet) & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "')")) < it.qty Then
+                            If CDbl(lc.GetValue("SELECT dftMengeFrei FROM FK_SerienNr WHERE lLagerId = '" & lagerId & "' AND szSerienNr = '" & SqlText(it.ChargeneintragGet) & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "')")) < it.qty Then
                                 AddLog("Menge in Artikel " & Artikelnr & " Charge/Serien-Nr " & it.charge & " nicht ausreichend", "", frmLog.LogIcons.Error)
                                 dgv.Rows(idx).Cells("Status").Value = frmMain.imgIcons.Images(2)
                                 dgv.Rows(idx).Cells("Status").Tag = 2
@@ -207,10 +207,10 @@ Partial Public Class frmPack
                         Else
                             ' The other types reject a serial number (fChargenNr 0) that already
                             ' exists for the article in any storage.
-                            Dim ddg = lc.GetRow("SELECT dftMengeFrei,fChargenNr FROM FK_SerienNr WHERE szSerienNr = '" & SqlText(it.charge) & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "')")
+                            Dim serienNrRow = lc.GetRow("SELECT dftMengeFrei,fChargenNr FROM FK_SerienNr WHERE szSerienNr = '" & SqlText(it.charge) & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "')")
 
-                            If Not ddg Is Nothing Then
-                                If ddg("fChargenNr") = 0 Then
+                            If Not serienNrRow Is Nothing Then
+                                If serienNrRow("fChargenNr") = 0 Then
                                     'Menge statt Eindeutig = 0 aus Dgv
                                     AddLog("Artikel " & Artikelnr & " Serien-Nr " & it.charge & " schon vorhanden", "", frmLog.LogIcons.Error)
                                     dgv.Rows(idx).Cells("Status").Value = frmMain.imgIcons.Images(2)
@@ -227,19 +227,19 @@ Partial Public Class frmPack
 
                             If selectedProfile.DatensammlerimportTyp = 3 Then
                                 dgv.Rows(idx).Cells("Charge").Value = it.charge & " | " & it.Lagerort & " | " & it.Datum
-                                igl = CInt(Split(it.Lagerort, "|")(0).Trim)
+                                lagerId = CInt(Split(it.Lagerort, "|")(0).Trim)
                             ElseIf selectedProfile.DatensammlerimportTyp = 8 Then
                                 dgv.Rows(idx).Cells("Lagerort").Value = it.Lagerort
                                 If it.LagerID > 0 Then
                                     dgv.Rows(idx).Cells("lLagerID").Value = it.LagerID
-                                    igl = it.LagerID
+                                    lagerId = it.LagerID
                                 End If
                             Else
                                 dgv.Rows(idx).Cells("Charge").Value = it.charge
                                 'Falls der Lagerort extra übergeben wird
                                 If cmbPackLager.SelectedIndex = 0 Then
                                     Try
-                                        igl = CInt(dgv.Rows(idx).Cells("lLagerId").Value)
+                                        lagerId = CInt(dgv.Rows(idx).Cells("lLagerId").Value)
                                         it.LagerID = CInt(dgv.Rows(idx).Cells("lLagerId").Value)
                                     Catch ex As Exception
 
@@ -352,11 +352,11 @@ Partial Public Class frmPack
                         ' The first FK_SerienNr row returned for the article decides. With
                         ' fChargenNr 0, a quantity above 1 is still written but disables
                         ' btnWeiterf.
-                        Dim tester As DataRow = lc.GetRow("SELECT fChargenNr FROM FK_SerienNr WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "')")
+                        Dim serienNrRow As DataRow = lc.GetRow("SELECT fChargenNr FROM FK_SerienNr WHERE lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "')")
 
 
-                        If Not tester Is Nothing Then
-                            If tester("fChargenNr") = 0 Then
+                        If Not serienNrRow Is Nothing Then
+                            If serienNrRow("fChargenNr") = 0 Then
                                 If it.qty > 1 Then
                                     dgv.Rows(idx).Cells("Menge ist").Value = it.qty
                                     AddLog("Artikel " & Artikelnr & " Seriennr. " & it.charge & " nur Menge von 1 möglich", 2, frmLog.LogIcons.Info)
@@ -365,7 +365,7 @@ Partial Public Class frmPack
                                     dgv.Rows(idx).Cells("Menge ist").Value = it.qty
                                 End If
                             End If
-                            If tester("fChargenNr") = 1 Then
+                            If serienNrRow("fChargenNr") = 1 Then
                                 dgv.Rows(idx).Cells("Menge ist").Value = it.qty
                             End If
                         Else
@@ -420,7 +420,7 @@ Partial Public Class frmPack
             'Sammlung mit neuen Artikeln und Chargen
             If gefunden = False And dgv.Tag Is Nothing Then
                 If cmbPackLager.SelectedIndex > 0 Then
-                    igl = CInt(cmbPackLager.SelectedItem("lID"))
+                    lagerId = CInt(cmbPackLager.SelectedItem("lID"))
                 End If
 
                 ' An unknown article is dropped without a log entry unless
@@ -429,15 +429,15 @@ Partial Public Class frmPack
                     If selectedProfile.AbbruchBeiFalschemArtikel = False Then
                         ' With Auftragstyp below 4, an item is added if it has no charge entry and
                         ' the article has no serial or batch numbers, or if the charge's free
-                        ' quantity in storage igl covers it.qty.
-                        If selectedProfile.Auftragstyp < 4 AndAlso ((String.IsNullOrEmpty(it.ChargeneintragGet) And lc.GetValue("SELECT fSerienChargenNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "'") = 0) OrElse it.qty <= lc.GetValue("SELECT dftMengeFrei FROM FK_SerienNr WHERE lLagerId = '" & igl & "' AND szSerienNr = '" & SqlText(it.ChargeneintragGet) & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "')")) Then
+                        ' quantity in storage lagerId covers it.qty.
+                        If selectedProfile.Auftragstyp < 4 AndAlso ((String.IsNullOrEmpty(it.ChargeneintragGet) And lc.GetValue("SELECT fSerienChargenNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "'") = 0) OrElse it.qty <= lc.GetValue("SELECT dftMengeFrei FROM FK_SerienNr WHERE lLagerId = '" & lagerId & "' AND szSerienNr = '" & SqlText(it.ChargeneintragGet) & "' AND lArtikelID = (SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(Artikelnr) & "')")) Then
 
 
                             AddLog("Artikel " & it.itemKey & ", Anzahl " & it.qty & " wurde dem Auftrag hinzugefügt", "", frmLog.LogIcons.Info)
                             If cmbPackLager.SelectedIndex > 0 Then
                                 it.LagerID = CInt(cmbPackLager.SelectedItem("lID"))
                             Else
-                                it.LagerID = igl
+                                it.LagerID = lagerId
                             End If
                             collectionaufladung.Add(it)
                         ElseIf selectedProfile.DatensammlerimportTyp = 3 And selectedProfile.Auftragstyp < 4 Then
