@@ -11,11 +11,11 @@ Partial Public Class frmMain
     ''' function returns before anything is written.
     ''' </summary>
     Private Function ExportLxXML(AuftragsNr As String, AuftragsKennung As IPluginLP.Ordertype, ByRef ZFdesc As InvoiceDescriptor, Optional pdfÜberschrift As String = "") As String
-        Dim dva As New Data
+        Dim xmlDaten As New Data
         Dim AuftragsPos As DataTable
         Dim rowProdukt As DataRow
         Dim rowArtikel As DataRow
-        Dim NbLtg As DataTable
+        Dim dtSteuerNeben As DataTable
         Dim rowNBL As DataRow
         Dim dtSteuerGrp As DataTable
         Dim rowSteuer As DataRow
@@ -116,44 +116,44 @@ Partial Public Class frmMain
 
         'MWST(e) Nebenleistung(en) laden
         sqlString = "SELECT * FROM FK_PosSumNeben WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragsNrSql & "'"
-        NbLtg = lc.GetTable(sqlString)
+        dtSteuerNeben = lc.GetTable(sqlString)
 
         'Auftragskopf
         If rowAuftrag("bKonditionen_keine_ust") = 0 Then
-            dva.Auftrag.Adresse.fSteuerbar = "JA"
+            xmlDaten.Auftrag.Adresse.fSteuerbar = "JA"
         Else
-            dva.Auftrag.Adresse.fSteuerbar = "NEIN"
+            xmlDaten.Auftrag.Adresse.fSteuerbar = "NEIN"
         End If
 
         'hier wird die Anrede und die Kundenanschrift gefüllt. Wenn Vor- und Nachname zweifelsfrei bekannt sind, wird also die 1. Name zu Null
         If Not String.IsNullOrEmpty(rowAuftrag("Anschrift_Vorname").ToString.Trim & rowAuftrag("Anschrift_Name").ToString.Trim) AndAlso rowAuftrag("Anschrift_Anrede") <> "Firma" Then
-            dva.Auftrag.Adresse.KundeAnrede = rowAuftrag("Anschrift_Anrede")
+            xmlDaten.Auftrag.Adresse.KundeAnrede = rowAuftrag("Anschrift_Anrede")
         Else
-            dva.Auftrag.Adresse.KundeAnrede = String.Empty
+            xmlDaten.Auftrag.Adresse.KundeAnrede = String.Empty
         End If
 
-        dva.Auftrag.Adresse.KundeAnsprech = rowAuftrag("Anschrift_Ansprech")
-        dva.Auftrag.Adresse.KundeFirma = rowAuftrag("Anschrift_Firma")
-        dva.Auftrag.Adresse.KundeLand = rowAuftrag("Anschrift_Land")
-        dva.Auftrag.Adresse.KundeLandISO2 = Versandart.GetIsoCode(rowAuftrag("Anschrift_Land"), Versandart.isocode.ISO_3166_ALPHA_2)
-        dva.Auftrag.Adresse.KundeNameVorname = rowAuftrag("Anschrift_Vorname") & " " & rowAuftrag("Anschrift_Name")
-        dva.Auftrag.Adresse.KundePLZ_ORT = rowAuftrag("Anschrift_Plz") & " " & rowAuftrag("Anschrift_Ort")
-        dva.Auftrag.Adresse.KundeStrasse = rowAuftrag("Anschrift_Strasse") & " " & rowAuftrag("Anschrift_HausNr")
-        dva.Auftrag.Adresse.KundeZusatz = rowAuftrag("Anschrift_Zusatz")
-        dva.Auftrag.Adresse.KundeTelefon1 = rowAuftrag("Anschrift_Tel1")
+        xmlDaten.Auftrag.Adresse.KundeAnsprech = rowAuftrag("Anschrift_Ansprech")
+        xmlDaten.Auftrag.Adresse.KundeFirma = rowAuftrag("Anschrift_Firma")
+        xmlDaten.Auftrag.Adresse.KundeLand = rowAuftrag("Anschrift_Land")
+        xmlDaten.Auftrag.Adresse.KundeLandISO2 = Versandart.GetIsoCode(rowAuftrag("Anschrift_Land"), Versandart.isocode.ISO_3166_ALPHA_2)
+        xmlDaten.Auftrag.Adresse.KundeNameVorname = rowAuftrag("Anschrift_Vorname") & " " & rowAuftrag("Anschrift_Name")
+        xmlDaten.Auftrag.Adresse.KundePLZ_ORT = rowAuftrag("Anschrift_Plz") & " " & rowAuftrag("Anschrift_Ort")
+        xmlDaten.Auftrag.Adresse.KundeStrasse = rowAuftrag("Anschrift_Strasse") & " " & rowAuftrag("Anschrift_HausNr")
+        xmlDaten.Auftrag.Adresse.KundeZusatz = rowAuftrag("Anschrift_Zusatz")
+        xmlDaten.Auftrag.Adresse.KundeTelefon1 = rowAuftrag("Anschrift_Tel1")
 
         If AuftragsKennung = IPluginLP.Ordertype.Lieferschein Then
-            dva.Auftrag.Bearbeiter = rowAuftrageLRV("Bearbeiter")
+            xmlDaten.Auftrag.Bearbeiter = rowAuftrageLRV("Bearbeiter")
         Else
-            dva.Auftrag.Bearbeiter = rowAuftrag("Bearbeiter")
+            xmlDaten.Auftrag.Bearbeiter = rowAuftrag("Bearbeiter")
         End If
 
-        dva.Auftrag.AFF1 = rowAuftrag("szUserdefined1")
-        dva.Auftrag.AFF2 = rowAuftrag("szUserdefined2")
-        dva.Auftrag.AFF3 = rowAuftrag("szUserdefined3")
-        dva.Auftrag.AFF4 = rowAuftrag("szUserdefined4")
-        dva.Auftrag.AFF5 = rowAuftrag("szUserdefined5")
-        dva.Auftrag.AFF6 = rowAuftrag("szUserdefined6")
+        xmlDaten.Auftrag.AFF1 = rowAuftrag("szUserdefined1")
+        xmlDaten.Auftrag.AFF2 = rowAuftrag("szUserdefined2")
+        xmlDaten.Auftrag.AFF3 = rowAuftrag("szUserdefined3")
+        xmlDaten.Auftrag.AFF4 = rowAuftrag("szUserdefined4")
+        xmlDaten.Auftrag.AFF5 = rowAuftrag("szUserdefined5")
+        xmlDaten.Auftrag.AFF6 = rowAuftrag("szUserdefined6")
 
         ' Delivery address and dates come from the delivery-note row first. The order's own
         ' dates further down overwrite them wherever they convert, so those take precedence.
@@ -164,24 +164,24 @@ Partial Public Class frmMain
 
             'hier wird die Anrede und die Kundenanschrift gefüllt. Wenn Vor- und Nachname zweifelsfrei bekannt sind, wird also die 1. Name zu Null
             If Not String.IsNullOrEmpty(rowAuftrageLRV("Anschrift_Vorname").ToString.Trim & rowAuftrageLRV("Anschrift_Name").ToString.Trim) AndAlso rowAuftrageLRV("Anschrift_Anrede") <> "Firma" Then
-                dva.Auftrag.Lieferadresse.LieferAnrede = rowAuftrageLRV("Anschrift_Anrede")
+                xmlDaten.Auftrag.Lieferadresse.LieferAnrede = rowAuftrageLRV("Anschrift_Anrede")
             Else
-                dva.Auftrag.Lieferadresse.LieferAnrede = String.Empty
+                xmlDaten.Auftrag.Lieferadresse.LieferAnrede = String.Empty
             End If
 
-            dva.Auftrag.Lieferadresse.LieferAnsprech = rowAuftrageLRV("Anschrift_Ansprech")
-            dva.Auftrag.Lieferadresse.LieferFirma = rowAuftrageLRV("Anschrift_Firma")
-            dva.Auftrag.Lieferadresse.LieferLand = rowAuftrageLRV("Anschrift_Land")
-            dva.Auftrag.Lieferadresse.LieferLandISO2 = Versandart.GetIsoCode(rowAuftrag("Anschrift_Land"), Versandart.isocode.ISO_3166_ALPHA_2)
-            dva.Auftrag.Lieferadresse.LieferNameVorname = rowAuftrageLRV("Anschrift_Vorname") & " " & rowAuftrageLRV("Anschrift_Name")
-            dva.Auftrag.Lieferadresse.LieferPLZ_ORT = rowAuftrageLRV("Anschrift_Plz") & " " & rowAuftrageLRV("Anschrift_Ort")
-            dva.Auftrag.Lieferadresse.LieferStrasse = rowAuftrageLRV("Anschrift_Strasse") & " " & rowAuftrageLRV("Anschrift_HausNr")
-            dva.Auftrag.Lieferadresse.LieferZusatz = rowAuftrageLRV("Anschrift_Zusatz")
-            dva.Auftrag.Lieferadresse.LieferTelefon1 = rowAuftrag("Anschrift_Tel1")
+            xmlDaten.Auftrag.Lieferadresse.LieferAnsprech = rowAuftrageLRV("Anschrift_Ansprech")
+            xmlDaten.Auftrag.Lieferadresse.LieferFirma = rowAuftrageLRV("Anschrift_Firma")
+            xmlDaten.Auftrag.Lieferadresse.LieferLand = rowAuftrageLRV("Anschrift_Land")
+            xmlDaten.Auftrag.Lieferadresse.LieferLandISO2 = Versandart.GetIsoCode(rowAuftrag("Anschrift_Land"), Versandart.isocode.ISO_3166_ALPHA_2)
+            xmlDaten.Auftrag.Lieferadresse.LieferNameVorname = rowAuftrageLRV("Anschrift_Vorname") & " " & rowAuftrageLRV("Anschrift_Name")
+            xmlDaten.Auftrag.Lieferadresse.LieferPLZ_ORT = rowAuftrageLRV("Anschrift_Plz") & " " & rowAuftrageLRV("Anschrift_Ort")
+            xmlDaten.Auftrag.Lieferadresse.LieferStrasse = rowAuftrageLRV("Anschrift_Strasse") & " " & rowAuftrageLRV("Anschrift_HausNr")
+            xmlDaten.Auftrag.Lieferadresse.LieferZusatz = rowAuftrageLRV("Anschrift_Zusatz")
+            xmlDaten.Auftrag.Lieferadresse.LieferTelefon1 = rowAuftrag("Anschrift_Tel1")
 
 
             Try
-                dva.Auftrag.Infoblock.Belegdatum = CDate(rowAuftrageLRV("Datum_erfassung")).ToString("dd.MM.yyyy")
+                xmlDaten.Auftrag.Infoblock.Belegdatum = CDate(rowAuftrageLRV("Datum_erfassung")).ToString("dd.MM.yyyy")
             Catch ex As Exception
 
             End Try
@@ -190,14 +190,14 @@ Partial Public Class frmMain
                 ' Only delivery dates after 2020 are printed; older values leave Lieferdatum
                 ' unset.
                 If CDate(rowAuftrageLRV("tsLieferTermin")).Year > 2020 Then
-                    dva.Auftrag.Infoblock.Lieferdatum = CDate(rowAuftrageLRV("tsLieferTermin")).ToString("dd.MM.yyyy")
+                    xmlDaten.Auftrag.Infoblock.Lieferdatum = CDate(rowAuftrageLRV("tsLieferTermin")).ToString("dd.MM.yyyy")
                 End If
             Catch ex As Exception
 
             End Try
 
             Try
-                dva.Auftrag.Infoblock.Leistungsdatum = CDate(rowAuftrageLRV("Datum_Leistung")).ToString("dd.MM.yyyy")
+                xmlDaten.Auftrag.Infoblock.Leistungsdatum = CDate(rowAuftrageLRV("Datum_Leistung")).ToString("dd.MM.yyyy")
             Catch ex As Exception
 
             End Try
@@ -205,14 +205,14 @@ Partial Public Class frmMain
 
         ' These order dates overwrite the delivery-note dates set above wherever they convert.
         Try
-            dva.Auftrag.Infoblock.Belegdatum = CDate(rowAuftrag("Datum_erfassung")).ToString("dd.MM.yyyy")
+            xmlDaten.Auftrag.Infoblock.Belegdatum = CDate(rowAuftrag("Datum_erfassung")).ToString("dd.MM.yyyy")
         Catch ex As Exception
 
         End Try
 
         Try
             If CDate(rowAuftrag("tsLieferTermin")).Year > 2020 Then
-                dva.Auftrag.Infoblock.Lieferdatum = CDate(rowAuftrag("tsLieferTermin")).ToString("dd.MM.yyyy")
+                xmlDaten.Auftrag.Infoblock.Lieferdatum = CDate(rowAuftrag("tsLieferTermin")).ToString("dd.MM.yyyy")
             End If
         Catch ex As Exception
 
@@ -220,56 +220,56 @@ Partial Public Class frmMain
 
 
         Try
-            dva.Auftrag.Infoblock.Leistungsdatum = CDate(rowAuftrag("Datum_Leistung")).ToString("dd.MM.yyyy")
+            xmlDaten.Auftrag.Infoblock.Leistungsdatum = CDate(rowAuftrag("Datum_Leistung")).ToString("dd.MM.yyyy")
         Catch ex As Exception
 
         End Try
 
-        dva.Auftrag.Infoblock.Fax = rowAuftrag("Anschrift_Fax")
-        dva.Auftrag.Infoblock.Kundennr = rowAuftrag("KundenNr")
-        dva.Auftrag.Infoblock.SteuerNr = Steuernummer
+        xmlDaten.Auftrag.Infoblock.Fax = rowAuftrag("Anschrift_Fax")
+        xmlDaten.Auftrag.Infoblock.Kundennr = rowAuftrag("KundenNr")
+        xmlDaten.Auftrag.Infoblock.SteuerNr = Steuernummer
         If AuftragsKennung = IPluginLP.Ordertype.Lieferschein Then
-            dva.Auftrag.Infoblock.Bearbeiter = rowAuftrageLRV("Bearbeiter")
+            xmlDaten.Auftrag.Infoblock.Bearbeiter = rowAuftrageLRV("Bearbeiter")
         Else
-            dva.Auftrag.Infoblock.Bearbeiter = rowAuftrag("Bearbeiter")
+            xmlDaten.Auftrag.Infoblock.Bearbeiter = rowAuftrag("Bearbeiter")
         End If
 
-        dva.Auftrag.Infoblock.Vertreter = lc.GetValue("SELECT szBezeichnung FROM FK_Vertreter WHERE lID = " & rowAuftrag("lVertreterID"), True)
+        xmlDaten.Auftrag.Infoblock.Vertreter = lc.GetValue("SELECT szBezeichnung FROM FK_Vertreter WHERE lID = " & rowAuftrag("lVertreterID"), True)
 
         ' Turns a missing representative into an empty string so the XML element is still
         ' written.
-        If String.IsNullOrEmpty(dva.Auftrag.Infoblock.Vertreter) Then dva.Auftrag.Infoblock.Vertreter = String.Empty
+        If String.IsNullOrEmpty(xmlDaten.Auftrag.Infoblock.Vertreter) Then xmlDaten.Auftrag.Infoblock.Vertreter = String.Empty
 
-        dva.Auftrag.Infoblock.USTIDNR = Firma_EU_IDnr
+        xmlDaten.Auftrag.Infoblock.USTIDNR = Firma_EU_IDnr
 
-        dva.Auftrag.Infoblock.KdUSTIDNR = rowAuftrag("Kontierung_EG_ID_Nr")
+        xmlDaten.Auftrag.Infoblock.KdUSTIDNR = rowAuftrag("Kontierung_EG_ID_Nr")
 
         ' When the order is tax-free but carries no customer VAT ID, the ID is taken from the
         ' customer master record.
         If String.IsNullOrEmpty(rowAuftrag("Kontierung_EG_ID_Nr")) AndAlso rowAuftrag("bKonditionen_keine_ust") = 1 Then
-            dva.Auftrag.Infoblock.KdUSTIDNR = lc.GetValue("SELECT Kontierung_EG_ID_Nr FROM FK_Kunde WHERE KundenNr = '" & Replace(rowAuftrag("KundenNr").ToString, "'", "''") & "'")
+            xmlDaten.Auftrag.Infoblock.KdUSTIDNR = lc.GetValue("SELECT Kontierung_EG_ID_Nr FROM FK_Kunde WHERE KundenNr = '" & Replace(rowAuftrag("KundenNr").ToString, "'", "''") & "'")
         End If
 
 
-        dva.Auftrag.Betreff_NR = pdfÜberschrift & " Nr. " & AuftragsNr
+        xmlDaten.Auftrag.Betreff_NR = pdfÜberschrift & " Nr. " & AuftragsNr
         ' Bezug prefers the delivery note and falls back to the order confirmation. Its date
         ' is read from the record of that Kennung in the same process.
         If Not String.IsNullOrEmpty(Lieferscheinnummer) Then
-            dva.Auftrag.Bezug = "Zu Lieferschein Nr.: " & Lieferscheinnummer & " vom " & CDate(lc.GetValue("SELECT Datum_erfassung FROM FK_Auftrag WHERE AuftragsKennung = 2 AND VorgangNr = (SELECT VorgangNr FROM FK_Auftrag WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragsNrSql & "')")).ToString("dd.MM.yyyy")
-            dva.Auftrag.Infoblock.Bezugsnummer = Lieferscheinnummer
+            xmlDaten.Auftrag.Bezug = "Zu Lieferschein Nr.: " & Lieferscheinnummer & " vom " & CDate(lc.GetValue("SELECT Datum_erfassung FROM FK_Auftrag WHERE AuftragsKennung = 2 AND VorgangNr = (SELECT VorgangNr FROM FK_Auftrag WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragsNrSql & "')")).ToString("dd.MM.yyyy")
+            xmlDaten.Auftrag.Infoblock.Bezugsnummer = Lieferscheinnummer
         Else
             If Not String.IsNullOrEmpty(Auftragbestätigungsnummer) Then
-                dva.Auftrag.Bezug = "Zu Auftragsbestätigung Nr.: " & Auftragbestätigungsnummer & " vom " & CDate(lc.GetValue("SELECT Datum_erfassung FROM FK_Auftrag WHERE AuftragsKennung = 1 AND VorgangNr = (SELECT VorgangNr FROM FK_Auftrag WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragsNrSql & "')")).ToString("dd.MM.yyyy")
-                dva.Auftrag.Infoblock.Bezugsnummer = Auftragbestätigungsnummer
+                xmlDaten.Auftrag.Bezug = "Zu Auftragsbestätigung Nr.: " & Auftragbestätigungsnummer & " vom " & CDate(lc.GetValue("SELECT Datum_erfassung FROM FK_Auftrag WHERE AuftragsKennung = 1 AND VorgangNr = (SELECT VorgangNr FROM FK_Auftrag WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragsNrSql & "')")).ToString("dd.MM.yyyy")
+                xmlDaten.Auftrag.Infoblock.Bezugsnummer = Auftragbestätigungsnummer
             End If
         End If
 
         If AuftragsKennung = IPluginLP.Ordertype.Lieferschein Then
-            dva.Auftrag.Auftragsbeschreibung = rowAuftrageLRV("Texte_Kopftext")
-            dva.Auftrag.Nachbemerkungen = rowAuftrageLRV("Texte_Fusstext")
+            xmlDaten.Auftrag.Auftragsbeschreibung = rowAuftrageLRV("Texte_Kopftext")
+            xmlDaten.Auftrag.Nachbemerkungen = rowAuftrageLRV("Texte_Fusstext")
         Else
-            dva.Auftrag.Auftragsbeschreibung = rowAuftrag("Texte_Kopftext")
-            dva.Auftrag.Nachbemerkungen = rowAuftrag("Texte_Fusstext")
+            xmlDaten.Auftrag.Auftragsbeschreibung = rowAuftrag("Texte_Kopftext")
+            xmlDaten.Auftrag.Nachbemerkungen = rowAuftrag("Texte_Fusstext")
         End If
 
 
@@ -277,44 +277,44 @@ Partial Public Class frmMain
         If AuftragsKennung = IPluginLP.Ordertype.Rechnung And Not String.IsNullOrEmpty(rowAuftrag("Konditionen_Skonto_Text_Rechng")) Then
             ' CRLF is written as the character reference &#x85; so the line break reaches the
             ' layout inside the XML.
-            dva.Auftrag.Zahlungsbedingung = Replace(rowAuftrag("Konditionen_Skonto_Text_Rechng"), vbCrLf, "&#x85;")
+            xmlDaten.Auftrag.Zahlungsbedingung = Replace(rowAuftrag("Konditionen_Skonto_Text_Rechng"), vbCrLf, "&#x85;")
         Else
-            dva.Auftrag.Zahlungsbedingung = Replace(rowAuftrag("Konditionen_Skonto_Text"), vbCrLf, "&#x85;")
+            xmlDaten.Auftrag.Zahlungsbedingung = Replace(rowAuftrag("Konditionen_Skonto_Text"), vbCrLf, "&#x85;")
         End If
 
 
-        dva.Auftrag.Lieferart = rowAuftrag("Konditionen_Lieferart")
+        xmlDaten.Auftrag.Lieferart = rowAuftrag("Konditionen_Lieferart")
         If Not String.IsNullOrEmpty(Lieferscheinnummer) Then
-            dva.Auftrag.Betreffbezug = "Zu Lieferschein Nr.: " & Lieferscheinnummer
+            xmlDaten.Auftrag.Betreffbezug = "Zu Lieferschein Nr.: " & Lieferscheinnummer
         End If
 
-        dva.Auftrag.BestellNr = rowAuftrag("BestellNr")
-        dva.Auftrag.KundenNr = rowAuftrag("KundenNr")
+        xmlDaten.Auftrag.BestellNr = rowAuftrag("BestellNr")
+        xmlDaten.Auftrag.KundenNr = rowAuftrag("KundenNr")
 
-        dva.Auftrag.Kundengruppe = lc.GetValue("SELECT szBezeichnung FROM FK_Kundengruppen WHERE lID = " & rowAuftrag("lKundengruppenID"))
+        xmlDaten.Auftrag.Kundengruppe = lc.GetValue("SELECT szBezeichnung FROM FK_Kundengruppen WHERE lID = " & rowAuftrag("lKundengruppenID"))
 
-        dva.Auftrag.AuftragsNr = AuftragsNr
+        xmlDaten.Auftrag.AuftragsNr = AuftragsNr
 
         ' For zero rows, ReDim with an upper bound of −1 gives an empty array, and the loop
         ' does not run.
-        ReDim dva.Auftrag.Auftragspos(AuftragsPos.Rows.Count - 1)
+        ReDim xmlDaten.Auftrag.Auftragspos(AuftragsPos.Rows.Count - 1)
         For pos = 0 To AuftragsPos.Rows.Count - 1
             ' gesummt runs over all positions in LfdNr order, so Uebertrag is the subtotal up
             ' to and including this line. For example, nets of 10.00 and 5.50 give 10.00 and
             ' then 15.50.
             rowProdukt = FixRow4xsl(FixRow(AuftragsPos.Rows(pos)))
 
-            dva.Auftrag.Auftragspos(pos).Pos_Type = rowProdukt("PosTyp")
+            xmlDaten.Auftrag.Auftragspos(pos).Pos_Type = rowProdukt("PosTyp")
 
             If Not String.IsNullOrEmpty(rowProdukt("ArtikelNr")) Then
                 rowArtikel = FixRow4xsl(FixRow(lc.GetRow("SELECT * FROM FK_Artikel WHERE ArtikelNr = '" & Replace(rowProdukt("ArtikelNr").ToString, "'", "''") & "'")))
                 Try
-                    dva.Auftrag.Auftragspos(pos).AFF1 = rowArtikel("szUserdefined1")
-                    dva.Auftrag.Auftragspos(pos).AFF2 = rowArtikel("szUserdefined2")
-                    dva.Auftrag.Auftragspos(pos).AFF3 = rowArtikel("szUserdefined3")
-                    dva.Auftrag.Auftragspos(pos).AFF4 = rowArtikel("szUserdefined4")
-                    dva.Auftrag.Auftragspos(pos).AFF5 = rowArtikel("szUserdefined5")
-                    dva.Auftrag.Auftragspos(pos).AFF6 = rowArtikel("szUserdefined6")
+                    xmlDaten.Auftrag.Auftragspos(pos).AFF1 = rowArtikel("szUserdefined1")
+                    xmlDaten.Auftrag.Auftragspos(pos).AFF2 = rowArtikel("szUserdefined2")
+                    xmlDaten.Auftrag.Auftragspos(pos).AFF3 = rowArtikel("szUserdefined3")
+                    xmlDaten.Auftrag.Auftragspos(pos).AFF4 = rowArtikel("szUserdefined4")
+                    xmlDaten.Auftrag.Auftragspos(pos).AFF5 = rowArtikel("szUserdefined5")
+                    xmlDaten.Auftrag.Auftragspos(pos).AFF6 = rowArtikel("szUserdefined6")
                 Catch ex As Exception
 
                 End Try
@@ -322,49 +322,49 @@ Partial Public Class frmMain
 
             gesummt += rowProdukt("Summen_netto")
 
-            dva.Auftrag.Auftragspos(pos).Artikel_EZP = Val(rowProdukt("Summen_preis")).ToString("0.0000")
-            dva.Auftrag.Auftragspos(pos).Artikel_EZPbrutto = Val(rowProdukt("dftArtikelpreisBrutto")).ToString("0.0000")
+            xmlDaten.Auftrag.Auftragspos(pos).Artikel_EZP = Val(rowProdukt("Summen_preis")).ToString("0.0000")
+            xmlDaten.Auftrag.Auftragspos(pos).Artikel_EZPbrutto = Val(rowProdukt("dftArtikelpreisBrutto")).ToString("0.0000")
 
-            dva.Auftrag.Auftragspos(pos).Artikel_GSP = Val(rowProdukt("Summen_netto")).ToString("0.00")
-            dva.Auftrag.Auftragspos(pos).Pos_Gesamt_UST = Val(rowProdukt("Summen_ust_gesamt")).ToString("0.00")
-            dva.Auftrag.Auftragspos(pos).Artikel_GSPbrutto = Val(rowProdukt("Summen_netto") + rowProdukt("Summen_ust_gesamt")).ToString("0.00")
-            dva.Auftrag.Auftragspos(pos).Artikel_NR = rowProdukt("ArtikelNr")
-            dva.Auftrag.Auftragspos(pos).Artikel_Rabatt = Val(rowProdukt("Summen_rabatt_proz")).ToString("0.00")
+            xmlDaten.Auftrag.Auftragspos(pos).Artikel_GSP = Val(rowProdukt("Summen_netto")).ToString("0.00")
+            xmlDaten.Auftrag.Auftragspos(pos).Pos_Gesamt_UST = Val(rowProdukt("Summen_ust_gesamt")).ToString("0.00")
+            xmlDaten.Auftrag.Auftragspos(pos).Artikel_GSPbrutto = Val(rowProdukt("Summen_netto") + rowProdukt("Summen_ust_gesamt")).ToString("0.00")
+            xmlDaten.Auftrag.Auftragspos(pos).Artikel_NR = rowProdukt("ArtikelNr")
+            xmlDaten.Auftrag.Auftragspos(pos).Artikel_Rabatt = Val(rowProdukt("Summen_rabatt_proz")).ToString("0.00")
             If String.IsNullOrEmpty(rowProdukt("Artikel_Bezeichnung")) Then
-                dva.Auftrag.Auftragspos(pos).Artikel_Text = rowProdukt("PosText")
+                xmlDaten.Auftrag.Auftragspos(pos).Artikel_Text = rowProdukt("PosText")
             Else
-                dva.Auftrag.Auftragspos(pos).Artikel_Text = rowProdukt("Artikel_Bezeichnung")
-                dva.Auftrag.Auftragspos(pos).Artikel_Text2 = rowProdukt("PosText")
+                xmlDaten.Auftrag.Auftragspos(pos).Artikel_Text = rowProdukt("Artikel_Bezeichnung")
+                xmlDaten.Auftrag.Auftragspos(pos).Artikel_Text2 = rowProdukt("PosText")
             End If
 
-            dva.Auftrag.Auftragspos(pos).Einheit = rowProdukt("Artikel_Einheit")
+            xmlDaten.Auftrag.Auftragspos(pos).Einheit = rowProdukt("Artikel_Einheit")
 
             ' Weight is kg per unit times quantity, rounded to 4 places, and the total weight
             ' adds up the rounded values. For example, 0.125 kg × 3 = 0.375 kg.
-            dva.Auftrag.Auftragspos(pos).Pos_Gesamt_Gewicht = Math.Round(rowProdukt("Artikel_kg_Einheit") * rowProdukt("Artikel_Menge"), 4)
-            dva.Auftrag.Gesamtgewicht += Math.Round(rowProdukt("Artikel_kg_Einheit") * rowProdukt("Artikel_Menge"), 4)
-            dva.Auftrag.Auftragspos(pos).Menge = Val(rowProdukt("Artikel_Menge")).ToString("0.0000")
+            xmlDaten.Auftrag.Auftragspos(pos).Pos_Gesamt_Gewicht = Math.Round(rowProdukt("Artikel_kg_Einheit") * rowProdukt("Artikel_Menge"), 4)
+            xmlDaten.Auftrag.Gesamtgewicht += Math.Round(rowProdukt("Artikel_kg_Einheit") * rowProdukt("Artikel_Menge"), 4)
+            xmlDaten.Auftrag.Auftragspos(pos).Menge = Val(rowProdukt("Artikel_Menge")).ToString("0.0000")
             ' PosTyp 2, 3 and 33 print without a position number.
             If Not (rowProdukt("PosTyp") = 3 Or rowProdukt("PosTyp") = 2 Or rowProdukt("PosTyp") = 33) Then
-                dva.Auftrag.Auftragspos(pos).PositionNr = rowProdukt("szPosNr")
+                xmlDaten.Auftrag.Auftragspos(pos).PositionNr = rowProdukt("szPosNr")
             End If
-            dva.Auftrag.Auftragspos(pos).Uebertrag = Val(gesummt).ToString("0.00")
-            dva.Auftrag.Auftragspos(pos).Ust_Proz = Val(rowProdukt("Summen_ust_proz")).ToString("0.00")
-            dva.Auftrag.Auftragspos(pos).Zwischensumme = gesummt
+            xmlDaten.Auftrag.Auftragspos(pos).Uebertrag = Val(gesummt).ToString("0.00")
+            xmlDaten.Auftrag.Auftragspos(pos).Ust_Proz = Val(rowProdukt("Summen_ust_proz")).ToString("0.00")
+            xmlDaten.Auftrag.Auftragspos(pos).Zwischensumme = gesummt
             ' This is the export date, not a date stored with the position.
-            dva.Auftrag.Auftragspos(pos).Pos_Eingang = Now.ToString("dd.MM.yyyy")
+            xmlDaten.Auftrag.Auftragspos(pos).Pos_Eingang = Now.ToString("dd.MM.yyyy")
 
             ' This Try covers the EAN, the pack-grid lookup and the batches together. A
             ' failure at any step leaves the remaining fields of this position unset.
             Try
-                dva.Auftrag.Auftragspos(pos).Pos_EAN = rowArtikel("szHauptbarcode")
+                xmlDaten.Auftrag.Auftragspos(pos).Pos_EAN = rowArtikel("szHauptbarcode")
                 If selectedProfile.Specialcode.Contains("1010") Then
                     ' Grid rows are matched by article number; when several rows match, the
                     ' last one wins.
                     For Each nr As DataGridViewRow In frmPack.dgv.Rows
                         If nr.Cells("Artikel").Value = rowProdukt("ArtikelNr") Then
-                            dva.Auftrag.Auftragspos(pos).Pos_Etikettenanzahl = nr.Cells("ausdrucksanzahl").Value
-                            dva.Auftrag.Auftragspos(pos).Pos_MHD = nr.Cells("mhd").Value
+                            xmlDaten.Auftrag.Auftragspos(pos).Pos_Etikettenanzahl = nr.Cells("ausdrucksanzahl").Value
+                            xmlDaten.Auftrag.Auftragspos(pos).Pos_MHD = nr.Cells("mhd").Value
                         End If
                     Next
 
@@ -373,9 +373,9 @@ Partial Public Class frmMain
                     ' The profile's suffix for blocked batches is stripped before the batch
                     ' text is printed.
                     Chargen = Replace(Chargen, selectedProfile.gesperrte_Chargen_Suffix, "")
-                    dva.Auftrag.Auftragspos(pos).Pos_Charge = Chargen
+                    xmlDaten.Auftrag.Auftragspos(pos).Pos_Charge = Chargen
                 Else
-                    dva.Auftrag.Auftragspos(pos).Pos_Charge = GetChargenliste(rowProdukt("LNr"))
+                    xmlDaten.Auftrag.Auftragspos(pos).Pos_Charge = GetChargenliste(rowProdukt("LNr"))
                 End If
             Catch ex As Exception
 
@@ -387,30 +387,30 @@ Partial Public Class frmMain
         ' is Summen_netto_haupt − Konditionen_Rabatt, for example 200.00 − 10.00 = 190.00.
         If rowAuftrag("Konditionen_Rabatt_Proz") > 0 Then
 
-            dva.Auftrag.RabattaufHauptleistung.AUFTR_GESAMT_HAUPTL_NET = Val(rowAuftrag("Summen_netto_haupt")).ToString("0.00")
-            dva.Auftrag.RabattaufHauptleistung.ZWS_AUFTR_GESAUFTR_DEM = "Zwischensumme"
-            dva.Auftrag.AUFTR_IST_GES_RAB_BETRAG_Text.hl = "abzgl. " & Val(rowAuftrag("Konditionen_Rabatt_Proz")).ToString("0.00") & "% Gesamtrabatt"
-            dva.Auftrag.AUFTR_IST_GES_RAB_BETRAG_Text.AUFTR_NET_HAUPTL_NACH_RAB_ABZUG = Val(rowAuftrag("Summen_netto_haupt") - rowAuftrag("Konditionen_Rabatt")).ToString("0.00")
-            dva.Auftrag.AUFTR_IST_GES_RAB_BETRAG_Text.AUFTR_RAB_GESAUFTR_DEM = "-" & Val(rowAuftrag("Konditionen_Rabatt")).ToString("0.00")
+            xmlDaten.Auftrag.RabattaufHauptleistung.AUFTR_GESAMT_HAUPTL_NET = Val(rowAuftrag("Summen_netto_haupt")).ToString("0.00")
+            xmlDaten.Auftrag.RabattaufHauptleistung.ZWS_AUFTR_GESAUFTR_DEM = "Zwischensumme"
+            xmlDaten.Auftrag.AUFTR_IST_GES_RAB_BETRAG_Text.hl = "abzgl. " & Val(rowAuftrag("Konditionen_Rabatt_Proz")).ToString("0.00") & "% Gesamtrabatt"
+            xmlDaten.Auftrag.AUFTR_IST_GES_RAB_BETRAG_Text.AUFTR_NET_HAUPTL_NACH_RAB_ABZUG = Val(rowAuftrag("Summen_netto_haupt") - rowAuftrag("Konditionen_Rabatt")).ToString("0.00")
+            xmlDaten.Auftrag.AUFTR_IST_GES_RAB_BETRAG_Text.AUFTR_RAB_GESAUFTR_DEM = "-" & Val(rowAuftrag("Konditionen_Rabatt")).ToString("0.00")
 
 
         End If
 
-        ReDim dva.Auftrag.NBL(dtNBL.Rows.Count - 1)
+        ReDim xmlDaten.Auftrag.NBL(dtNBL.Rows.Count - 1)
         For pos = 0 To dtNBL.Rows.Count - 1
             rowNBL = FixRow(dtNBL.Rows(pos))
-            dva.Auftrag.NBL(pos).Nebenleistungen_Text = rowNBL("PosText")
-            dva.Auftrag.NBL(pos).Nebenleistungen_Betrag = Val(rowNBL("Summen_netto")).ToString("0.00")
+            xmlDaten.Auftrag.NBL(pos).Nebenleistungen_Text = rowNBL("PosText")
+            xmlDaten.Auftrag.NBL(pos).Nebenleistungen_Betrag = Val(rowNBL("Summen_netto")).ToString("0.00")
         Next pos
-        dva.Auftrag.GesamtNettoText = "Gesamt Netto"
+        xmlDaten.Auftrag.GesamtNettoText = "Gesamt Netto"
         ' Net total = main net + Nebenleistung net − discount, for example 200.00 + 15.00 −
         ' 10.00 = 205.00. The e-invoice totals are read back from this string.
-        dva.Auftrag.GesamtNetto = Val(rowAuftrag("Summen_netto_haupt") + rowAuftrag("Summen_netto_neben") - rowAuftrag("Konditionen_Rabatt")).ToString("0.00")
+        xmlDaten.Auftrag.GesamtNetto = Val(rowAuftrag("Summen_netto_haupt") + rowAuftrag("Summen_netto_neben") - rowAuftrag("Konditionen_Rabatt")).ToString("0.00")
 
         ' One array holds both tax tables. Product groups take indices 0 to n−1 and
         ' Nebenleistung groups follow, offset by dtSteuerGrp.Rows.Count. For example, 2
         ' product rates and 1 charge rate fill indices 0, 1 and 2.
-        ReDim dva.Auftrag.SteuerAusgabe(NbLtg.Rows.Count + dtSteuerGrp.Rows.Count - 1)
+        ReDim xmlDaten.Auftrag.SteuerAusgabe(dtSteuerNeben.Rows.Count + dtSteuerGrp.Rows.Count - 1)
         'hole die Steuern vom Typ (Produkt)
         For Row = 0 To dtSteuerGrp.Rows.Count - 1
 
@@ -425,59 +425,59 @@ Partial Public Class frmMain
                 ' code yields ",," and so falls through to the export wording.
                 If ",BE,BG,CZ,DK,DE,EE,IE,EL,ES,FR,HR,IT,CY,LV,LT,LU,HU,MT,NL,AT,PL,PT,RO,SI,SK,FI,SE,".Contains("," & Versandart.GetIsoCode(rowAuftrag("Anschrift_Land"), Versandart.isocode.ISO_3166_ALPHA_2) & ",") Then
                     If String.IsNullOrEmpty(rowAuftrag("Kontierung_EG_ID_Nr")) Then
-                        dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "steuerfrei"
+                        xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "steuerfrei"
                     ElseIf rowAuftrag("Kontierung_EG_ID_Nr").ToString().StartsWith("DE") Then
-                        dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "steuerfrei"
+                        xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "steuerfrei"
                     Else
-                        dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "steuerfrei (innergemeinschaftliche Lieferung)"
+                        xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "steuerfrei (innergemeinschaftliche Lieferung)"
                     End If
                 Else
-                    dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "steuerfrei (Ausfuhrlieferung)"
+                    xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "steuerfrei (Ausfuhrlieferung)"
                 End If
-                dva.Auftrag.SteuerAusgabe(Row).AusgabeSteuerBetrag = "0,00"
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeSatz = "0,00"
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeArt = ""
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabe = Val(rowSteuer("Summe_netto")).ToString("0.00")
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeBrutto = Val(rowSteuer("Summe_brutto")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row).AusgabeSteuerBetrag = "0,00"
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeSatz = "0,00"
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeArt = ""
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabe = Val(rowSteuer("Summe_netto")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeBrutto = Val(rowSteuer("Summe_brutto")).ToString("0.00")
 
             Else
 
-                dva.Auftrag.SteuerAusgabe(Row).AusgabeSteuerBetrag = Val(rowSteuer("UstSumme")).ToString("0.00")
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "zzgl. " & Val(rowSteuer("UstSatz")).ToString("0.00") & " % USt. auf"
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeSatz = Val(rowSteuer("UstSatz")).ToString("0.00")
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeArt = ""
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabe = Val(rowSteuer("Summe_netto")).ToString("0.00")
-                dva.Auftrag.SteuerAusgabe(Row).SteuernAusgabeBrutto = Val(rowSteuer("Summe_brutto")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row).AusgabeSteuerBetrag = Val(rowSteuer("UstSumme")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeNBL = "zzgl. " & Val(rowSteuer("UstSatz")).ToString("0.00") & " % USt. auf"
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeSatz = Val(rowSteuer("UstSatz")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeArt = ""
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabe = Val(rowSteuer("Summe_netto")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row).SteuernAusgabeBrutto = Val(rowSteuer("Summe_brutto")).ToString("0.00")
 
             End If
         Next Row
 
 
         'hole die Steuern vom Typ (Nebenleistung)
-        For Row = 0 To NbLtg.Rows.Count - 1
+        For Row = 0 To dtSteuerNeben.Rows.Count - 1
 
-            rowSteuer = FixRow(NbLtg.Rows(Row))
+            rowSteuer = FixRow(dtSteuerNeben.Rows(Row))
 
             If rowAuftrag("bKonditionen_keine_ust") = 1 And rowSteuer("UstSumme") = 0 Then
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeNBL = "steuerfreie Nebenleistungen"
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeSatz = "0,00"
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeArt = "Nebenleistungen"
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabe = Val(rowSteuer("Summe_netto")).ToString("0.00")
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeBrutto = Val(rowSteuer("Summe_brutto")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeNBL = "steuerfreie Nebenleistungen"
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeSatz = "0,00"
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeArt = "Nebenleistungen"
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabe = Val(rowSteuer("Summe_netto")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeBrutto = Val(rowSteuer("Summe_brutto")).ToString("0.00")
             Else
 
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).AusgabeSteuerBetrag = Val(rowSteuer("UstSumme")).ToString("0.00")
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeNBL = "zzgl. " & Val(rowSteuer("UstSatz")).ToString("0.00") & " % USt. auf Nebenleistungen"
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeArt = "Nebenleistungen"
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeSatz = Val(rowSteuer("UstSatz")).ToString("0.00")
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabe = Val(rowSteuer("Summe_netto")).ToString("0.00")
-                dva.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeBrutto = Val(rowSteuer("Summe_brutto")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).AusgabeSteuerBetrag = Val(rowSteuer("UstSumme")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeNBL = "zzgl. " & Val(rowSteuer("UstSatz")).ToString("0.00") & " % USt. auf Nebenleistungen"
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeArt = "Nebenleistungen"
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeSatz = Val(rowSteuer("UstSatz")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabe = Val(rowSteuer("Summe_netto")).ToString("0.00")
+                xmlDaten.Auftrag.SteuerAusgabe(Row + dtSteuerGrp.Rows.Count).SteuernAusgabeBrutto = Val(rowSteuer("Summe_brutto")).ToString("0.00")
             End If
 
         Next Row
 
-        dva.Auftrag.Gesamtbetragtext = "Gesamtbetrag"
-        dva.Auftrag.Gesamtbetrag = Val(rowAuftrag("Summen_gesamt")).ToString("0.00")
+        xmlDaten.Auftrag.Gesamtbetragtext = "Gesamtbetrag"
+        xmlDaten.Auftrag.Gesamtbetrag = Val(rowAuftrag("Summen_gesamt")).ToString("0.00")
 
         ' The export folder sits under the roaming application data folder and is created on
         ' first use.
@@ -489,7 +489,7 @@ Partial Public Class frmMain
 
         Try
             ' A serialization error is only logged; the path is still returned at the end.
-            Serializer.SerializeProfile(dva, verzeichnis & "\" & pdfÜberschrift & "-" & AuftragsNr & ".xml", GetType(Data), "", "Ust_Proz", "Ust-Proz")
+            Serializer.SerializeProfile(xmlDaten, verzeichnis & "\" & pdfÜberschrift & "-" & AuftragsNr & ".xml", GetType(Data), "", "Ust_Proz", "Ust-Proz")
         Catch ex As Exception
             AddLog(ex.Message, "", LogIcons.Error)
         End Try
@@ -504,13 +504,13 @@ Partial Public Class frmMain
                                           CurrencyCodes.EUR)
             ZFdesc.Name = "WARENRECHNUNG"
 
-            ZFdesc.ReferenceOrderNo = dva.Auftrag.BestellNr
+            ZFdesc.ReferenceOrderNo = xmlDaten.Auftrag.BestellNr
             ' A buyer without a company name is entered under the customer's personal name.
-            If String.IsNullOrEmpty(dva.Auftrag.Adresse.KundeFirma) Then
-                ZFdesc.SetBuyer(dva.Auftrag.Adresse.KundeNameVorname,
+            If String.IsNullOrEmpty(xmlDaten.Auftrag.Adresse.KundeFirma) Then
+                ZFdesc.SetBuyer(xmlDaten.Auftrag.Adresse.KundeNameVorname,
                                 rowAuftrag("Anschrift_Plz"),
                                 rowAuftrag("Anschrift_Ort"),
-                                dva.Auftrag.Adresse.KundeStrasse,
+                                xmlDaten.Auftrag.Adresse.KundeStrasse,
                                 CountryCodes.DE,
                                 rowAuftrag("KundenNr"),
                                 Nothing, "")
@@ -518,12 +518,12 @@ Partial Public Class frmMain
                 ZFdesc.SetBuyer(rowAuftrag("Anschrift_Firma"),
                                 rowAuftrag("Anschrift_Plz"),
                                 rowAuftrag("Anschrift_Ort"),
-                                dva.Auftrag.Adresse.KundeStrasse,
+                                xmlDaten.Auftrag.Adresse.KundeStrasse,
                                 CountryCodes.DE,
                                 rowAuftrag("KundenNr"),
                                 Nothing, "")
             End If
-            ZFdesc.AddBuyerTaxRegistration(dva.Auftrag.Infoblock.KdUSTIDNR, TaxRegistrationSchemeID.VA)
+            ZFdesc.AddBuyerTaxRegistration(xmlDaten.Auftrag.Infoblock.KdUSTIDNR, TaxRegistrationSchemeID.VA)
             If String.IsNullOrEmpty(selectedProfile.v_AbsenderKontaktPerson) Then
                 ZFdesc.SetSellerContact(selectedProfile.v_AbsenderVorname & " " & selectedProfile.v_AbsenderNachname, "", "", "", "")
             Else
@@ -539,10 +539,10 @@ Partial Public Class frmMain
             ' The buyer order reference is set only when an order confirmation exists. It
             ' prefers the customer's order number and otherwise uses the confirmation number.
             If Not rowAuftrageAB Is Nothing Then
-                If String.IsNullOrEmpty(dva.Auftrag.BestellNr) Then
+                If String.IsNullOrEmpty(xmlDaten.Auftrag.BestellNr) Then
                     ZFdesc.SetBuyerOrderReferenceDocument(rowAuftrageAB("AuftragsNr"))
                 Else
-                    ZFdesc.SetBuyerOrderReferenceDocument(dva.Auftrag.BestellNr)
+                    ZFdesc.SetBuyerOrderReferenceDocument(xmlDaten.Auftrag.BestellNr)
                 End If
 
             End If
@@ -561,11 +561,11 @@ Partial Public Class frmMain
             ZFdesc.SetTotals(Val(rowAuftrag("Summen_netto_haupt")),
                     Val(rowAuftrag("Summen_netto_neben")),
                     Val(rowAuftrag("Konditionen_Rabatt")),
-                    Val(dva.Auftrag.GesamtNetto.ToString.Replace(",", ".")),
-                    Val(dva.Auftrag.Gesamtbetrag.ToString.Replace(",", ".")) - Val(dva.Auftrag.GesamtNetto.ToString.Replace(",", ".")),
-                    Val(dva.Auftrag.Gesamtbetrag.ToString.Replace(",", ".")),
+                    Val(xmlDaten.Auftrag.GesamtNetto.ToString.Replace(",", ".")),
+                    Val(xmlDaten.Auftrag.Gesamtbetrag.ToString.Replace(",", ".")) - Val(xmlDaten.Auftrag.GesamtNetto.ToString.Replace(",", ".")),
+                    Val(xmlDaten.Auftrag.Gesamtbetrag.ToString.Replace(",", ".")),
                     0,
-                    Val(dva.Auftrag.Gesamtbetrag.ToString.Replace(",", ".")))
+                    Val(xmlDaten.Auftrag.Gesamtbetrag.ToString.Replace(",", ".")))
 
             ' Each product tax group is widened by the Nebenleistung group with the same rate,
             ' so one trade tax line per rate reaches the e-invoice. For example, 19 % goods
@@ -575,10 +575,10 @@ Partial Public Class frmMain
                 Dim Ust_Satz As Double = 0
                 Dim Ust_Summ As Double = 0
 
-                For abgabeusts = 0 To NbLtg.Rows.Count - 1
-                    If dtSteuerGrp.Rows(steuerzeilen)("UstSatz") = NbLtg.Rows(abgabeusts)("UstSatz") Then
-                        Ust_Satz = Val(NbLtg.Rows(abgabeusts)("Summe_netto"))
-                        Ust_Summ = Val(NbLtg.Rows(abgabeusts)("UstSumme"))
+                For abgabeusts = 0 To dtSteuerNeben.Rows.Count - 1
+                    If dtSteuerGrp.Rows(steuerzeilen)("UstSatz") = dtSteuerNeben.Rows(abgabeusts)("UstSatz") Then
+                        Ust_Satz = Val(dtSteuerNeben.Rows(abgabeusts)("Summe_netto"))
+                        Ust_Summ = Val(dtSteuerNeben.Rows(abgabeusts)("UstSumme"))
                     End If
                 Next
                 ZFdesc.AddApplicableTradeTax(Val(dtSteuerGrp.Rows(steuerzeilen)("Summe_netto")) + Ust_Satz,
@@ -622,7 +622,7 @@ Partial Public Class frmMain
 
                 rowProdukt("Artikel_Bezeichnung") = rowProdukt("Artikel_Bezeichnung").ToString.Replace("®", "")
                 If Not (rowProdukt("PosTyp") = 3 Or rowProdukt("PosTyp") = 2 Or rowProdukt("PosTyp") = 33) Then
-                    dva.Auftrag.Auftragspos(productcount).PositionNr = rowProdukt("szPosNr")
+                    xmlDaten.Auftrag.Auftragspos(productcount).PositionNr = rowProdukt("szPosNr")
                 End If
 
                 ' An empty description is replaced by "manual position". Unit code C62 and a
