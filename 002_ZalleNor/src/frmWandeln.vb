@@ -167,7 +167,7 @@ Public Class frmWandeln
         ' Tag holds the sub-order array for exactly this display. btnWandeln and
         ' cmbSub_SelectedIndexChanged read it, so it is rebuilt whenever the order, position or
         ' customer changes.
-        dgvWandelnSrc.Tag = GetB(AuftragsNr, cmbWandelnAuftragsKennung.SelectedItem("Kennung"))
+        dgvWandelnSrc.Tag = GetUnterauftraege(AuftragsNr, cmbWandelnAuftragsKennung.SelectedItem("Kennung"))
         ' Setting the index fires cmbSub_SelectedIndexChanged, which replaces the artTab just
         ' bound with the last sub-order's dtWE and dtWA. cmbSub was cleared above, so with no
         ' sub-orders the index stays -1 and no event fires.
@@ -397,7 +397,7 @@ Public Class frmWandeln
             Next
         End If
         letztesLager = String.Empty
-        ' A sub-order built without split lines has no dtWA (GetB).
+        ' A sub-order built without split lines has no dtWA (GetUnterauftraege).
         For Each waRow As DataRow In If(AuftragsSet.dtWA, New DataTable).Rows
             Dim zielPos As New IPlugin.Item
             zielPos.ItemNo = waRow("ArtikelNr")
@@ -743,7 +743,7 @@ Public Class frmWandeln
     End Sub
 
     Private Sub cmbWandelnAuftragsNr_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbWandelnAuftragsNr.SelectedIndexChanged
-        ' Positions are bound first because in file mode WandelnAnzeige and GetB read the selected
+        ' Positions are bound first because in file mode WandelnAnzeige and GetUnterauftraege read the selected
         ' szPosNr. Binding them also fires cmbWandelnSrcArtikel_SelectedIndexChanged, so the
         ' display can be built twice.
         ArtikelPosAnzeige(cmbWandelnAuftragsNr.SelectedItem("AuftragsNr"))
@@ -765,7 +765,7 @@ Public Class frmWandeln
     ''' Builds Tag for one source order. Its last element carries the source positions as dtWE and
     ''' the selected customer.
     ''' </summary>
-    Private Function GetB(ByVal AuftragsNr As String, ByVal AuftragsKennung As IPluginLP.Ordertype) As WandelnUUArtikel()
+    Private Function GetUnterauftraege(ByVal AuftragsNr As String, ByVal AuftragsKennung As IPluginLP.Ordertype) As WandelnUUArtikel()
         Dim posTab As DataTable
         If main.selectedProfile.chkWandelnUnterartikelausDateiverwenden Then
             posTab = main.FixTable(main.lc.GetTable("SELECT p.ArtikelNr, p.PosText, p.Artikel_Bezeichnung AS Bezeichnung, p.Artikel_Einheit AS Einheit ,p.Artikel_Menge AS Menge, '' AS Unterstücklistenartikel, (SELECT t.szText FROM FK_Text t WHERE t.lID = (SELECT a.lTextID_ebay FROM FK_Artikel a WHERE a.ArtikelNr = p.ArtikelNr)) AS ebay FROM FK_AuftragPos p WHERE p.AuftragsKennung = '" & cmbWandelnAuftragsKennung.SelectedItem("Kennung") & "' AND p.AuftragsNr = '" & SqlText(AuftragsNr) & "' AND p.szPosNr = '" & SqlText(cmbWandelnSrcArtikel.SelectedItem("szPosNr")) & "' ORDER BY p.LfdNr"))
@@ -780,10 +780,10 @@ Public Class frmWandeln
                 ' UnterartikelausDateiPfad.
                 If posRow("PosText").ToString().Contains(".txt") Or posRow("PosText").ToString().Contains(".csv") Then
                     If IO.File.Exists(main.selectedProfile.UnterartikelausDateiPfad & "\" & posRow("PosText")) Then
-                        unterAuftraege = GetSubB(posRow("Menge"), main.selectedProfile.UnterartikelausDateiPfad & "\" & posRow("PosText"))
+                        unterAuftraege = GetSubAusDatei(posRow("Menge"), main.selectedProfile.UnterartikelausDateiPfad & "\" & posRow("PosText"))
                     End If
                 ElseIf IO.File.Exists(main.selectedProfile.UnterartikelausDateiPfad & "\" & posRow("ArtikelNr") & ".csv") Then
-                    unterAuftraege = GetSubB(posRow("Menge"), main.selectedProfile.UnterartikelausDateiPfad & "\" & posRow("ArtikelNr") & ".csv")
+                    unterAuftraege = GetSubAusDatei(posRow("Menge"), main.selectedProfile.UnterartikelausDateiPfad & "\" & posRow("ArtikelNr") & ".csv")
                 End If
             ElseIf main.selectedProfile.chkWandelnUnterartikelauseBayverwenden Then
                 If String.IsNullOrEmpty(posRow("ebay")) = False AndAlso posRow("ebay").ToString().Contains("||") Then
@@ -796,7 +796,7 @@ Public Class frmWandeln
         If unterAuftraege Is Nothing Then
             ReDim Preserve unterAuftraege(0)
         End If
-        ' This last element is the top-level sub-order from GetSubB or GetSubeBay, or the one just
+        ' This last element is the top-level sub-order from GetSubAusDatei or GetSubeBay, or the one just
         ' created.
         unterAuftraege(unterAuftraege.Length - 1).dtWE = posTab
         unterAuftraege(unterAuftraege.Length - 1).KundenNr = cmbWandelnZielKdNr.SelectedItem("KundenNr")
@@ -899,7 +899,7 @@ Public Class frmWandeln
             ReDim Preserve ergebnis(ergebnis.Length)
         End If
         ' This call's own sub-order goes last and only gets dtWA here. Its dtWE, LieferantenNr and
-        ' warehouse are filled in by the calling level. At the top level GetB sets dtWE but no
+        ' warehouse are filled in by the calling level. At the top level GetUnterauftraege sets dtWE but no
         ' LieferantenNr, so WandelnExt creates no supplier order for it.
         ergebnis(ergebnis.Length - 1).dtWA = waTab
         Return ergebnis
@@ -910,7 +910,7 @@ Public Class frmWandeln
     ''' warehouse id or name, and supplier. It recurses when a CSV named after a sub-article exists
     ''' in the same folder. The result has the same layout as GetSubeBay.
     ''' </summary>
-    Private Function GetSubB(ByVal Menge As Double, ByVal File As String) As WandelnUUArtikel()
+    Private Function GetSubAusDatei(ByVal Menge As Double, ByVal File As String) As WandelnUUArtikel()
         ' ReadAllLines throws on a missing file, so callers check File.Exists first.
         Dim zeilen As String() = IO.File.ReadAllLines(File)
         Dim ergebnis() As WandelnUUArtikel = Nothing
@@ -945,7 +945,7 @@ Public Class frmWandeln
                 If IO.File.Exists(main.selectedProfile.UnterartikelausDateiPfad & "\" & unterArtikelNr & ".csv") Then
                     ' Quantities multiply down the chain: 2 times "1.5" passes 3 to the nested
                     ' file.
-                    unter = GetSubB(Menge * CDbl(unterMenge.Replace(".", ",")), main.selectedProfile.UnterartikelausDateiPfad & "\" & unterArtikelNr & ".csv")
+                    unter = GetSubAusDatei(Menge * CDbl(unterMenge.Replace(".", ",")), main.selectedProfile.UnterartikelausDateiPfad & "\" & unterArtikelNr & ".csv")
                     weTab.Rows.Clear()
                     weTab.Rows.Add(artRow("ArtikelNr"), artRow("Bezeichnung"), artRow("Einheit"), Menge * CDbl(unterMenge.Replace(".", ",")), lieferant, kunde, lager)
                     ' Copy gives each nested sub-order its own one-row dtWE.
