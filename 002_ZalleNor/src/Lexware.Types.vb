@@ -59,14 +59,14 @@ End Class
     ''' value reads as 0. Its members cannot be set through the property in place: copy it to a
     ''' variable, change that, then assign it back.
     ''' </summary>
-    Public Property PriceVariants As p
+    Public Property PriceVariants As PriceVariantSet
 
 
     ''' <summary>
-    ''' The structure names p and PriceGroupe1 to 3 never appear in the XML, only the property names
+    ''' The structure names PriceVariantSet and PriceGroupe1 to 3 never appear in the XML, only the property names
     ''' do.
     ''' </summary>
-    Public Structure p
+    Public Structure PriceVariantSet
 
         Public Property AbsoluteValues As Integer 'if 1, the prices are absolute values
 

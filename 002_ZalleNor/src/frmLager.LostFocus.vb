@@ -23,7 +23,7 @@ Partial Public Class frmLager
     ''' <summary>
     ''' The transfer focus handlers act only in this mode, so showing the panel sets it.
     ''' </summary>
-    Private Sub visiblechang() Handles pnlLager.VisibleChanged
+    Private Sub pnlLager_VisibleChanged() Handles pnlLager.VisibleChanged
         If pnlLager.Visible = True Then
             editMode = mode.Artikelumbuchung
 
