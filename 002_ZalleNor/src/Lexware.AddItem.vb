@@ -19,7 +19,7 @@ Partial Public Class Lexware
 
             ' Only Type.IA and types numbered 3 or below may take a new line. Any other type is
             ' logged and rejected before anything is written.
-            If Kennung <> Type.IA And Kennung > 3 Then
+            If Kennung <> Type.IA And Kennung > Type.RG Then
                 RaiseEvent Message("Artikel " & row("ArtikelNr") & " ist im Quellauftrag nicht vorhanden und kann nicht mit weitergeführt werden", "", frmMain.LogIcons.Error)
                 Return False
             End If

@@ -16,7 +16,7 @@ Partial Public Class Lexware
     ''' </summary>
     Private Function GetZahlungsbed(ByVal Kennung As Integer, ByVal row As DataRow, i As Integer) As String
         Dim Zahlungsbed As String
-        If Kennung = 3 Then
+        If Kennung = Type.RG Then
 
             Dim x As String = String.Empty
             ' Single quotes in the condition name are doubled so the name stays inside the SQL

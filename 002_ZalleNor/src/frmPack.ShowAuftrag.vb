@@ -19,34 +19,34 @@ Partial Public Class frmPack
         Select Case selectedProfile.Auftragstyp
             Case Is = Typ.Lieferung, Typ.Rechnung, Typ.Gutschrift, Typ.Retoure
                 If selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.RG_Prüfen Then
-                    AuftragsKennung = 3
+                    AuftragsKennung = Lexware.Type.RG
                     ' Preis is the open quantity times Summen_preis. For example, 10 ordered, 4
                     ' delivered and a Summen_preis of 2.5 give a Menge soll of 6 and a Preis of
                     ' 15.
                     sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE AuftragsKennung = 3 AND PosTyp = 0 AND AuftragsNr = '" & sqlKey & "' ORDER BY LfdNr"
                 ElseIf selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Prüfen Then
-                    AuftragsKennung = 2
+                    AuftragsKennung = Lexware.Type.LS
                     sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE AuftragsKennung = 2 AND PosTyp = 0 AND AuftragsNr = '" & sqlKey & "' ORDER BY LfdNr"
                     If selectedProfile.Specialcode.Contains("1011") Then
                         sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE ISNULL(PosText,'') NOT LIKE '%retour:%' AND ArtikelNr LIKE 'K%' AND AuftragsKennung = 2 AND PosTyp = 0 AND AuftragsNr = '" & sqlKey & "' ORDER BY LfdNr"
                     End If
                 ElseIf selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Einbuchen Then
-                    AuftragsKennung = 2
+                    AuftragsKennung = Lexware.Type.LS
                     sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE AuftragsKennung = 2 AND PosTyp = 0 AND AuftragsNr = '" & sqlKey & "' ORDER BY LfdNr"
                 ElseIf selectedProfile.ErweiterteAuftragssuche Then
-                    AuftragsKennung = 8
+                    AuftragsKennung = Lexware.Type.IA
                     ' Only this branch and the next skip lines that are already fully delivered.
                     ' The other queries can return a Menge soll of 0 or less.
                     sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE Artikel_Menge > Saldo_Menge_geliefert AND AuftragsKennung = 8 AND PosTyp = 0 AND AuftragsNr = '" & sqlKey & "' ORDER BY LfdNr"
                 Else
-                    AuftragsKennung = 1
+                    AuftragsKennung = Lexware.Type.AB
                     sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE Artikel_Menge > Saldo_Menge_geliefert AND AuftragsKennung = 1 AND PosTyp = 0 AND AuftragsNr = '" & sqlKey & "' ORDER BY LfdNr"
                 End If
             Case Is = Typ.Bestellung, Typ.Umbuchung
-                AuftragsKennung = 5
+                AuftragsKennung = Lexware.Type.B
                 sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE AuftragsKennung = 5 AND PosTyp = 0 AND AuftragsNr = '" & sqlKey & "' ORDER BY LfdNr"
             Case Is = Typ.Wareneingang, Typ.Ruecklieferung
-                AuftragsKennung = 16
+                AuftragsKennung = Lexware.Type.WE
                 ' Here the key is matched against BestellNr of an undelivered record, not against
                 ' AuftragsNr. The subquery must return at most one row.
                 sSQL = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung,  Artikel_Einheit AS Einheit, ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist`, lLagerId, ROUND((Artikel_Menge - Saldo_Menge_geliefert) * Summen_preis, 4) AS Preis, '' AS Lagerort FROM FK_AuftragPos WHERE AuftragsKennung = 16 AND PosTyp = 0 AND AuftragsNr = (SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 16 AND bStatus_geliefert = 0 AND BestellNr = '" & sqlKey & "') ORDER BY LfdNr"

@@ -22,7 +22,7 @@ Partial Public Class frmPack
         Select Case selectedProfile.Auftragstyp
             Case 0, 1, 2, 3
                 If selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.RG_Prüfen Then
-                    AuftragsKennung = 3
+                    AuftragsKennung = Lexware.Type.RG
                     ' The "##" after Artikel is a placeholder filled in below with an extra column
                     ' or nothing. Menge soll is the open quantity, e.g. 10 ordered and 3 delivered
                     ' gives 7.
@@ -32,7 +32,7 @@ Partial Public Class frmPack
                     "WHERE AuftragsKennung = 3 AND PosTyp = 0 AND AuftragsNr = '" + sqlKey + "' " +
                     "ORDER BY LfdNr"
                 ElseIf selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Prüfen Then
-                    AuftragsKennung = 2
+                    AuftragsKennung = Lexware.Type.LS
                     query = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, " +
                     "ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist` " +
                     "FROM FK_AuftragPos " +
@@ -48,7 +48,7 @@ Partial Public Class frmPack
                         "ORDER BY LfdNr"
                     End If
                 ElseIf selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Einbuchen Then
-                    AuftragsKennung = 2
+                    AuftragsKennung = Lexware.Type.LS
                     query = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, " +
                     "ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist` " +
                     "FROM FK_AuftragPos " +
@@ -56,7 +56,7 @@ Partial Public Class frmPack
                     "ORDER BY LfdNr"
 
                 Else
-                    AuftragsKennung = 1
+                    AuftragsKennung = Lexware.Type.AB
                     query = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, " +
                     "ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist` " +
                     "FROM FK_AuftragPos " +
@@ -65,7 +65,7 @@ Partial Public Class frmPack
                 End If
 
             Case 4, 6
-                AuftragsKennung = 5
+                AuftragsKennung = Lexware.Type.B
                 query = "SELECT ArtikelNr AS Artikel##, Artikel_Bezeichnung AS Bezeichnung, Artikel_Einheit AS Einheit, " +
                     "ROUND(Artikel_Menge - Saldo_Menge_geliefert, 4) AS `Menge soll`, 0.0 AS `Menge ist` " +
                     "FROM FK_AuftragPos " +
@@ -73,7 +73,7 @@ Partial Public Class frmPack
                     "ORDER BY LfdNr"
 
             Case 5, 7
-                AuftragsKennung = 16
+                AuftragsKennung = Lexware.Type.WE
                 posNr = "(SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 16 AND bStatus_geliefert = 0 AND BestellNr = '" + sqlKey + "')"
                 ' Matched on BestellNr through an undelivered kind-16 head rather than on
                 ' AuftragsNr directly.

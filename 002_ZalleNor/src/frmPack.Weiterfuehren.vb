@@ -341,7 +341,7 @@ Partial Public Class frmPack
             If sta = StatusWeiterfuehren.green Then
                 If selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.RG_Prüfen Then
                     AuftragWeiterf = ordermain.AuftragsKey
-                    AuftragsKennung = 3
+                    AuftragsKennung = Lexware.Type.RG
                     lc.ExecuteNonQuery("UPDATE FK_Auftrag Set szuserdefined" & selectedProfile.Pruefstand_AAFreifeld + 1 & " = '" &
                                        selectedProfile.Pruefung_vollst & " " & Now.ToString("yyyy-MM-dd HH:mm") & "' WHERE AuftragsNr = '" &
                                        SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 3")
@@ -349,7 +349,7 @@ Partial Public Class frmPack
                     txtInput.Text = ""
                 ElseIf selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Prüfen Then
                     AuftragWeiterf = ordermain.AuftragsKey
-                    AuftragsKennung = 2
+                    AuftragsKennung = Lexware.Type.LS
                     lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szuserdefined" & selectedProfile.Pruefstand_AAFreifeld + 1 & " = '" &
                                        selectedProfile.Pruefung_vollst & " " & Now.ToString("yyyy-MM-dd HH:mm") & "' WHERE AuftragsNr = '" &
                                        SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2")
@@ -370,7 +370,7 @@ Partial Public Class frmPack
                     txtInput.Text = ""
                 ElseIf selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Einbuchen Then
                     AuftragWeiterf = ordermain.AuftragsKey
-                    AuftragsKennung = 2
+                    AuftragsKennung = Lexware.Type.LS
                     For iz = 0 To dgv.Rows.Count - 1
                         If dgv.Rows(iz).Cells("Status").Tag = 0 And Not dgv.Rows(iz).Cells("Status").Tag Is Nothing Then
                             lc.ExecuteNonQuery("UPDATE FK_AuftragPos Set Artikel_Menge = Artikel_Menge - '" & dgv.Rows(iz).Cells("Menge ist").Value.ToString.Replace(",", ".") & "', PosText = PosText + '" & ControlChars.NewLine & "retour: " & Now.ToString("dd.MM.yyyy HH:mm") & "' WHERE ArtikelNr = '" & SqlString(dgv.Rows(iz).Cells("Artikel").Value) & "' AND AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2")
@@ -379,7 +379,7 @@ Partial Public Class frmPack
                     Next
                 Else
                     AuftragWeiterf = lw.Weiterfuehren(ordermain, selectedProfile.Auftragskennung_pruef_weiterf, True, dgv, 1, 5)
-                    AuftragsKennung = 2
+                    AuftragsKennung = Lexware.Type.LS
                     If Not String.IsNullOrEmpty(AuftragWeiterf) Then
                         AddLog("Weiterführen von Auftrag " & ordermain.AuftragsKey & " erfolgreich abgeschlossen", "", frmLog.LogIcons.Success)
                         txtInput.Text = ""
