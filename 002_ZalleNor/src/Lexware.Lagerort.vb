@@ -311,17 +311,12 @@ Partial Public Class Lexware
     End Function
 
     Private Function Lagerortzubuchung(ByVal ArtikelNr As String, ByVal ArtikelID As Integer, ByVal Charge As String, ByVal Menge As Double, ByVal LagerID As Integer) As Boolean
-        Dim retValue As Boolean = True
-
-
-        Return retValue
+        Return True
 
     End Function
 
     Private Function Lagerortabbuchung(ByVal ArtikelNr As String, ByVal ArtikelID As Integer, ByVal Charge As String, ByVal Menge As Double, ByVal LagerID As Integer) As Boolean
-        Dim retValue As Boolean = True
-
-        Return retValue
+        Return True
     End Function
 
     ' Nur zur Sicherheit (für den ganz schlimmen fall das was nicht stimmt)

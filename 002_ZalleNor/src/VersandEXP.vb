@@ -750,13 +750,9 @@ Public Class VersandEXP
         Dim Stuhl40Count As Integer
         Dim Tisch8And30Count As Integer
         Dim Tisch8And40Count As Integer
-        Dim Tisch10And30Count As Integer
-        Dim Tisch10And40Count As Integer
         Dim OtherCount As Integer
         Dim Tisch8And30Gewicht As Double
         Dim Tisch8And40Gewicht As Double
-        Dim Tisch10And30Gewicht As Double
-        Dim Tisch10And40Gewicht As Double
         Dim OtherGewicht As Double
 
         For Each Pal As EXP1Pal In EXP1Pal

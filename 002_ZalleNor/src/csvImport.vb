@@ -556,8 +556,7 @@ Public Class csvImport
         If txt.Contains(",") And txt.Contains(".") Then
             txt = txt.Replace(".", "")
         End If
-        Dim result = IIf(txt = "", 0, Val(Replace(txt, ",", ".")))
-        Return result
+        Return IIf(txt = "", 0, Val(Replace(txt, ",", ".")))
 
     End Function
 

@@ -109,18 +109,14 @@ Partial Public Class frmVersand
     Private Function GetAbschlussAuftragsNrCount() As Integer
 
         ' Counts distinct orders, while GetAbschlussPaketCount counts every joined shipment row.
-        Dim number As Integer = CInt(lc.GetValue("SELECT COUNT(DISTINCT(a.AuftragsNr)) FROM FK_Kontakt k, FK_AuftragNotizKontakt nk, FK_Auftrag a WHERE k.szBemerkung LIKE 'Versand-ID " & cmbAbschluss.SelectedItem & "%' AND (k.szAnsprechpartner <> 'Paketdienst' OR k.szAnsprechpartner IS NULL) AND nk.lKontaktID = k.lID AND nk.lAuftragID = a.SheetNr AND k.tsKontakt >= '" & DateTimePickerVon.Value.ToString("yyyy-MM-dd 00:00:00.000") & "' AND k.tsKontakt <= '" & DateTimePickerBis.Value.ToString("yyyy-MM-dd 23:59:59.999") & "'"))
-
-        Return number
+        Return CInt(lc.GetValue("SELECT COUNT(DISTINCT(a.AuftragsNr)) FROM FK_Kontakt k, FK_AuftragNotizKontakt nk, FK_Auftrag a WHERE k.szBemerkung LIKE 'Versand-ID " & cmbAbschluss.SelectedItem & "%' AND (k.szAnsprechpartner <> 'Paketdienst' OR k.szAnsprechpartner IS NULL) AND nk.lKontaktID = k.lID AND nk.lAuftragID = a.SheetNr AND k.tsKontakt >= '" & DateTimePickerVon.Value.ToString("yyyy-MM-dd 00:00:00.000") & "' AND k.tsKontakt <= '" & DateTimePickerBis.Value.ToString("yyyy-MM-dd 23:59:59.999") & "'"))
 
     End Function
 
     Private Function GetAbschlussPaketCount() As Integer
 
         ' One row per shipment entry, so an order with three parcels adds 3.
-        Dim number As Integer = CInt(lc.GetValue("SELECT COUNT(a.AuftragsNr) FROM FK_Kontakt k, FK_AuftragNotizKontakt nk, FK_Auftrag a WHERE k.szBemerkung LIKE 'Versand-ID " & cmbAbschluss.SelectedItem & "%' AND (k.szAnsprechpartner <> 'Paketdienst' OR k.szAnsprechpartner IS NULL) AND nk.lKontaktID = k.lID AND nk.lAuftragID = a.SheetNr AND k.tsKontakt >= '" & DateTimePickerVon.Value.ToString("yyyy-MM-dd 00:00:00.000") & "' AND k.tsKontakt <= '" & DateTimePickerBis.Value.ToString("yyyy-MM-dd 23:59:59.999") & "'"))
-
-        Return number
+        Return CInt(lc.GetValue("SELECT COUNT(a.AuftragsNr) FROM FK_Kontakt k, FK_AuftragNotizKontakt nk, FK_Auftrag a WHERE k.szBemerkung LIKE 'Versand-ID " & cmbAbschluss.SelectedItem & "%' AND (k.szAnsprechpartner <> 'Paketdienst' OR k.szAnsprechpartner IS NULL) AND nk.lKontaktID = k.lID AND nk.lAuftragID = a.SheetNr AND k.tsKontakt >= '" & DateTimePickerVon.Value.ToString("yyyy-MM-dd 00:00:00.000") & "' AND k.tsKontakt <= '" & DateTimePickerBis.Value.ToString("yyyy-MM-dd 23:59:59.999") & "'"))
 
     End Function
 

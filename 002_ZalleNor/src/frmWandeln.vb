@@ -701,8 +701,7 @@ Public Class frmWandeln
     Private Function WandelnAuftragCount() As Integer
         ' Same filter as the order list but without the project filter, so in project-only mode
         ' the count can exceed the listed orders.
-        Dim anzahl As Integer = main.lc.GetValue("SELECT COUNT(AuftragsNr) FROM FK_Auftrag WHERE bStatus_weitergefuehrt = 0 AND LieferantenNr = '" & SqlText(main.selectedProfile.WandelnVonLieferantenNr) & "' AND AuftragsKennung = '" & cmbWandelnAuftragsKennung.SelectedItem("Kennung") & "' AND (szUserdefined" & main.selectedProfile.WandelnBelegFreifeldNr & " IS NULL OR szUserdefined" & main.selectedProfile.WandelnBelegFreifeldNr & " = '')")
-        Return anzahl
+        Return main.lc.GetValue("SELECT COUNT(AuftragsNr) FROM FK_Auftrag WHERE bStatus_weitergefuehrt = 0 AND LieferantenNr = '" & SqlText(main.selectedProfile.WandelnVonLieferantenNr) & "' AND AuftragsKennung = '" & cmbWandelnAuftragsKennung.SelectedItem("Kennung") & "' AND (szUserdefined" & main.selectedProfile.WandelnBelegFreifeldNr & " IS NULL OR szUserdefined" & main.selectedProfile.WandelnBelegFreifeldNr & " = '')")
     End Function
 
     Private Sub btnWandelnAuftrPosanzeigen_Click(sender As Object, e As EventArgs) Handles btnWandelnAuftrPosanzeigen.Click
