@@ -8,7 +8,7 @@ Imports Sap.Data.SQLAnywhere
 
 Partial Public Class Lexware
 
-#Region "alte Standardfunktionen وberarbeitet"
+#Region "alte Standardfunktionen überarbeitet"
 
 
     ''' <summary>

@@ -2,7 +2,6 @@ Imports System.ComponentModel
 Imports PdfSharp.Drawing
 Imports PdfSharp.Fonts
 Imports s2industries.ZUGFeRD
-Imports LogLevel = ZalleNor.frmMain.LogIcons
 Imports System.Security.Cryptography
 Imports System.Linq
 Imports Newtonsoft.Json
@@ -278,7 +277,7 @@ Partial Public Class frmVersand
                     r.Cells("Paketmenge").Value = CType(r.Cells("szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld).Value, Integer)
                 Else
                     If Not String.IsNullOrEmpty(r.Cells("szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld).Value) Then
-                        AddVersandLog("Auslesen der Paketanzahl aus Auftrag " & r.Cells("AuftragsNr").Value & " fehlerhaft. Im Freifeld " & selectedProfile.v_PaketanzahlZuweisung_Freifeld & " befindet sich der Text " & r.Cells("szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld).Value & ", Paketanzahl wird auf 1 gesetzt", LogLevel.Error)
+                        AddVersandLog("Auslesen der Paketanzahl aus Auftrag " & r.Cells("AuftragsNr").Value & " fehlerhaft. Im Freifeld " & selectedProfile.v_PaketanzahlZuweisung_Freifeld & " befindet sich der Text " & r.Cells("szUserdefined" & selectedProfile.v_PaketanzahlZuweisung_Freifeld).Value & ", Paketanzahl wird auf 1 gesetzt", frmMain.LogIcons.Error)
                     End If
                     r.Cells("Paketmenge").Value = 1
                 End If
