@@ -89,7 +89,7 @@ Partial Public Class frmLager
                             ' Without both ';' and '|', the whole text is used as the batch and
                             ' the location comes from the combo box. A missing third part is empty.
                             If Not String.IsNullOrEmpty(txtumbLagerZu.Text) AndAlso txtumbLagerZu.Text.Contains("|") AndAlso txtumbLagerZu.Text.Contains(";") Then
-                                lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), Split(txtumbLagerZu.Text, ";")(0).Trim, txtumbMenge.Text.Replace(".", ","), Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(1).Trim, If(Split(txtumbLagerZu.Text, ";").Length > 2, Split(txtumbLagerZu.Text, ";")(2).Trim, ""))
+                                lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), Split(txtumbLagerZu.Text, ";")(0).Trim, txtumbMenge.Text.Replace(".", ","), Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(1).Trim, Datumsteil(txtumbLagerZu.Text))
                                 ' The article's stock is set to the sum of free quantities at that
                                 ' location, not increased by the entered quantity.
                                 frmMain.SetLagerbestand(txtumbArtikel.Text.Replace(vbNewLine, ""), main.lc.GetValue("SELECT SUM(dftMengeFrei) FROM FK_SerienNr WHERE lLagerId = '" & Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim.Replace("'", "''") & "' AND lArtikelID = ( SELECT SheetNr FROM FK_Artikel WHERE ArtikelNr = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "' OR SheetNr IN (SELECT lArtikelID FROM FK_Barcode WHERE szBarcode = '" & txtumbArtikel.Text.Replace(vbNewLine, "").Replace("'", "''") & "'))"), "ArtikelNr", "szHauptbarcode", Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim)
@@ -121,7 +121,7 @@ Partial Public Class frmLager
 
                         If main.selectedProfile.DatensammlerimportTyp = 3 Then
                             If Not String.IsNullOrEmpty(txtumbLagerZu.Text) AndAlso txtumbLagerZu.Text.Contains("|") AndAlso txtumbLagerZu.Text.Contains(";") Then
-                                lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), "", txtumbMenge.Text.Replace(".", ","), Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(1).Trim, If(Split(txtumbLagerZu.Text, ";").Length > 2, Split(txtumbLagerZu.Text, ";")(2).Trim, ""))
+                                lw.eBayLagerortzubuchung(dr("ArtikelNr"), dr("SheetNr"), "", txtumbMenge.Text.Replace(".", ","), Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim, Split(Split(txtumbLagerZu.Text, ";")(1), "|")(1).Trim, Datumsteil(txtumbLagerZu.Text))
                                 ' The booking text comes from lblArtikel.Tag when it is set.
                                 ' Otherwise it is "Manueller Zugang".
                                 lw.Lagerbuchung(dr("ArtikelNr"), txtumbMenge.Text.Replace(".", ","), Now, IIf(String.IsNullOrEmpty(lblArtikel.Tag), "Manueller Zugang", lblArtikel.Tag), True, "", Split(Split(txtumbLagerZu.Text, ";")(1), "|")(0).Trim)

@@ -353,4 +353,12 @@ Partial Public Class frmLager
         SplitContainer1.SplitterDistance = CInt(SplitContainer1.Size.Height * 0.7)
     End Sub
 
+    ''' <summary>
+    ''' The date, the third ";" part of a type 3 location text such as "batch;store|place;date", or ""
+    ''' when the text has no third part.
+    ''' </summary>
+    Private Function Datumsteil(ByVal text As String) As String
+        Return If(Split(text, ";").Length > 2, Split(text, ";")(2).Trim, "")
+    End Function
+
 End Class
