@@ -344,11 +344,7 @@ Partial Public Class frmSelectVersand
     End Sub
 
     Private Sub clbVersandartDHL_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartDHL.ItemCheck
-        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
-        ' run once the new state is applied.
-        If e.Index = clbVersandartDHL.SelectedIndex AndAlso Me.IsHandleCreated Then
-            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartDHL_SelectedIndexChanged), sender, EventArgs.Empty)
-        End If
+        QueueStore(clbVersandartDHL, e, AddressOf clbVersandartDHL_SelectedIndexChanged)
     End Sub
 
     Private Sub cmbPrinter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDHLPrinter.SelectedIndexChanged

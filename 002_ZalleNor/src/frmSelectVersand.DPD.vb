@@ -1,5 +1,4 @@
 Imports Newtonsoft.Json
-Imports System.Windows.Forms
 
 Partial Public Class frmSelectVersand
     Inherits System.Windows.Forms.Form
@@ -86,14 +85,8 @@ Partial Public Class frmSelectVersand
 
     End Sub
 
-    ''' <summary>
-    ''' Toggling the check of the highlighted item does not raise SelectedIndexChanged. The new
-    ''' state is applied after ItemCheck returns, so the store is queued to run afterwards.
-    ''' </summary>
     Private Sub clbVersandartDPD_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartDPD.ItemCheck
-        If e.Index = clbVersandartDPD.SelectedIndex AndAlso Me.IsHandleCreated Then
-            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartDPD_SelectedIndexChanged), sender, EventArgs.Empty)
-        End If
+        QueueStore(clbVersandartDPD, e, AddressOf clbVersandartDPD_SelectedIndexChanged)
     End Sub
 
     ''' <summary>

@@ -269,11 +269,7 @@ Partial Public Class frmSelectVersand
     End Sub
 
     Private Sub clbVersandartGLS_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartGLS.ItemCheck
-        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
-        ' run once the new state is applied.
-        If e.Index = clbVersandartGLS.SelectedIndex AndAlso Me.IsHandleCreated Then
-            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartGLS_SelectedIndexChanged), sender, EventArgs.Empty)
-        End If
+        QueueStore(clbVersandartGLS, e, AddressOf clbVersandartGLS_SelectedIndexChanged)
     End Sub
 
     ''' <summary>

@@ -58,11 +58,7 @@ Partial Public Class frmSelectVersand
     End Sub
 
     Private Sub clbVersandartUPS_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartUPS.ItemCheck
-        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
-        ' run once the new state is applied.
-        If e.Index = clbVersandartUPS.SelectedIndex AndAlso Me.IsHandleCreated Then
-            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartUPS_SelectedIndexChanged), sender, EventArgs.Empty)
-        End If
+        QueueStore(clbVersandartUPS, e, AddressOf clbVersandartUPS_SelectedIndexChanged)
     End Sub
 
     Private Sub chkUPSProdaktiv_CheckedChanged(sender As Object, e As EventArgs) Handles chkUPSProdaktiv.CheckedChanged
@@ -211,11 +207,7 @@ Partial Public Class frmSelectVersand
     End Sub
 
     Private Sub clbVersandartEXP_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartEXP.ItemCheck
-        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
-        ' run once the new state is applied.
-        If e.Index = clbVersandartEXP.SelectedIndex AndAlso Me.IsHandleCreated Then
-            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartEXP_SelectedIndexChanged), sender, EventArgs.Empty)
-        End If
+        QueueStore(clbVersandartEXP, e, AddressOf clbVersandartEXP_SelectedIndexChanged)
     End Sub
 
     Private Sub cmbEXPVersandarten_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbEXPVersandarten.SelectedIndexChanged
@@ -284,11 +276,7 @@ Partial Public Class frmSelectVersand
     End Sub
 
     Private Sub clbVersandartOhne_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbVersandartOhne.ItemCheck
-        ' Toggling the highlighted item raises no SelectedIndexChanged, so the store is queued to
-        ' run once the new state is applied.
-        If e.Index = clbVersandartOhne.SelectedIndex AndAlso Me.IsHandleCreated Then
-            Me.BeginInvoke(New EventHandler(AddressOf clbVersandartOhne_SelectedIndexChanged), sender, EventArgs.Empty)
-        End If
+        QueueStore(clbVersandartOhne, e, AddressOf clbVersandartOhne_SelectedIndexChanged)
     End Sub
 
     Private Sub cmbOhneVersandarten_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -316,6 +304,16 @@ Partial Public Class frmSelectVersand
 
 
     End Function
+    ''' <summary>
+    ''' Toggling the check of the highlighted item raises no SelectedIndexChanged, so the list's store
+    ''' is queued to run once the new state is applied.
+    ''' </summary>
+    Private Sub QueueStore(ByVal clb As CheckedListBox, ByVal e As ItemCheckEventArgs, ByVal store As EventHandler)
+        If e.Index = clb.SelectedIndex AndAlso Me.IsHandleCreated Then
+            Me.BeginInvoke(store, clb, EventArgs.Empty)
+        End If
+    End Sub
+
     ''' <summary>
     ''' A Nothing list is treated as an empty list, so every item is unchecked. Entries that
     ''' match no list item are ignored. Matching uses ArrayList.Contains on the "Text" field.
