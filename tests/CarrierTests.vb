@@ -115,4 +115,18 @@ Public Class CarrierTests
             Assert.Matches("^DHL \w+ $", CStr(main.lc.GetValue("SELECT szUserdefined3 FROM FK_Auftrag WHERE SheetNr = " & sheet)))
         Next
     End Sub
+
+    <Fact>
+    Public Sub GlsSingleParcelModeShipsEachOrderOnce()
+        ' "weiteres Label der Lieferung erstellen?" is answered No each time.
+        Dim answer = Watch(Function(f)
+                               If f.Name = "frmAbfrageYN" Then Ctl(Of Button)(f, "btnNein").PerformClick()
+                               Return False
+                           End Function)
+        Ship("GLS3", "Ringstraße", {"v_GLS_GLSEinzelPaketeGewicht=True", "v_GLS_ShipItApi=True", "v_GLS_ShipperID=276a45fkgH", "v_GLS_User=user", "v_GLS_Pass=pass"})
+        answer.Stop()
+        For sheet As Integer = 1 To 2
+            Assert.Matches("^GLS \w+ $", CStr(main.lc.GetValue("SELECT szUserdefined3 FROM FK_Auftrag WHERE SheetNr = " & sheet)))
+        Next
+    End Sub
 End Class

@@ -45,13 +45,16 @@ Public Class VersandGLS
             'erst Laben für alle erstellen und dann versenden - Versand per Label erfolgt Paketweise
             Dim abfrage As New frmAbfrageYN("weiteres Label der Lieferung erstellen?")
             For Each Order As DataRow In orders.Rows
+                ' Each request carries this row only.
+                Dim orderTable As DataTable = orders.Clone()
+                orderTable.ImportRow(Order)
                 Do
                     If main.selectedProfile.v_GLS_ShipItApi Then
                         RaiseEvent AddVersandlog("Auftragsdaten werden geprüft...", frmMain.LogIcons.Info)
-                        Shipment = createShipmentOrderShipIT(Order.Table)
+                        Shipment = createShipmentOrderShipIT(orderTable)
                     Else
                         RaiseEvent AddVersandlog("Auftragsdaten werden geprüft...", frmMain.LogIcons.Info)
-                        Shipment = createShipmentOrder(Order.Table)
+                        Shipment = createShipmentOrder(orderTable)
                     End If
                 Loop While abfrage.ShowDialog() <> DialogResult.No 'erneutes Label wurde angefragt
 
