@@ -129,4 +129,12 @@ Public Class CarrierTests
             Assert.Matches("^GLS \w+ $", CStr(main.lc.GetValue("SELECT szUserdefined3 FROM FK_Auftrag WHERE SheetNr = " & sheet)))
         Next
     End Sub
+
+    <Fact>
+    Public Sub GlsOldApiLogsALabelThatCannotBeSaved()
+        ' A file stands where the year's label folder belongs.
+        File.WriteAllText(Path.Combine(_dir, CStr(Now.Year)), "")
+        Dim log = Ship("GLS3", "Ringstraße", {"v_GLS_ShipItApi=False", "v_GLS_ShipperID=2764200001", "v_GLS_User=user", "v_GLS_Pass=pass"})
+        Assert.Contains(log.Items.Cast(Of ListViewItem), Function(i) i.SubItems(3).Text.StartsWith("Fehler beim Verarbeiten der Antwort von GLS im Auftrag LS-1"))
+    End Sub
 End Class

@@ -540,9 +540,8 @@ Public Class VersandGLS
 
                     'response in json serialisieren
                     Try
-                        ' Any parse, file or database error in this block falls into the empty
-                        ' Catch. The order is then skipped without a log entry and the loop
-                        ' continues.
+                        ' Any parse, file or database error in this block is logged with the
+                        ' order number, the rest of the order is skipped and the loop continues.
                         Dim glsResponse As GLSData.response = JsonConvert.DeserializeObject(respText, GetType(GLSData.response))
 
 
@@ -589,6 +588,7 @@ Public Class VersandGLS
                             End If
                         Next
                     Catch ex As Exception
+                        RaiseEvent AddVersandlog("Fehler beim Verarbeiten der Antwort von GLS im Auftrag " & GLSData.references(0) & ", " & ex.Message, frmMain.LogIcons.Error)
                     End Try
                 End If
 
