@@ -180,6 +180,17 @@ Public Class EtikettWandelnTests
     End Sub
 
     <Fact>
+    Public Sub EBayFieldSplitsEveryPosition()
+        main.selectedProfile.chkWandelnUnterartikelauseBayverwenden = True
+        Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, lTextID_ebay) VALUES (3, 'A3', 'Set', 5)",
+            "INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, lTextID_ebay) VALUES (4, 'A4', 'Paar', 6)",
+            "INSERT INTO FK_Text (lID, lKennung, szText) VALUES (5, 18, '||A1|1.5|1'), (6, 18, '||A2|2|1')")
+        Auftrag(5, "B-1", "A3|2", "A4|1")
+        Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
+        Assert.Equal({"A1|3|2,5", "A2|2|4"}, Zielpositionen().OrderBy(Function(p) p))
+    End Sub
+
+    <Fact>
     Public Sub ArticleUnknownToLexwareBecomesAManualPosition()
         Auftrag(5, "B-1", "A1|3", "X9|2")
         ' A manual position makes its goods group, which the program asks to check.

@@ -786,7 +786,13 @@ Public Class frmWandeln
                 End If
             ElseIf main.selectedProfile.chkWandelnUnterartikelauseBayverwenden Then
                 If String.IsNullOrEmpty(posRow("ebay")) = False AndAlso posRow("ebay").ToString().Contains("||") Then
-                    unterAuftraege = GetSubeBay(posRow("ArtikelNr"), posRow("Menge"), posRow("ebay"))
+                    ' Each position's sub-orders are appended after those of the earlier
+                    ' positions. Its own sub-order gets the customer and an empty dtWE here; the
+                    ' source positions go with the last one below.
+                    Dim unter() As WandelnUUArtikel = GetSubeBay(posRow("ArtikelNr"), posRow("Menge"), posRow("ebay"))
+                    unter(unter.Length - 1).dtWE = posTab.Clone()
+                    unter(unter.Length - 1).KundenNr = cmbWandelnZielKdNr.SelectedItem("KundenNr")
+                    unterAuftraege = If(unterAuftraege, New WandelnUUArtikel() {}).Concat(unter).ToArray()
                 End If
             End If
         Next
