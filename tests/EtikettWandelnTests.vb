@@ -191,6 +191,20 @@ Public Class EtikettWandelnTests
     End Sub
 
     <Fact>
+    Public Sub BatchEndsAtAnOrderThatCannotBeConverted()
+        main.selectedProfile.chkWandelnStapel = True
+        Auftrag(5, "B-1", "A1|3")
+        Dim f As Form = Modul("Wandelmodul")
+        ' The target customer is gone, so the customer order cannot be made.
+        Sql("DELETE FROM FK_Kunde")
+        ' Should the batch retry the order, another supplier empties its list after a while.
+        Using t As New System.Threading.Timer(Sub(s) main.selectedProfile.WandelnVonLieferantenNr = "", Nothing, 3000, Threading.Timeout.Infinite)
+            Ctl(Of Button)(f, "btnWandeln").PerformClick()
+        End Using
+        Assert.Single(Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem), Function(i) i.SubItems(3).Text.StartsWith("Fehler beim Erstellen des Auftrages"))
+    End Sub
+
+    <Fact>
     Public Sub ArticleUnknownToLexwareBecomesAManualPosition()
         Auftrag(5, "B-1", "A1|3", "X9|2")
         ' A manual position makes its goods group, which the program asks to check.

@@ -654,9 +654,12 @@ Public Class frmWandeln
             End If
         Else
             If main.selectedProfile.chkWandelnStapel Then
-                ' This stops only when the reloaded list is empty. A converted order drops out of
-                ' the list only because Wandeln writes its link field.
+                ' This stops when the reloaded list is empty, or when it still starts with the
+                ' order just tried. A converted order drops out of the list only because Wandeln
+                ' writes its link field, which a failed conversion leaves empty.
+                Dim quellNr As String
                 Do
+                    quellNr = cmbWandelnAuftragsNr.Text
                     ' Rebuilds the target rows for the order shown in the text before converting
                     ' it.
                     WandelnAnzeige(cmbWandelnAuftragsNr.Text)
@@ -665,7 +668,7 @@ Public Class frmWandeln
                     dgvWandelnSrc.DataSource = Nothing
                     cmbWandelnAuftragsNr.DataSource = main.lc.GetTable(CmbWandelnAuftragsNrDatasourceString())
                     cmbWandelnAuftragsNr.DisplayMember = "AuftragsNr"
-                Loop While cmbWandelnAuftragsNr.Items.Count > 0
+                Loop While cmbWandelnAuftragsNr.Items.Count > 0 AndAlso cmbWandelnAuftragsNr.Text <> quellNr
             Else
                 Wandeln(cmbWandelnAuftragsNr.Text)
                 dgvWandelnDest.Rows.Clear()
