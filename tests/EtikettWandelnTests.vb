@@ -217,4 +217,15 @@ Public Class EtikettWandelnTests
         Assert.Equal({"A1|3|2,5", "X9|2|0"}, Zielpositionen())
         Assert.Contains(Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem), Function(i) i.SubItems(3).Text.StartsWith("Artikel X9 im Lexware nicht vorhanden"))
     End Sub
+
+    <Fact>
+    Public Sub ManualPositionCarriesItsPriceAndSums()
+        Auftrag(1, "AB-1")
+        ' The company keeps net prices (bBrutto 0), and the goods group for 19 % exists.
+        Lexware.ReadConfig()
+        Sql("INSERT INTO FK_Warengruppe (WarengrpNr, Bezeichnung) VALUES (1, 'ZalleNor 19%')")
+        Dim pos As New IPlugin.Item With {.ItemNo = "X9", .OrderQuantity = 3, .Einzelpreis = 10}
+        Call New Lexware().AddManualOrderItem("AB-1", pos, 1, Lexware.Type.AB, IPlugin.GeoZoneType.Inland)
+        Assert.Equal({10, 11.9, 30, 35.7, 5.7}, main.lc.GetRow("SELECT dftArtikelpreisNetto, dftArtikelpreisBrutto, Summen_netto, Summen_brutto, Summen_ust_gesamt FROM FK_AuftragPos WHERE ArtikelNr = 'X9'").ItemArray.Select(Function(v) CDbl(v)))
+    End Sub
 End Class

@@ -86,6 +86,21 @@ Partial Public Class Lexware
         Else : Selbstkosten = 0
         End If
 
+        ' Prices and sums come from Einzelpreis as in AddOrderItem: Einzelpreis is gross unless
+        ' ConfigUseNetto is set, and Discount is a fraction. 10.00 net at 19% and quantity 3 give
+        ' 30.00 net and 35.70 gross.
+        If Not ConfigUseNetto Then
+            nPrice = System.Math.Round(orderItem.Einzelpreis / (1 + orderItem.Tax / 100), 4)
+            rPrice = orderItem.Einzelpreis
+            netto = System.Math.Round(nPrice * orderItem.OrderQuantity * (1 - orderItem.Discount), 2)
+            brutto = orderItem.Einzelpreis * orderItem.OrderQuantity * (1 - orderItem.Discount)
+        Else
+            nPrice = orderItem.Einzelpreis
+            rPrice = System.Math.Round(orderItem.Einzelpreis * (1 + orderItem.Tax / 100), 4)
+            netto = System.Math.Round(nPrice * orderItem.OrderQuantity * (1 - orderItem.Discount), 2)
+            brutto = System.Math.Round(netto * (1 + orderItem.Tax / 100), 2)
+        End If
+
         'MwSt
         If orderItem.TaxAmount = 0 Then 'Wenn Lexware nicht den Steuerwert aus Lexfaktura bekommen hat
             orderItem.TaxAmount = System.Math.Round(brutto - netto, 4)
