@@ -108,6 +108,16 @@ Public Class LagerTests
     End Sub
 
     <Fact>
+    Public Sub InvoiceBooksItsBatchOutOfTheGivenWarehouseOnly()
+        ' Stock is booked with the invoice; the batch CH1 lies in warehouses 1 and 2.
+        main.lc.ExecuteNonQuery("UPDATE FK_Firma SET bLagerbuchungBeiRE = 1")
+        Seed("(2, 1, 5), (2, 2, 5)", "(1, 2, 1, 'CH1', 5, 5, 1), (2, 2, 2, 'CH1', 5, 5, 1)")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Auftrag (SheetNr, AuftragsKennung, AuftragsNr) VALUES (1, 3, 'RG-1')")
+        Call New Lexware().AddOrderItem("RG-1", New IPlugin.Address, New IPlugin.Item With {.ItemNo = "B1", .OrderQuantity = 2, .Charge = "CH1"}, 1, Lexware.Type.RG, "")
+        Assert.Contains("2|2|CH1|5", Batches())
+    End Sub
+
+    <Fact>
     Public Sub UmbuchungMovesBetweenWarehouses()
         With main.selectedProfile
             .Specialcode = "1012,1039" : .Trennzeichen = 1

@@ -82,7 +82,7 @@ Neu:
             'Seriennummer reduzieren
             main.lc.ExecuteNonQuery("UPDATE FK_SerienNr SET dftMengeFrei = dftMengeFrei - '" &
                                      Menge.ToString().Replace(",", ".") &
-                                     "' WHERE szSerienNr = '" &
+                                     "' WHERE lLagerId = '" & lLagerId & "' AND szSerienNr = '" &
                                      Replace(Charge, "'", "''") & "' AND lArtikelID = '" &
                                      ArtikelID & "'")
             RaiseEvent Message("Charge '" & Charge & "' wurde gebucht", "", frmMain.LogIcons.Success)
