@@ -110,6 +110,26 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub Auftragstyp1TakesOverAQuotesPositionsOnce()
+        ' The customer's order number belongs to a quote (Kennung 0), which Auftragstyp 1 finds as well.
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET BestellNr = 'K-77', AuftragsKennung = 0")
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET AuftragsKennung = 0")
+        main.selectedProfile.Auftragstyp = 1
+        ' The scan as the Pack module hands it on: its items and the grid of scanned rows.
+        Dim order As New IPluginLP.order With {.AuftragsKey = "1001", .BestellNr = "K-77", .Items = New Collection}
+        Dim dgv As New DataGridView With {.AllowUserToAddRows = False}
+        For Each c In {"Artikel", "Status", "Menge soll", "Menge ist", "lLagerId", "Charge"}
+            dgv.Columns.Add(c, c)
+        Next
+        For Each a In {Tuple.Create("A1", 2.0), Tuple.Create("A2", 3.0)}
+            order.Items.Add(New IPluginLP.item With {.itemKey = a.Item1, .qty = a.Item2})
+            dgv.Rows.Add(a.Item1, Nothing, a.Item2, a.Item2, 1, "")
+        Next
+        Call New Lexware().Weiterfuehren(order, Lexware.Type.LS, True, dgv)
+        Assert.Equal({"A1|2", "A2|3"}, main.lc.GetTable("SELECT ArtikelNr, Artikel_Menge FROM FK_AuftragPos WHERE AuftragsKennung = 2 ORDER BY LfdNr").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & CDbl(r(1))))
+    End Sub
+
+    <Fact>
     Public Sub PartlyDeliveredReservationIsClosedByTheRemainingQuantity()
         main.lc.ExecuteNonQuery("INSERT INTO FK_Config (szName, lState) VALUES ('fArtikelReservierung', 1)")
         main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lArtikelID = LfdNr")

@@ -25,8 +25,7 @@ Partial Public Class Lexware
         Dim neuerAuftrag As String = "0"
         ' Auftragstyp 0 and 4 match by AuftragsNr, 1, 3 and 5 by BestellNr (for 1 and 3 the one
         ' Read kept, as it put the AuftragsNr into AuftragsKey). Other values leave the
-        ' query empty. auftragscomp keeps the Kennung that was searched, for the grid check
-        ' further down.
+        ' query empty. auftragscomp keeps the Kennung that was searched.
         Select Case main.selectedProfile.Auftragstyp
             Case Is = 0
                 'Auswahl des Auftrags
@@ -226,12 +225,12 @@ Partial Public Class Lexware
                     End If
                 Next
 
-                ' Scanned rows whose ArtikelNr is not in the order, checked against auftragscomp
-                ' and AuftragsNr, are added as extra positions unless AbbruchBeiFalschemArtikel is
-                ' set.
+                ' Scanned rows whose ArtikelNr is not in the order, checked against the found
+                ' order's Kennung and AuftragsNr, are added as extra positions unless
+                ' AbbruchBeiFalschemArtikel is set.
                 For i = 0 To dgv.Rows.Count - 1
                     'Prüfen ob Artikel mit Sollmenge 0 und falschem Artikel akzeptiert wird
-                    If Not main.lc.CheckExistance("SELECT * FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(dgv.Rows(i).Cells("Artikel").Value) & "' AND AuftragsKennung = '" & auftragscomp & "' AND AuftragsNr = '" & EscapeSqlText(orderRow("AuftragsNr")) & "'") Then
+                    If Not main.lc.CheckExistance("SELECT * FROM FK_AuftragPos WHERE ArtikelNr = '" & EscapeSqlText(dgv.Rows(i).Cells("Artikel").Value) & "' AND AuftragsKennung = '" & orderRow("AuftragsKennung") & "' AND AuftragsNr = '" & EscapeSqlText(orderRow("AuftragsNr")) & "'") Then
                         If Not main.selectedProfile.AbbruchBeiFalschemArtikel Then
                             query = "SELECT * FROM FK_Artikel WHERE ArtikelNr = '" & EscapeSqlText(dgv.Rows(i).Cells("Artikel").Value) & "'"
                             ' Artikelkennung chooses which article field the scanned value is
