@@ -168,6 +168,21 @@ Public Class VersandTests
         Assert.Equal({1L, 1L}, Column("SELECT bStatus_frankiert FROM FK_Auftrag ORDER BY SheetNr"))
     End Sub
 
+    <Fact>
+    Public Sub SendFileListsEachPositionOnceWithItsTrackingNumber()
+        _p.v_Paketmarkenverzeichnis = _dir
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET szUserdefined4 = 'confirm', szUserdefined5 = 'F-1' WHERE AuftragsNr = 'LS-1'")
+        ' The delivery note's document note and its parcel's note, as the Pack and shipping jobs write them.
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Kontakt (lID, lKennung, szBemerkung) VALUES (1, 2, 'LS LS-1'), (2, 2, 'Versand-ID DHL 0034')")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_AuftragNotizKontakt (lID, lAuftragID, lKontaktID) VALUES (1, 1, 1), (2, 1, 2)")
+        Dim grid As New DataGridView With {.AllowUserToAddRows = False}
+        grid.Columns.Add("AuftragsNr", "AuftragsNr")
+        grid.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = "Etikett"})
+        grid.Rows.Add("LS-1", True)
+        Assert.True(New csvExport().write(grid.Rows))
+        Assert.Equal({"send;F-1;;A-1;2;DHL;0034;LS-1;;"}, File.ReadAllLines(Directory.GetFiles(_dir, "send_*.csv").Single).Skip(1))
+    End Sub
+
     ''' <summary>sshd on loopback with the user zallenor (password zallenor), as .ci/run starts it (README).</summary>
     <Fact>
     Public Sub Exp1GoesToAnSftpServer()

@@ -180,9 +180,10 @@ Public Class csvExport
                 If orders(i).Cells("Etikett").Value = True Then
                     RaiseEvent Message("Auftrag " & orders(i).Cells("AuftragsNr").Value & " wird weiter geprüft", frmMain.LogIcons.Info)
 
-                    ' The join has no other limit on the contact note. Each position therefore
-                    ' appears once per note linked to the order.
-                    dt = main.lc.GetTable("SELECT a.AuftragsNr, a.szUserdefined4, a.szUserdefined5, k.szBemerkung, p.ArtikelNr, p.Artikel_Menge, ar.szHauptbarcode FROM FK_Auftrag a, FK_AuftragPos p, FK_AuftragNotizKontakt n, FK_Kontakt k, FK_Artikel ar WHERE ar.ArtikelNr = p.ArtikelNr AND a.AuftragsNr = p.AuftragsNr AND a.AuftragsKennung = p.AuftragsKennung AND p.PosTyp = 0 AND n.lKontaktID = k.lID AND a.SheetNr = n.lAuftragID AND a.AuftragsKennung = 2 AND a.AuftragsNr = '" & SqlText(orders(i).Cells("AuftragsNr").Value) & "'")
+                    ' One contact note per order is joined, so each position appears once: the
+                    ' newest "Versand-ID" note, which carries carrier and tracking number, or else
+                    ' the newest note.
+                    dt = main.lc.GetTable("SELECT a.AuftragsNr, a.szUserdefined4, a.szUserdefined5, k.szBemerkung, p.ArtikelNr, p.Artikel_Menge, ar.szHauptbarcode FROM FK_Auftrag a, FK_AuftragPos p, FK_AuftragNotizKontakt n, FK_Kontakt k, FK_Artikel ar WHERE ar.ArtikelNr = p.ArtikelNr AND a.AuftragsNr = p.AuftragsNr AND a.AuftragsKennung = p.AuftragsKennung AND p.PosTyp = 0 AND n.lKontaktID = k.lID AND a.SheetNr = n.lAuftragID AND n.lKontaktID = (SELECT FIRST n2.lKontaktID FROM FK_AuftragNotizKontakt n2, FK_Kontakt k2 WHERE n2.lKontaktID = k2.lID AND n2.lAuftragID = a.SheetNr ORDER BY IF k2.szBemerkung LIKE 'Versand-ID %' THEN 0 ELSE 1 ENDIF, n2.lKontaktID DESC) AND a.AuftragsKennung = 2 AND a.AuftragsNr = '" & SqlText(orders(i).Cells("AuftragsNr").Value) & "'")
 
                     If dt IsNot Nothing Then
                         RaiseEvent Message("Auftrag " & orders(i).Cells("AuftragsNr").Value & " gelesen", frmMain.LogIcons.Info)
