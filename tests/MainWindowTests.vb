@@ -128,6 +128,14 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub WarningsAndErrorsShowTheirOwnIcons()
+        Dim lst = Ctl(Of ListView)(main.log, "lstLog")
+        _f.AddLog("Warnung", frmMain.LogIcons.Exclamation)
+        _f.AddLog("Fehler", frmMain.LogIcons.Error)
+        Assert.Equal({"error.png", "exclamation.png"}, {lst.Items(0), lst.Items(1)}.Select(Function(i) lst.SmallImageList.Images.Keys(i.ImageIndex)))
+    End Sub
+
+    <Fact>
     Public Sub ProfileSetsHowBatchEntriesAreBuilt()
         Dim file As String = Path.GetTempFileName()
         Serializer.SerializeProfile(New Profile With {.Chargengererierung1 = 1, .Chargengererierung2 = 0, .ChargengererierungTrennzeichen = "/", .ChargenCheckTeil1 = True}, file)

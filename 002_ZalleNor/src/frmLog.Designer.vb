@@ -94,8 +94,8 @@ Partial Class frmLog
         If Me.imgIcons.Images.Count = 0 Then Me.imgIcons.Images.AddRange({New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16)})
         Me.imgIcons.TransparentColor = System.Drawing.Color.Transparent
         Me.imgIcons.Images.SetKeyName(0, "accept.png")
-        Me.imgIcons.Images.SetKeyName(1, "error.png")
-        Me.imgIcons.Images.SetKeyName(2, "exclamation.png")
+        Me.imgIcons.Images.SetKeyName(1, "exclamation.png")
+        Me.imgIcons.Images.SetKeyName(2, "error.png")
         Me.imgIcons.Images.SetKeyName(3, "information.png")
         '
         'frmLog
