@@ -164,6 +164,20 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub CheckedForwarderDeliveryNoteGetsItsArticleLabels()
+        Insert("FK_Auftrag", "AuftragsKennung", 2, "AuftragsNr", "LS-5", "KundenNr", "10001", "Anschrift_Firma", "Kunde AG", "Konditionen_Lieferart", "Spedition")
+        Insert("FK_AuftragPos", "AuftragsKennung", 2, "AuftragsNr", "LS-5", "LfdNr", 1, "ArtikelNr", "A1", "Artikel_Bezeichnung", "Artikel A1", "Artikel_Menge", 2.0, "lLagerId", 1)
+        main.selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.LS_Prüfen
+        main.selectedProfile.Pruefung_vollst = "geprüft"
+        main.selectedProfile.VDA_drucken = True
+        main.selectedProfile.Specialcodestring = "'10001'"
+        ShowPack()
+        Scan("LS-5" & vbCrLf & "A1,2")
+        Ctl(Of Button)(main.pack, "btnWeiterf").PerformClick()
+        Assert.Contains("Artikel A1", PdfText(Path.Combine(_dir, "Etikett-LS-5-0.pdf")))
+    End Sub
+
+    <Fact>
     Public Sub PackingListOfTwoOrdersPickedByPrefixAsXmlAndPdf()
         ' Orders entered since PacklisteDatum (1970-01-01), each position with its own key LNr, as in Lexware.
         main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET Datum_erfassung = '2024-03-01 00:00:00.000'")

@@ -122,7 +122,7 @@ Partial Public Class frmMain
     End Function
 #End Region
 
-    Public Sub PrintArtikeletiketten(ordertype As IPluginLP.Ordertype)
+    Public Sub PrintArtikeletiketten(ordertype As IPluginLP.Ordertype, AuftragsNr As String)
         Dim dateiname As String
         Dim Fullinfo As String = ""
         Dim sArtList As String = ""
@@ -145,40 +145,40 @@ Partial Public Class frmMain
         Next
 
         'nur aktuelle Artikel mit Etikett
-        Dim tb As DataTable = main.lc.GetTable("SELECT ArtikelNr FROM FK_AuftragPos WHERE AuftragsNr = 'txtInputAuftragsNr.Text' AND AuftragsKennung = '" & ordertype & "' ORDER BY LfdNr")
+        Dim tb As DataTable = main.lc.GetTable("SELECT ArtikelNr FROM FK_AuftragPos WHERE AuftragsNr = '" & Replace(AuftragsNr, "'", "''") & "' AND AuftragsKennung = '" & ordertype & "' ORDER BY LfdNr")
         ' The position index i serves both as the label position and as the PDF file suffix.
         For i As Integer = 0 To tb.Rows.Count - 1
             If sArtList.Contains("'" & tb.Rows(i)("ArtikelNr").ToString & "'") Then
                 Try
-                    dateiname = ExportLxXML4AuftragArtikelLabel("txtInputAuftragsNr.Text", ordertype, 0, 0, "Etikett", i)
-                    AddLog("Druckvorlage erfolgreich erstellt, Etikett txtInputAuftragsNr.Text",, frmMain.LogIcons.Success)
+                    dateiname = ExportLxXML4AuftragArtikelLabel(AuftragsNr, ordertype, 0, 0, "Etikett", i)
+                    AddLog("Druckvorlage erfolgreich erstellt, Etikett " & AuftragsNr,, frmMain.LogIcons.Success)
                     ' fop.jar and fop.xconf are relative paths, so they resolve against the
                     ' working directory of this process.
                     proc.StartInfo.FileName = "java"
-                    proc.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & main.selectedProfile.FOPEtikettenVorlage & """ -xml """ & dateiname & """ -pdf """ & main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-txtInputAuftragsNr.Text-" & i & ".pdf""").Replace("\", Path.DirectorySeparatorChar)
+                    proc.StartInfo.Arguments = ("-jar fop.jar -c fop.xconf -xsl """ & main.selectedProfile.FOPEtikettenVorlage & """ -xml """ & dateiname & """ -pdf """ & main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-" & AuftragsNr & "-" & i & ".pdf""").Replace("\", Path.DirectorySeparatorChar)
                     proc.StartInfo.ErrorDialog = True
                     proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                     proc.Start()
-                    AddLog("Datei Etikett-txtInputAuftragsNr.Text-" & i & ".pdf wird erstellt",, frmMain.LogIcons.Success)
+                    AddLog("Datei Etikett-" & AuftragsNr & "-" & i & ".pdf wird erstellt",, frmMain.LogIcons.Success)
                     ' Waits at most 30 seconds. Printing goes ahead only when FOP has ended in time
                     ' with exit code 0.
                     If Not proc.WaitForExit(30000) OrElse proc.ExitCode <> 0 Then
                         Throw New Exception("java/FOP wurde nicht rechtzeitig oder nicht erfolgreich beendet")
                     End If
                     Thread.Sleep(500)
-                    If Not String.IsNullOrEmpty(main.selectedProfile.Printer2) Then SendToPrinter(main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-txtInputAuftragsNr.Text-" & i & ".pdf", main.selectedProfile.Printer2, main.selectedProfile.PrintAuto, 1)
+                    If Not String.IsNullOrEmpty(main.selectedProfile.Printer2) Then SendToPrinter(main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-" & AuftragsNr & "-" & i & ".pdf", main.selectedProfile.Printer2, main.selectedProfile.PrintAuto, 1)
                     Thread.Sleep(500)
                     If main.selectedProfile.DocumentAutoopen Then
                         Try
-                            AddLog("öffne " & main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-txtInputAuftragsNr.Text-" & i & ".pdf",, frmMain.LogIcons.Info)
-                            Process.Start(main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-txtInputAuftragsNr.Text-" & i & ".pdf")
+                            AddLog("öffne " & main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-" & AuftragsNr & "-" & i & ".pdf",, frmMain.LogIcons.Info)
+                            Process.Start(main.selectedProfile.AuftragsExPDFDir & "\" & "Etikett-" & AuftragsNr & "-" & i & ".pdf")
                         Catch ex2 As Exception
 
                         End Try
                     End If
                     MoveFile(dateiname, main.selectedProfile.Logverzeichnis & "\EtikettenXML")
                 Catch ex As Exception
-                    AddLog("FOP PDF Erzeugung fehlgeschlagen, EtiketttxtInputAuftragsNr.Text",, frmMain.LogIcons.Error)
+                    AddLog("FOP PDF Erzeugung fehlgeschlagen, Etikett" & AuftragsNr,, frmMain.LogIcons.Error)
                     AddLog(ex.Message,, frmMain.LogIcons.Error)
                 End Try
             End If

@@ -362,7 +362,7 @@ Partial Public Class frmPack
                     End If
                     If selectedProfile.VDA_drucken = True Then
                         If lc.CheckExistance("SELECT * FROM FK_Auftrag WHERE AuftragsNr = '" & SqlString(ordermain.AuftragsKey) & "' AND AuftragsKennung = 2 AND Konditionen_Lieferart LIKE '%Spedition%' AND KundenNr IN (" & selectedProfile.Specialcodestring & ")") Then
-                            frmMain.PrintArtikeletiketten(IPluginLP.Ordertype.Lieferschein)
+                            frmMain.PrintArtikeletiketten(IPluginLP.Ordertype.Lieferschein, ordermain.AuftragsKey)
                         End If
                     End If
 
