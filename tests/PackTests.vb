@@ -178,6 +178,16 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub WorldshipXmlByOrderReferenceWeighsTheDeliveryNote()
+        Insert("FK_Auftrag", "AuftragsKennung", 2, "AuftragsNr", "LS-9", "BestellNr", "K-77", "KundenNr", "10001", "Anschrift_Firma", "Kunde AG")
+        Insert("FK_AuftragPos", "AuftragsKennung", 2, "AuftragsNr", "LS-9", "LfdNr", 1, "ArtikelNr", "A1", "Artikel_Menge", 3.0, "Artikel_kg_Einheit", 0.5)
+        main.selectedProfile.Auftragstyp = 1
+        Assert.True(_f.ExportUPSXml("K-77"))
+        Dim xml = XDocument.Load(Path.Combine(_dir, "LSK-77.xml"))
+        Assert.Equal(CStr(1.5), xml.Descendants.Single(Function(e) e.Name.LocalName = "ShipmentActualWeight").Value)
+    End Sub
+
+    <Fact>
     Public Sub PackingListOfTwoOrdersPickedByPrefixAsXmlAndPdf()
         ' Orders entered since PacklisteDatum (1970-01-01), each position with its own key LNr, as in Lexware.
         main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET Datum_erfassung = '2024-03-01 00:00:00.000'")

@@ -292,7 +292,7 @@ Partial Public Class frmMain
         shipments.OpenShipment.Shipment.NumberOfPackages = NumberOfPackages
         ' Weight is the sum of unit weight times quantity over all delivery note positions.
         ' Example: 3 × 0.5 kg + 2 × 1.2 kg = 3.9 kg.
-        shipments.OpenShipment.Shipment.ShipmentActualWeight = main.lc.GetValue("SELECT SUM (Artikel_kg_Einheit * Artikel_Menge) FROM FK_AuftragPos WHERE AuftragsKennung = 2 AND AuftragsNr = '" & Replace(AuftragsNrLS, "'", "''") & "'")
+        shipments.OpenShipment.Shipment.ShipmentActualWeight = main.lc.GetValue("SELECT SUM (Artikel_kg_Einheit * Artikel_Menge) FROM FK_AuftragPos WHERE AuftragsKennung = 2 AND AuftragsNr = '" & Replace(row("AuftragsNr"), "'", "''") & "'")
 
         ' The collection date is always today, in ISO format.
         shipments.OpenShipment.Shipment.CollectionDate = Now.ToString("yyyy-MM-dd")
