@@ -102,6 +102,16 @@ Public Class EInvoiceTests
     End Sub
 
     <Fact>
+    Public Sub TextPositionPrintsNoBarcodeOfTheArticleBeforeIt()
+        main.lc.ExecuteNonQuery("UPDATE FK_Artikel SET szHauptbarcode = '4001234567890' WHERE ArtikelNr = 'A-2'")
+        Insert("FK_AuftragPos", "AuftragsKennung", 3, "AuftragsNr", "RE-4711", "LfdNr", 4, "PosTyp", 2, "PosText", "Hinweis")
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, Path.Combine(_dir, "Rechnung-RE-4711.pdf"))
+
+        Dim pos = XDocument.Parse(File.ReadAllText(_tmp & "\Rechnung-RE-4711.xml")).Descendants("PosNr").ToList
+        Assert.Equal({"A-2|4001234567890", "|"}, {pos(1), pos(2)}.Select(Function(p) p.Element("Artikel_NR").Value & "|" & CStr(p.Element("Pos_EAN"))))
+    End Sub
+
+    <Fact>
     Public Sub CustomerWithoutCompanyNameGetsTheEInvoiceByItsFlag()
         main.lc.ExecuteNonQuery("UPDATE FK_Kunde SET Anschrift_Firma = NULL, fUseElectronicInvoice = 1")
         Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")

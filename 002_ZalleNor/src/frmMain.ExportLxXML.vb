@@ -306,6 +306,7 @@ Partial Public Class frmMain
 
             xmlDaten.Auftrag.Auftragspos(pos).Pos_Type = rowProdukt("PosTyp")
 
+            rowArtikel = Nothing
             If Not String.IsNullOrEmpty(rowProdukt("ArtikelNr")) Then
                 rowArtikel = FixRow4xsl(FixRow(lc.GetRow("SELECT * FROM FK_Artikel WHERE ArtikelNr = '" & Replace(rowProdukt("ArtikelNr").ToString, "'", "''") & "'")))
                 Try
