@@ -112,6 +112,15 @@ Public Class EInvoiceTests
     End Sub
 
     <Fact>
+    Public Sub InvoiceRefersToItsDeliveryNoteFromAnotherProcessWithThatNotesDate()
+        Insert("FK_Auftrag", "AuftragsKennung", 2, "AuftragsNr", "LS-1", "SheetNr", 50, "VorgangNr", 1, "KundenNr", "10001", "Datum_erfassung", New Date(2024, 2, 20))
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET SheetNr = 60, VorgangNr = 2, Verweis_weiter_aus_nr = 50 WHERE AuftragsNr = 'RE-4711'")
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, Path.Combine(_dir, "Rechnung-RE-4711.pdf"))
+
+        Assert.Equal("Zu Lieferschein Nr.: LS-1 vom 20.02.2024", XDocument.Parse(File.ReadAllText(_tmp & "\Rechnung-RE-4711.xml")).Descendants("Bezug").Single.Value)
+    End Sub
+
+    <Fact>
     Public Sub CustomerWithoutCompanyNameGetsTheEInvoiceByItsFlag()
         main.lc.ExecuteNonQuery("UPDATE FK_Kunde SET Anschrift_Firma = NULL, fUseElectronicInvoice = 1")
         Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")

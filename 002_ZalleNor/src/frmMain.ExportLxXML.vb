@@ -252,10 +252,10 @@ Partial Public Class frmMain
 
 
         xmlDaten.Auftrag.Betreff_NR = pdfÜberschrift & " Nr. " & AuftragsNr
-        ' Bezug prefers the delivery note and falls back to the order confirmation. Its date
-        ' is read from the record of that Kennung in the same process.
+        ' Bezug prefers the delivery note and falls back to the order confirmation. The date is
+        ' read from that delivery note, or from the confirmation in the same process.
         If Not String.IsNullOrEmpty(Lieferscheinnummer) Then
-            xmlDaten.Auftrag.Bezug = "Zu Lieferschein Nr.: " & Lieferscheinnummer & " vom " & CDate(lc.GetValue("SELECT Datum_erfassung FROM FK_Auftrag WHERE AuftragsKennung = 2 AND VorgangNr = (SELECT VorgangNr FROM FK_Auftrag WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragsNrSql & "')")).ToString("dd.MM.yyyy")
+            xmlDaten.Auftrag.Bezug = "Zu Lieferschein Nr.: " & Lieferscheinnummer & " vom " & CDate(lc.GetValue("SELECT Datum_erfassung FROM FK_Auftrag WHERE AuftragsKennung = 2 AND AuftragsNr = '" & Replace(Lieferscheinnummer, "'", "''") & "'")).ToString("dd.MM.yyyy")
             xmlDaten.Auftrag.Infoblock.Bezugsnummer = Lieferscheinnummer
         Else
             If Not String.IsNullOrEmpty(Auftragbestätigungsnummer) Then
