@@ -121,6 +121,16 @@ Public Class EInvoiceTests
     End Sub
 
     <Fact>
+    Public Sub InvoiceFromAnOrderConfirmationRefersToThatConfirmation()
+        Insert("FK_Auftrag", "AuftragsKennung", 1, "AuftragsNr", "5", "SheetNr", 40, "VorgangNr", 2, "KundenNr", "10001", "Datum_erfassung", New Date(2024, 2, 10))
+        Insert("FK_Auftrag", "AuftragsKennung", 2, "AuftragsNr", "5", "SheetNr", 41, "VorgangNr", 9, "KundenNr", "10002", "Datum_erfassung", New Date(2024, 2, 20))
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET SheetNr = 60, VorgangNr = 2, Verweis_weiter_aus_nr = 40 WHERE AuftragsNr = 'RE-4711'")
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, Path.Combine(_dir, "Rechnung-RE-4711.pdf"))
+
+        Assert.Equal("Zu Auftragsbestätigung Nr.: 5 vom 10.02.2024", XDocument.Parse(File.ReadAllText(_tmp & "\Rechnung-RE-4711.xml")).Descendants("Bezug").Single.Value)
+    End Sub
+
+    <Fact>
     Public Sub CustomerWithoutCompanyNameGetsTheEInvoiceByItsFlag()
         main.lc.ExecuteNonQuery("UPDATE FK_Kunde SET Anschrift_Firma = NULL, fUseElectronicInvoice = 1")
         Dim pdfFile As String = Path.Combine(_dir, "Rechnung-RE-4711.pdf")

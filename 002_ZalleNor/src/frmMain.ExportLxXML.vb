@@ -65,7 +65,7 @@ Partial Public Class frmMain
             ' that note's SheetNr. Other types look for the Kennung 2 row sharing the
             ' VorgangNr. Lieferscheinnummer stays empty when nothing is found.
             If AuftragsKennung = IPluginLP.Ordertype.Rechnung Then
-                Lieferscheinnummer = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE SheetNr = (SELECT Verweis_weiter_aus_nr FROM FK_Auftrag WHERE AuftragsKennung = 3 AND AuftragsNr = '" & AuftragsNrSql & "')")
+                Lieferscheinnummer = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 2 AND SheetNr = (SELECT Verweis_weiter_aus_nr FROM FK_Auftrag WHERE AuftragsKennung = 3 AND AuftragsNr = '" & AuftragsNrSql & "')")
             Else
                 Lieferscheinnummer = lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 2 AND VorgangNr = (SELECT VorgangNr FROM FK_Auftrag WHERE AuftragsKennung = '" & AuftragsKennung & "' AND AuftragsNr = '" & AuftragsNrSql & "')")
             End If
