@@ -136,6 +136,24 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub LineWiseScanWithQuantitiesTurnsEveryOtherEnterIntoAComma()
+        main.selectedProfile.Dateneingabe_zeilenweise = True
+        main.selectedProfile.mitStck = True
+        Dim keyPress = GetType(frmMain).GetMethod("txtInput_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim box As New TextBox
+        For Each scan In {1, 2}
+            box.Text = ""
+            ' Each key as the scanner types it, Enter after each line.
+            For Each key In "1001" & vbCr & "A1" & vbCr & "2" & vbCr & "A2" & vbCr & "3" & vbCr
+                Dim e As New KeyPressEventArgs(key)
+                keyPress.Invoke(_f, {box, e})
+                box.Text &= e.KeyChar
+            Next
+            Assert.Equal("1001" & vbCr & "A1,2" & vbCr & "A2,3" & vbCr, box.Text)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ProfileSetsHowBatchEntriesAreBuilt()
         Dim file As String = Path.GetTempFileName()
         Serializer.SerializeProfile(New Profile With {.Chargengererierung1 = 1, .Chargengererierung2 = 0, .ChargengererierungTrennzeichen = "/", .ChargenCheckTeil1 = True}, file)

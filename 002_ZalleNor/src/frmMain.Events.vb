@@ -634,10 +634,11 @@ Partial Public Class frmMain
 
         timerScannerimport10s.Stop()
 
-        ' Both counters are reset on every key. So for order types 2, 3, 6 and 7 with mitStck,
-        ' every Enter in line-wise mode becomes a comma; for other types Enter stays Enter.
-        zeile = 0
-        spalte = 0
+        ' Both counters start again with each new input, while the input field is still empty.
+        If sender.Text = "" Then
+            zeile = 0
+            spalte = 0
+        End If
 
 
         If selectedProfile.Keyboardlayoutdt Then
