@@ -130,6 +130,17 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub Type3LocationTextWithoutNumberInTheLocationFallsBackToWarehouse1()
+        main.selectedProfile.DatensammlerimportTyp = 3
+        main.selectedProfile.mitCharge = True
+        main.selectedProfile.mitCharge_im_Lagerort = True
+        ShowPack()
+        Scan("1001" & vbCrLf & "A1,C7|250101,2,Regal" & vbCrLf & "A2,C8|250101,3,Regal")
+        Assert.Equal("C7 | Regal | 250101", Ctl(Of DataGridView)(main.pack, "dgv").Rows(0).Cells("Charge").Value)
+        Assert.Contains(LogLines, Function(l) l.StartsWith("Menge 3 in Artikel A2 Charge/Serien-Nr C8 /Lager Regal nicht ausreichend"))
+    End Sub
+
+    <Fact>
     Public Sub PartlyDeliveredReservationIsClosedByTheRemainingQuantity()
         main.lc.ExecuteNonQuery("INSERT INTO FK_Config (szName, lState) VALUES ('fArtikelReservierung', 1)")
         main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lArtikelID = LfdNr")

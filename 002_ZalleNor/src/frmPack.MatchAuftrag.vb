@@ -227,7 +227,11 @@ Partial Public Class frmPack
 
                             If selectedProfile.DatensammlerimportTyp = 3 Then
                                 dgv.Rows(idx).Cells("Charge").Value = it.charge & " | " & it.Lagerort & " | " & it.Datum
-                                lagerId = CInt(Split(it.Lagerort, "|")(0).Trim)
+                                Try
+                                    lagerId = CInt(Split(it.Lagerort, "|")(0).Trim)
+                                Catch ex As Exception
+                                    lagerId = 1
+                                End Try
                             ElseIf selectedProfile.DatensammlerimportTyp = 8 Then
                                 dgv.Rows(idx).Cells("Lagerort").Value = it.Lagerort
                                 If it.LagerID > 0 Then
