@@ -253,6 +253,32 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub PackingListsPerInternetOrderEachHoldTheirOwnOrder()
+        For Each nr In {"I1", "I2"}
+            Insert("FK_Auftrag", "AuftragsKennung", 8, "AuftragsNr", nr, "KundenNr", "10001", "Anschrift_Firma", "Kunde AG", "Datum_erfassung", New Date(2024, 3, 1))
+            Insert("FK_AuftragPos", "AuftragsKennung", 8, "AuftragsNr", nr, "LNr", If(nr = "I1", 11, 12), "LfdNr", 1, "ArtikelNr", "A1", "Artikel_Bezeichnung", "Artikel A1", "Artikel_Menge", 4.0, "lLagerId", 1)
+        Next
+        main.selectedProfile.ErweiterteAuftragssuche = True
+        main.selectedProfile.PacklisteXMLOnly = True
+        main.selectedProfile.PacklistePDFAblage = _dir
+        Dim boxes = Watch(Function(f)
+                              If f.GetType.Name = "MessageBoxForm" Then f.Controls.OfType(Of Button).Last.PerformClick()
+                              Return False
+                          End Function)
+        Watch(Function(f)
+                  If f.Name <> "frmPackliste" Then Return False
+                  Ctl(Of TextBox)(f, "TextBox1").Text = "I"
+                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
+                  f.Close()
+                  Return True
+              End Function)
+        ShowPack()
+        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        boxes.Stop()
+        Assert.Equal({"Packliste-I1.xml", "Packliste-I2.xml"}, Directory.GetFiles(_dir, "Packliste*.xml").Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
+    End Sub
+
+    <Fact>
     Public Sub VdaSheetIsFilledWithTheDeliveryNotesValues()
         main.selectedProfile.VDA_drucken = True
         Dim vorlagen As String = Path.Combine(_dir, "TormeLio/ZalleNor/Vorlagen")

@@ -90,7 +90,7 @@ Public Class frmPackliste
                     If selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.WE Then
                         pl = New Packliste(Ziel, 5)
                     ElseIf selectedProfile.ErweiterteAuftragssuche Then
-                        pl = New Packliste(belegNrArray, 8)
+                        pl = New Packliste(Ziel, 8)
                     Else
                         pl = New Packliste(Ziel, 1)
                     End If
