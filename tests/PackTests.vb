@@ -279,6 +279,33 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub PackingListPerOrderWhoseDataFailsGivesNoPdfOfThePreviousOrder()
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET Datum_erfassung = '2024-03-01 00:00:00.000'")
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET LNr = LfdNr")
+        ' The middle order's number cannot be a file name, so its data file is not written.
+        For Each nr In {"1002/1", "1003"}
+            Insert("FK_Auftrag", "AuftragsKennung", 1, "AuftragsNr", nr, "KundenNr", "10001", "Anschrift_Firma", "Kunde AG", "Datum_erfassung", New Date(2024, 3, 1))
+            Insert("FK_AuftragPos", "AuftragsKennung", 1, "AuftragsNr", nr, "LNr", If(nr = "1003", 4, 3), "LfdNr", 1, "ArtikelNr", "A1", "Artikel_Bezeichnung", "Artikel A1", "Artikel_Menge", 4.0, "lLagerId", 1)
+        Next
+        main.selectedProfile.PacklistePDFAblage = _dir
+        Dim boxes = Watch(Function(f)
+                              If f.GetType.Name = "MessageBoxForm" Then f.Controls.OfType(Of Button).Last.PerformClick()
+                              Return False
+                          End Function)
+        Watch(Function(f)
+                  If f.Name <> "frmPackliste" Then Return False
+                  Ctl(Of TextBox)(f, "TextBox1").Text = "100"
+                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
+                  f.Close()
+                  Return True
+              End Function)
+        ShowPack()
+        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        boxes.Stop()
+        Assert.Contains(LogLines, Function(l) l.StartsWith("Fehler beim Erstellen der PDF Datei der Packliste"))
+    End Sub
+
+    <Fact>
     Public Sub VdaSheetIsFilledWithTheDeliveryNotesValues()
         main.selectedProfile.VDA_drucken = True
         Dim vorlagen As String = Path.Combine(_dir, "TormeLio/ZalleNor/Vorlagen")

@@ -87,6 +87,8 @@ Public Class frmPackliste
         Else
             If CheckSondercode(String.Join("','", belegNrArray)) Then
                 For Each Ziel As String In belegNrArray
+                    datafilepath = String.Empty
+                    pdffilepath = String.Empty
                     If selectedProfile.Auftragskennung_pruef_weiterf = Lexware.Type.WE Then
                         pl = New Packliste(Ziel, 5)
                     ElseIf selectedProfile.ErweiterteAuftragssuche Then
