@@ -306,6 +306,35 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub ProductGroupSheetsOfEveryOrderArePrintedWithListsPerOrder()
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET Datum_erfassung = '2024-03-01 00:00:00.000'")
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET LNr = LfdNr, WarengrpNr = 1")
+        Insert("FK_Auftrag", "AuftragsKennung", 1, "AuftragsNr", "1002", "KundenNr", "10001", "Anschrift_Firma", "Kunde AG", "Datum_erfassung", New Date(2024, 3, 1))
+        Insert("FK_AuftragPos", "AuftragsKennung", 1, "AuftragsNr", "1002", "LNr", 3, "LfdNr", 1, "ArtikelNr", "A1", "Artikel_Menge", 4.0, "lLagerId", 1, "WarengrpNr", 2)
+        main.lc.ExecuteNonQuery("INSERT INTO FK_Warengruppe (WarengrpNr, Bezeichnung_kurz) VALUES (1, 'G1'), (2, 'G2')")
+        ' The group sheets are looked up in the working folder.
+        Environment.CurrentDirectory = _dir
+        File.WriteAllText("G1.pdf", "")
+        File.WriteAllText("G2.pdf", "")
+        main.selectedProfile.PacklisteXMLOnly = True
+        main.selectedProfile.PacklistePDFAblage = _dir
+        main.selectedProfile.ZusatzAusdruckPDFWrGrpKurz = True
+        main.selectedProfile.PacklisteDrucken = True
+        Watch(Function(f)
+                  If f.Name <> "frmPackliste" Then Return False
+                  Ctl(Of TextBox)(f, "TextBox1").Text = "100"
+                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
+                  f.Close()
+                  Return True
+              End Function)
+        ShowPack()
+        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        For Each g In {"G1", "G2"}
+            Assert.Contains(LogLines, Function(l) l.StartsWith("Datei " & g & ".pdf wird gedruckt"))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub VdaSheetIsFilledWithTheDeliveryNotesValues()
         main.selectedProfile.VDA_drucken = True
         Dim vorlagen As String = Path.Combine(_dir, "TormeLio/ZalleNor/Vorlagen")

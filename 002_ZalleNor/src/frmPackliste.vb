@@ -135,11 +135,11 @@ Public Class frmPackliste
                 Next
             End If
         End If
-        ' pl is the Packliste created last, so in the per-order branch the product groups come
-        ' from the last order only. It stays Nothing if the batch check failed, and then no sheets
+        ' In the per-order branch pl holds the last order only, so the product groups are read
+        ' for all selected orders. pl stays Nothing if the batch check failed, and then no sheets
         ' are printed.
         If selectedProfile.ZusatzAusdruckPDFWrGrpKurz AndAlso pl IsNot Nothing Then
-            For Each gruppe As String In pl.GetWarengruppenkurzbezeichnungen
+            For Each gruppe As String In If(chkAllInOne.Checked, pl, New Packliste(belegNrArray, pl.AuftragsKennung)).GetWarengruppenkurzbezeichnungen
                 ' The group sheet is looked up by short name plus ".pdf", relative to the process
                 ' working directory. Missing files are skipped silently.
                 If IO.File.Exists(gruppe & ".pdf") Then
