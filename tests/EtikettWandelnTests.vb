@@ -76,6 +76,13 @@ Public Class EtikettWandelnTests
         Assert.Equal({"A1 Schraube|3", "A2 Mutter|5"}, Ctl(Of ListBox)(f, "lbArtikel4Etikett").Items.Cast(Of DataRowView).Select(Function(r) r("Anzeige") & "|" & CDbl(r("Menge"))))
     End Sub
 
+    <Fact>
+    Public Sub TheWarehouseChosenBeforeIsChosenAgain()
+        Sql("INSERT INTO FK_Lager (lId, Name) VALUES (2, 'Außenlager')")
+        main.rw.Save("cmbEtikettLager", "1")
+        Assert.Equal("Außenlager", Ctl(Of ComboBox)(Modul("Etikettmodul"), "cmbEtikettLager").Text)
+    End Sub
+
     ''' <summary>Previews the picked row with layout 1 and returns the label's data (its PosNr) as rendered.</summary>
     Private Function Etikett(f As Form) As XElement
         Ctl(Of Button)(f, "btnetikettPreview1").PerformClick()

@@ -42,11 +42,14 @@ Public Class frmEtikett
 
             Dim dt As DataTable = lc.GetTable("SELECT * FROM FK_Lager")
             If Not dt Is Nothing Then
+                ' Read before binding: binding selects the first warehouse, and the selection
+                ' handler saves that index.
+                Dim lagerIndex = rw.Read("cmbEtikettLager", 0)
                 cmbEtikettLager.DataSource = dt
                 cmbEtikettLager.DisplayMember = "Name"
                 Try
                     ' A saved index beyond the warehouse list falls back to the first warehouse.
-                    cmbEtikettLager.SelectedIndex = CInt(rw.Read("cmbEtikettLager", 0))
+                    cmbEtikettLager.SelectedIndex = CInt(lagerIndex)
                 Catch ex As Exception
                     cmbEtikettLager.SelectedIndex = 0
                 End Try
