@@ -141,6 +141,17 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub WildcardBatchesThatFallShortAreEachTakenOnce()
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET Artikel_Menge = 10 WHERE ArtikelNr = 'A1'")
+        main.lc.ExecuteNonQuery("INSERT INTO FK_SerienNr (lID, lArtikelID, lLagerId, szSerienNr, dftMengeFrei, dftMengeGesamt, fChargenNr) VALUES (1, 1, 1, 'C1', 4, 4, 1), (2, 1, 1, 'C2', 2, 2, 1)")
+        main.selectedProfile.ChargenCheckWildcardAutozuweisung = True
+        ShowPack()
+        Scan("1001" & vbCrLf & "A1,10" & vbCrLf & "A2,3")
+        Dim rows = Ctl(Of DataGridView)(main.pack, "dgv").Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells("Artikel").Value) = "A1")
+        Assert.Equal(6.0, rows.Sum(Function(r) CDbl(r.Cells("Menge ist").Value)))
+    End Sub
+
+    <Fact>
     Public Sub PartlyDeliveredReservationIsClosedByTheRemainingQuantity()
         main.lc.ExecuteNonQuery("INSERT INTO FK_Config (szName, lState) VALUES ('fArtikelReservierung', 1)")
         main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET lArtikelID = LfdNr")

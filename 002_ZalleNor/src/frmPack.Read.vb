@@ -101,7 +101,8 @@ Partial Public Class frmPack
                                 ' parts of 4 and 3, each added here, and then 3 from the third
                                 ' batch, which is added once more after the Select. If all free
                                 ' quantities together fall short, the item keeps the last batch
-                                ' and its free quantity.
+                                ' and its free quantity, and that part too is added only after
+                                ' the Select.
                                 Dim _MengeEigentlich = orderitem.qty
                                 For i = 0 To myTable.Rows.Count - 1
                                     If _MengeEigentlich <= myTable.Rows(i).Item("dftMengeFrei") Then
@@ -112,7 +113,7 @@ Partial Public Class frmPack
                                         orderitem.ChargeneintragSet = myTable.Rows(i).Item("szSerienNr")
                                         orderitem.qty = myTable.Rows(i).Item("dftMengeFrei")
                                         _MengeEigentlich = _MengeEigentlich - myTable.Rows(i).Item("dftMengeFrei")
-                                        itemList.Add(orderitem)
+                                        If i < myTable.Rows.Count - 1 Then itemList.Add(orderitem)
                                     End If
                                 Next
 
