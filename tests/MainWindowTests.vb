@@ -95,13 +95,15 @@ Public Class MainWindowTests
         ClickMenu(f, "PackmodulToolStripMenuItem")
         Ctl(Of SplitContainer)(f, "SplitContainer1").SplitterDistance = w - 460
         Ctl(Of SplitContainer)(main.pack, "SplitContainer1").SplitterDistance = w - 700
+        ' Mono's SplitContainer may round the distance it is given by a pixel: what it shows is what is saved.
+        Dim packDistance As Integer = Ctl(Of SplitContainer)(main.pack, "SplitContainer1").SplitterDistance
         ClickMenu(f, "BeendenToolStripMenuItem")
         Application.DoEvents() ' takes Application.Exit's quit message, which would end later tests' dialogs
         IO.File.Delete(file)
         Dim settings As Type = GetType(frmMain).Assembly.GetType("ZalleNor.My.MySettings")
         CType(settings.GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase).Save() ' as at the program's end
         Dim nextStart = CType(Activator.CreateInstance(settings), Configuration.ApplicationSettingsBase)
-        Assert.Equal({New Size(w, 650), w - 460, w - 700}, {nextStart("Size"), nextStart("SplitterdistanceMain"), nextStart("SplitterdistancePackVerti")})
+        Assert.Equal({New Size(w, 650), w - 460, packDistance}, {nextStart("Size"), nextStart("SplitterdistanceMain"), nextStart("SplitterdistancePackVerti")})
     End Sub
 
     <Fact>
