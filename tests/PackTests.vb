@@ -44,6 +44,19 @@ Public Class PackTests
         Pump(500)
     End Sub
 
+    ''' <summary>Opens the Pack module's packing list dialog, picks the orders whose number starts with prefix and creates their lists.</summary>
+    Private Sub MakePackingList(prefix As String)
+        Watch(Function(f)
+                  If f.Name <> "frmPackliste" Then Return False
+                  Ctl(Of TextBox)(f, "TextBox1").Text = prefix
+                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
+                  f.Close()
+                  Return True
+              End Function)
+        ShowPack()
+        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+    End Sub
+
     ''' <summary>Lets the window's events run for ms milliseconds, or until until holds.</summary>
     Private Shared Sub Pump(ms As Integer, Optional until As Func(Of Boolean) = Nothing)
         Dim t = Stopwatch.StartNew
@@ -221,15 +234,7 @@ Public Class PackTests
         main.selectedProfile.PacklisteXMLAdd = True
         main.selectedProfile.PacklistePDFAblage = _dir
         main.selectedProfile.FOPKommissionierscheinAllInOne = True
-        Watch(Function(f)
-                  If f.Name <> "frmPackliste" Then Return False
-                  Ctl(Of TextBox)(f, "TextBox1").Text = "100"
-                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
-                  f.Close()
-                  Return True
-              End Function)
-        ShowPack()
-        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        MakePackingList("100")
         Dim xml = XDocument.Load(Directory.GetFiles(_dir, "Packliste*.xml").Single)
         Assert.Equal({"1001|A1|2,0000", "1001|A2|3,0000", "1002|A1|4,0000"},
                      xml.Descendants("PosNr").Select(Function(p) p.Element("PositionNr").Value & "|" & p.Element("Artikel_NR").Value & "|" & p.Element("Menge").Value))
@@ -249,15 +254,7 @@ Public Class PackTests
         main.selectedProfile.PacklisteXMLOnly = True
         main.selectedProfile.PacklistePDFAblage = _dir
         main.selectedProfile.FOPKommissionierscheinAllInOne = True
-        Watch(Function(f)
-                  If f.Name <> "frmPackliste" Then Return False
-                  Ctl(Of TextBox)(f, "TextBox1").Text = "100"
-                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
-                  f.Close()
-                  Return True
-              End Function)
-        ShowPack()
-        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        MakePackingList("100")
         Dim xml = XDocument.Load(Directory.GetFiles(_dir, "Packliste*.xml").Single)
         Assert.Equal({"1001|A1|", "1001|A2|Schraube", "1002||"},
                      xml.Descendants("PosNr").Select(Function(p) p.Element("PositionNr").Value & "|" & CStr(p.Element("Artikel_NR")) & "|" & CStr(p.Element("Artikel_Matchcode"))))
@@ -276,15 +273,7 @@ Public Class PackTests
                               If f.GetType.Name = "MessageBoxForm" Then f.Controls.OfType(Of Button).Last.PerformClick()
                               Return False
                           End Function)
-        Watch(Function(f)
-                  If f.Name <> "frmPackliste" Then Return False
-                  Ctl(Of TextBox)(f, "TextBox1").Text = "I"
-                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
-                  f.Close()
-                  Return True
-              End Function)
-        ShowPack()
-        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        MakePackingList("I")
         boxes.Stop()
         Assert.Equal({"Packliste-I1.xml", "Packliste-I2.xml"}, Directory.GetFiles(_dir, "Packliste*.xml").Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
     End Sub
@@ -303,15 +292,7 @@ Public Class PackTests
                               If f.GetType.Name = "MessageBoxForm" Then f.Controls.OfType(Of Button).Last.PerformClick()
                               Return False
                           End Function)
-        Watch(Function(f)
-                  If f.Name <> "frmPackliste" Then Return False
-                  Ctl(Of TextBox)(f, "TextBox1").Text = "100"
-                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
-                  f.Close()
-                  Return True
-              End Function)
-        ShowPack()
-        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        MakePackingList("100")
         boxes.Stop()
         Assert.Contains(LogLines, Function(l) l.StartsWith("Fehler beim Erstellen der PDF Datei der Packliste"))
     End Sub
@@ -331,15 +312,7 @@ Public Class PackTests
         main.selectedProfile.PacklistePDFAblage = _dir
         main.selectedProfile.ZusatzAusdruckPDFWrGrpKurz = True
         main.selectedProfile.PacklisteDrucken = True
-        Watch(Function(f)
-                  If f.Name <> "frmPackliste" Then Return False
-                  Ctl(Of TextBox)(f, "TextBox1").Text = "100"
-                  Ctl(Of Button)(f, "btnErstellen").PerformClick()
-                  f.Close()
-                  Return True
-              End Function)
-        ShowPack()
-        Ctl(Of Button)(main.pack, "btnPacklisteErstellen").PerformClick()
+        MakePackingList("100")
         For Each g In {"G1", "G2"}
             Assert.Contains(LogLines, Function(l) l.StartsWith("Datei " & g & ".pdf wird gedruckt"))
         Next
