@@ -146,6 +146,24 @@ Public Class EtikettWandelnTests
     End Sub
 
     <Fact>
+    Public Sub ClickDuringTheConversionStartsNoSecondOne()
+        main.selectedProfile.chkWandelnUnterartikelauseBayverwenden = True
+        Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, lTextID_ebay) VALUES (3, 'A3', 'Set', 5)",
+            "INSERT INTO FK_Text (lID, lKennung, szText) VALUES (5, 18, '||A1|1.5|1' || char(13, 10) || '||A2|2|1')")
+        Auftrag(5, "B-1", "A3|2")
+        Dim btn As Button = Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln")
+        ' A click that waits in the queue while the positions are added.
+        Dim queued As New Timer With {.Interval = 1}
+        AddHandler queued.Tick, Sub()
+                                    queued.Stop()
+                                    btn.PerformClick()
+                                End Sub
+        queued.Start()
+        btn.PerformClick()
+        Assert.Equal({"A1|3|2,5", "A2|4|4"}, Zielpositionen())
+    End Sub
+
+    <Fact>
     Public Sub BillOfMaterialsArticleBecomesItsParts()
         main.selectedProfile.chkWandelnUnterartikelverwenden = True
         Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, bStatus_stueckliste) VALUES (3, 'A3', 'Set', 1)",

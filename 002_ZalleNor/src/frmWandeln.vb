@@ -358,9 +358,11 @@ Public Class frmWandeln
                             posNr += lw.AddManualOrderItem(bestellNr, pos, posNr, cmbWandelnAuftragsKennung.SelectedItem("Kennung"), bestellung.BillingAddress.Geozone)
                             AddLogWandeln("Artikel " & pos.ItemNo & " im Lexware nicht vorhanden, wird übersprungen", , frmMain.LogIcons.Exclamation)
                         End If
-                        ' DoEvents lets the log repaint between positions, and it also processes
-                        ' clicks queued meanwhile.
+                        ' DoEvents lets the log repaint between positions. The button is disabled
+                        ' while it runs, so a queued click starts no second conversion.
+                        btnWandeln.Enabled = False
                         Application.DoEvents()
+                        btnWandeln.Enabled = True
                     Catch ex As Exception
                         AddLogWandeln("Fehler beim Hinzufügen einer Position", , frmMain.LogIcons.Error)
                     End Try
@@ -443,7 +445,9 @@ Public Class frmWandeln
                         zielPosNr += lw.AddManualOrderItem(zielNr, pos, zielPosNr, cmbWandelnZuAuftragsKennung.SelectedItem("Kennung"), zielAuftrag.BillingAddress.Geozone)
                         AddLogWandeln("Artikel " & pos.ItemNo & " im Lexware nicht vorhanden, wird übersprungen", , frmMain.LogIcons.Exclamation)
                     End If
+                    btnWandeln.Enabled = False
                     Application.DoEvents()
+                    btnWandeln.Enabled = True
                 Catch ex As Exception
                     AddLogWandeln("Fehler beim Hinzufügen einer Position", , frmMain.LogIcons.Error)
                 End Try
@@ -510,7 +514,9 @@ Public Class frmWandeln
                         posNr += lw.AddManualOrderItem(neueAuftragsNr, pos, posNr, cmbWandelnZuAuftragsKennung.SelectedItem("Kennung"), auftrag.BillingAddress.Geozone)
                         AddLogWandeln("Artikel " & pos.ItemNo & " im Lexware nicht vorhanden, wird übersprungen", , frmMain.LogIcons.Exclamation)
                     End If
+                    btnWandeln.Enabled = False
                     Application.DoEvents()
+                    btnWandeln.Enabled = True
                 Catch ex As Exception
                     AddLogWandeln("Fehler beim Hinzufügen einer Position", , frmMain.LogIcons.Error)
                 End Try
