@@ -129,6 +129,8 @@ Public Class EtikettWandelnTests
     <Fact>
     Public Sub SupplierOrderBecomesTheCustomersOrder()
         Auftrag(5, "B-1", "A1|3", "A2|5")
+        ' The order list takes a NULL link field as not yet converted.
+        Sql("UPDATE FK_Auftrag SET szUserdefined1 = NULL")
         Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
         Assert.Equal({"A1|3|2,5", "A2|5|4"}, Zielpositionen())
         Dim ab As String = main.lc.GetValue("SELECT AuftragsNr FROM FK_Auftrag WHERE AuftragsKennung = 1")

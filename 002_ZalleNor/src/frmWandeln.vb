@@ -134,6 +134,7 @@ Public Class frmWandeln
 
         Dim tmpRow As DataRow = main.lc.GetRow("SELECT * FROM FK_Auftrag WHERE AuftragsKennung = '" & cmbWandelnAuftragsKennung.SelectedItem("Kennung") & "' AND AuftragsNr = '" & SqlText(AuftragsNr) & "'")
         If tmpRow IsNot Nothing Then
+            tmpRow = main.FixRow(tmpRow)
             ' A non-empty link field, chosen by WandelnBelegFreifeldNr, marks the order as already
             ' converted. Declining returns before the positions and Tag are rebuilt.
             If String.IsNullOrEmpty(tmpRow.Item("szuserdefined" & main.selectedProfile.WandelnBelegFreifeldNr)) = False Then
