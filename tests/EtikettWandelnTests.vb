@@ -192,6 +192,22 @@ Public Class EtikettWandelnTests
     End Sub
 
     <Fact>
+    Public Sub ArticleFileLineOfAnArticleMissingInLexwareIsSkippedThoughItHasAFile()
+        Dim dir As String = Path.Combine(_dir, "dateien")
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "A3.csv"), {"Pos;Text;ArtikelNr;Menge;Lager;Lieferant", "1;;A1;1.5;1;70001", "2;;A9;1;1;70001"})
+        File.WriteAllLines(Path.Combine(dir, "A9.csv"), {"Pos;Text;ArtikelNr;Menge;Lager;Lieferant", "1;;A2;2;1;70001"})
+        main.selectedProfile.chkWandelnUnterartikelausDateiverwenden = True
+        main.selectedProfile.chkWandelnProjektOnly = False
+        main.selectedProfile.UnterartikelausDateiPfad = dir
+        Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung) VALUES (3, 'A3', 'Set')")
+        Auftrag(5, "B-1", "A3|2")
+        Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
+        Assert.Equal({"A1|3|2,5"}, Zielpositionen())
+        Assert.Contains(Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem), Function(i) i.SubItems(3).Text.StartsWith("Artikel A9 ist in Lexware nicht vorhanden"))
+    End Sub
+
+    <Fact>
     Public Sub EBayFieldSplitsTheArticle()
         main.selectedProfile.chkWandelnUnterartikelauseBayverwenden = True
         Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, lTextID_ebay) VALUES (3, 'A3', 'Set', 5)",

@@ -957,7 +957,7 @@ Public Class frmWandeln
                     lieferant = cmbWandelnLiefNr.SelectedItem("LieferantenNr")
                 End If
                 Dim artRow As DataRow = main.lc.GetRow("SELECT ArtikelNr, Einheit, Bezeichnung FROM FK_Artikel WHERE ArtikelNr = '" & SqlText(unterArtikelNr) & "'")
-                If IO.File.Exists(main.selectedProfile.UnterartikelausDateiPfad & "\" & unterArtikelNr & ".csv") Then
+                If artRow IsNot Nothing AndAlso IO.File.Exists(main.selectedProfile.UnterartikelausDateiPfad & "\" & unterArtikelNr & ".csv") Then
                     ' Quantities multiply down the chain: 2 times "1.5" passes 3 to the nested
                     ' file.
                     unter = GetSubAusDatei(Menge * CDbl(unterMenge.Replace(".", ",")), main.selectedProfile.UnterartikelausDateiPfad & "\" & unterArtikelNr & ".csv")
