@@ -148,6 +148,13 @@ Public Class EtikettWandelnTests
     End Sub
 
     <Fact>
+    Public Sub TargetCustomerChangesWhileTheSupplierHasNoOpenOrders()
+        Sql("INSERT INTO FK_Kunde (SheetNr, KundenNr, Matchcode) VALUES (2, '10002', 'Zweitkunde')")
+        Ctl(Of ComboBox)(Modul("Wandelmodul"), "cmbWandelnZielKdNr").SelectedIndex = 1
+        Assert.Equal("10002", main.selectedProfile.WandelnZuKundenNr)
+    End Sub
+
+    <Fact>
     Public Sub ClickDuringTheConversionStartsNoSecondOne()
         main.selectedProfile.chkWandelnUnterartikelauseBayverwenden = True
         Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung, lTextID_ebay) VALUES (3, 'A3', 'Set', 5)",

@@ -704,8 +704,8 @@ Public Class frmWandeln
     Private Sub cmbWandelnZielKdNr_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbWandelnZielKdNr.SelectedIndexChanged
         main.selectedProfile.WandelnZuKundenNr = cmbWandelnZielKdNr.SelectedItem("KundenNr")
         ' Sub-orders copy the selected KundenNr when they are built, so a customer change rebuilds
-        ' them.
-        WandelnAnzeige(cmbWandelnAuftragsNr.SelectedItem("AuftragsNr"))
+        ' them. With no open order nothing is selected, and WandelnAnzeige gets no number.
+        WandelnAnzeige(cmbWandelnAuftragsNr.SelectedItem?("AuftragsNr"))
     End Sub
 
     Private Function WandelnAuftragCount() As Integer
