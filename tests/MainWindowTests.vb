@@ -56,7 +56,8 @@ Public Class MainWindowTests
         LexwareSetup.Installation.CreateCompany(CompanyDb.DataDir, "F2", "Zweitfirma")
         Dim profiles As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "/TormeLio/ZalleNor/Profiles"
         Directory.CreateDirectory(profiles)
-        Dim name As String = "Neu" & Guid.NewGuid.ToString("N"), before As String = main.rw.Read("profil")
+        ' A slash is no part of a file name: the profile's file gets "_" in its place.
+        Dim name As String = "Neu/" & Guid.NewGuid.ToString("N"), file As String = name.Replace("/", "_"), before As String = main.rw.Read("profil")
         Watch(Function(f)
                   If f.Text = "neues Profil" Then ' the InputBox asking for the name
                       f.Controls.OfType(Of TextBox).Single.Text = name
@@ -74,8 +75,8 @@ Public Class MainWindowTests
               End Function)
         Click("NeuesProfilToolStripMenuItem")
         Dim checkedItems = CType(Ctl(Of MenuStrip)(_f, "MenuStrip").Items("ProfileToolStripMenuItem"), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripMenuItem).Where(Function(i) i.Checked)
-        Assert.Equal({name}, checkedItems.Select(Function(i) i.Text))
-        IO.File.Delete(profiles & "/" & name & ".lpp")
+        Assert.Equal({file}, checkedItems.Select(Function(i) i.Text))
+        IO.File.Delete(profiles & "/" & file & ".lpp")
         main.rw.Save("profil", before) ' later tests' dialogs save to it
         Assert.Equal({name, "F2"}, {main.selectedProfile.Profilname, main.selectedProfile.LexwareDatabase})
         Assert.Equal("Zweitfirma", main.lc.GetValue("SELECT szName FROM LX_FIRMA"))

@@ -67,7 +67,7 @@ Partial Public Class frmMain
                 If String.IsNullOrEmpty(selectedProfile.Profilname) Then selectedProfile.Profilname = "Profil_1"
                 ' Only the path is stored under "profil". The profile file itself is written to
                 ' that path when the form closes.
-                rw.Save("profil", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\Profiles\" & selectedProfile.Profilname & ".lpp", "")
+                rw.Save("profil", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\Profiles\" & ReplaceInvalidFileNameChars(selectedProfile.Profilname) & ".lpp", "")
                 frmMandant.ShowDialog()
             Else
                 'Wenn das Stammprofil gefunden wurde, laden

@@ -32,7 +32,7 @@ Partial Public Class frmSelect
             End If
             ' Only the path of the new profile file is recorded here, as
             ' AppData\TormeLio\ZalleNor\Profiles\<name>.lpp.
-            rw.Save("profil", System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\Profiles\" & selectedProfile.Profilname & ".lpp", "")
+            rw.Save("profil", System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\TormeLio\ZalleNor\Profiles\" & frmMain.ReplaceInvalidFileNameChars(selectedProfile.Profilname) & ".lpp", "")
         End Try
 
         CheckProfilverzeichnisse()
