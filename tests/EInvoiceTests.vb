@@ -102,6 +102,18 @@ Public Class EInvoiceTests
     End Sub
 
     <Fact>
+    Public Sub TaxFreeInvoiceTagsItsLinesAndTaxZeroRated()
+        main.lc.ExecuteNonQuery("UPDATE FK_AuftragPos SET Summen_ust_proz = 0")
+        main.lc.ExecuteNonQuery("UPDATE FK_PosSum SET UstSatz = 0, UstSumme = 0, Summe_brutto = 100")
+        main.lc.ExecuteNonQuery("UPDATE FK_PosSumNeben SET UstSatz = 0, UstSumme = 0, Summe_brutto = 10")
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, Path.Combine(_dir, "Rechnung-RE-4711.pdf"))
+
+        Dim ram As XNamespace = "urn:un:unece:uncefact:data:standard:ReusableAggregateBusinessInformationEntity:100"
+        Assert.Equal({"Z|0.00", "Z|0.00", "Z|0.00", "Z|0.00"}, XDocument.Load(_tmp & "\factur-x.xml").Descendants(ram + "ApplicableTradeTax").Select(
+                     Function(t) t.Element(ram + "CategoryCode").Value & "|" & t.Element(ram + "RateApplicablePercent").Value))
+    End Sub
+
+    <Fact>
     Public Sub TextPositionPrintsNoBarcodeOfTheArticleBeforeIt()
         main.lc.ExecuteNonQuery("UPDATE FK_Artikel SET szHauptbarcode = '4001234567890' WHERE ArtikelNr = 'A-2'")
         Insert("FK_AuftragPos", "AuftragsKennung", 3, "AuftragsNr", "RE-4711", "LfdNr", 4, "PosTyp", 2, "PosText", "Hinweis")

@@ -585,7 +585,7 @@ Partial Public Class frmMain
                 ZFdesc.AddApplicableTradeTax(Val(dtSteuerGrp.Rows(steuerzeilen)("Summe_netto")) + Ust_Satz,
                                                    Val(dtSteuerGrp.Rows(steuerzeilen)("UstSatz")),
                                                    Val(dtSteuerGrp.Rows(steuerzeilen)("UstSumme")) + Ust_Summ,
-                                                   TaxTypes.VAT, TaxCategoryCodes.S)
+                                                   TaxTypes.VAT, If(Val(dtSteuerGrp.Rows(steuerzeilen)("UstSatz")) = 0, TaxCategoryCodes.Z, TaxCategoryCodes.S))
             Next
             ZFdesc.PaymentReference = "RG-" & rowAuftrag("AuftragsNr")
 
@@ -634,7 +634,7 @@ Partial Public Class frmMain
                         Val(rowProdukt("dftArtikelpreisNetto")),
                         Val(rowProdukt("Artikel_Menge")),
                         Val(rowProdukt("Summen_netto")),
-                        TaxTypes.VAT, TaxCategoryCodes.S,
+                        TaxTypes.VAT, If(Val(rowProdukt("Summen_ust_proz")) = 0, TaxCategoryCodes.Z, TaxCategoryCodes.S),
                         Val(rowProdukt("Summen_ust_proz")), Nothing,
                         New GlobalID(GlobalIDSchemeIdentifiers.CompanyNumber, rowProdukt("ArtikelNr")))
             Next
@@ -647,7 +647,7 @@ Partial Public Class frmMain
                                 Val(rowProdukt("dftArtikelpreisNetto")),
                                 Val(rowProdukt("Artikel_Menge")),
                                 Val(rowProdukt("Summen_netto")),
-                                TaxTypes.VAT, TaxCategoryCodes.S,
+                                TaxTypes.VAT, If(Val(rowProdukt("Summen_ust_proz")) = 0, TaxCategoryCodes.Z, TaxCategoryCodes.S),
                                 Val(rowProdukt("Summen_ust_proz")), Nothing,
                                 New GlobalID(GlobalIDSchemeIdentifiers.CompanyNumber, rowProdukt("ArtikelNr")))
             Next

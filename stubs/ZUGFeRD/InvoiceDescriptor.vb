@@ -39,8 +39,10 @@ Public Enum TaxTypes
     VAT
 End Enum
 
+''' <summary>VAT category (UNTDID 5305): S standard rate, Z zero rate.</summary>
 Public Enum TaxCategoryCodes
     S
+    Z
 End Enum
 
 ''' <summary>Skonto: a cash discount of some percent for payment within some days.</summary>
