@@ -123,23 +123,24 @@ Public Class EInvoiceTests
         Assert.Equal({"A-2|4001234567890", "|"}, {pos(1), pos(2)}.Select(Function(p) p.Element("Artikel_NR").Value & "|" & CStr(p.Element("Pos_EAN"))))
     End Sub
 
+    ''' <summary>The printed invoice's reference line when RE-4711 (process 2) was continued from the document with SheetNr sheet.</summary>
+    Private Function Bezug(sheet As Integer) As String
+        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET SheetNr = 60, VorgangNr = 2, Verweis_weiter_aus_nr = " & sheet & " WHERE AuftragsNr = 'RE-4711'")
+        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, Path.Combine(_dir, "Rechnung-RE-4711.pdf"))
+        Return XDocument.Parse(File.ReadAllText(_tmp & "\Rechnung-RE-4711.xml")).Descendants("Bezug").Single.Value
+    End Function
+
     <Fact>
     Public Sub InvoiceRefersToItsDeliveryNoteFromAnotherProcessWithThatNotesDate()
         Insert("FK_Auftrag", "AuftragsKennung", 2, "AuftragsNr", "LS-1", "SheetNr", 50, "VorgangNr", 1, "KundenNr", "10001", "Datum_erfassung", New Date(2024, 2, 20))
-        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET SheetNr = 60, VorgangNr = 2, Verweis_weiter_aus_nr = 50 WHERE AuftragsNr = 'RE-4711'")
-        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, Path.Combine(_dir, "Rechnung-RE-4711.pdf"))
-
-        Assert.Equal("Zu Lieferschein Nr.: LS-1 vom 20.02.2024", XDocument.Parse(File.ReadAllText(_tmp & "\Rechnung-RE-4711.xml")).Descendants("Bezug").Single.Value)
+        Assert.Equal("Zu Lieferschein Nr.: LS-1 vom 20.02.2024", Bezug(50))
     End Sub
 
     <Fact>
     Public Sub InvoiceFromAnOrderConfirmationRefersToThatConfirmation()
         Insert("FK_Auftrag", "AuftragsKennung", 1, "AuftragsNr", "5", "SheetNr", 40, "VorgangNr", 2, "KundenNr", "10001", "Datum_erfassung", New Date(2024, 2, 10))
         Insert("FK_Auftrag", "AuftragsKennung", 2, "AuftragsNr", "5", "SheetNr", 41, "VorgangNr", 9, "KundenNr", "10002", "Datum_erfassung", New Date(2024, 2, 20))
-        main.lc.ExecuteNonQuery("UPDATE FK_Auftrag SET SheetNr = 60, VorgangNr = 2, Verweis_weiter_aus_nr = 40 WHERE AuftragsNr = 'RE-4711'")
-        Call New frmMain().PrintWithFOP("RE-4711", IPluginLP.Ordertype.Rechnung, "rechnung.xsl", False, Path.Combine(_dir, "Rechnung-RE-4711.pdf"))
-
-        Assert.Equal("Zu Auftragsbestätigung Nr.: 5 vom 10.02.2024", XDocument.Parse(File.ReadAllText(_tmp & "\Rechnung-RE-4711.xml")).Descendants("Bezug").Single.Value)
+        Assert.Equal("Zu Auftragsbestätigung Nr.: 5 vom 10.02.2024", Bezug(40))
     End Sub
 
     <Fact>

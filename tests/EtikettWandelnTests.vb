@@ -183,33 +183,33 @@ Public Class EtikettWandelnTests
         Assert.Equal({"A1|4|2,5", "A2|2|4"}, Zielpositionen())
     End Sub
 
-    <Fact>
-    Public Sub ArticleFileSplitsWithDecimalQuantities()
-        Dim dir As String = Path.Combine(Path.GetTempPath, "wandeln-" & Guid.NewGuid.ToString("N"))
+    ''' <summary>
+    ''' Converts order B-1 of two article sets A3 in file mode, with an article file per article whose lines read
+    ''' "Pos;Text;ArtikelNr;Menge;Lager;Lieferant" below that header.
+    ''' </summary>
+    Private Sub WandelnMitArtikeldateien(ParamArray dateien As (Artikel As String, Zeilen As String())())
+        Dim dir As String = Path.Combine(_dir, "dateien")
         Directory.CreateDirectory(dir)
-        File.WriteAllLines(Path.Combine(dir, "A3.csv"), {"Pos;Text;ArtikelNr;Menge;Lager;Lieferant", "1;;A1;1.5;1;70001", "2;;A2;0.5;Hauptlager;70001"})
+        For Each d In dateien
+            File.WriteAllLines(Path.Combine(dir, d.Artikel & ".csv"), {"Pos;Text;ArtikelNr;Menge;Lager;Lieferant"}.Concat(d.Zeilen))
+        Next
         main.selectedProfile.chkWandelnUnterartikelausDateiverwenden = True
         main.selectedProfile.chkWandelnProjektOnly = False
         main.selectedProfile.UnterartikelausDateiPfad = dir
         Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung) VALUES (3, 'A3', 'Set')")
         Auftrag(5, "B-1", "A3|2")
         Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
-        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub ArticleFileSplitsWithDecimalQuantities()
+        WandelnMitArtikeldateien(("A3", {"1;;A1;1.5;1;70001", "2;;A2;0.5;Hauptlager;70001"}))
         Assert.Equal({"A1|3|2,5", "A2|1|4"}, Zielpositionen())
     End Sub
 
     <Fact>
     Public Sub ArticleFileLineOfAnArticleMissingInLexwareIsSkippedThoughItHasAFile()
-        Dim dir As String = Path.Combine(_dir, "dateien")
-        Directory.CreateDirectory(dir)
-        File.WriteAllLines(Path.Combine(dir, "A3.csv"), {"Pos;Text;ArtikelNr;Menge;Lager;Lieferant", "1;;A1;1.5;1;70001", "2;;A9;1;1;70001"})
-        File.WriteAllLines(Path.Combine(dir, "A9.csv"), {"Pos;Text;ArtikelNr;Menge;Lager;Lieferant", "1;;A2;2;1;70001"})
-        main.selectedProfile.chkWandelnUnterartikelausDateiverwenden = True
-        main.selectedProfile.chkWandelnProjektOnly = False
-        main.selectedProfile.UnterartikelausDateiPfad = dir
-        Sql("INSERT INTO FK_Artikel (SheetNr, ArtikelNr, Bezeichnung) VALUES (3, 'A3', 'Set')")
-        Auftrag(5, "B-1", "A3|2")
-        Ctl(Of Button)(Modul("Wandelmodul"), "btnWandeln").PerformClick()
+        WandelnMitArtikeldateien(("A3", {"1;;A1;1.5;1;70001", "2;;A9;1;1;70001"}), ("A9", {"1;;A2;2;1;70001"}))
         Assert.Equal({"A1|3|2,5"}, Zielpositionen())
         Assert.Contains(Ctl(Of ListView)(main.log, "lstLog").Items.Cast(Of ListViewItem), Function(i) i.SubItems(3).Text.StartsWith("Artikel A9 ist in Lexware nicht vorhanden"))
     End Sub
